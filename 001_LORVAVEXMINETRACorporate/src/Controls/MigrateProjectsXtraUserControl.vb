@@ -410,9 +410,9 @@ Public Class MigrateProjectsXtraUserControl
                             Dim Passwordp As String = dtAllProjects.Rows(index)("PASSWORDPASSWORD")
                             Dim Userp As String = dtAllProjects.Rows(index)("PASSWORDUSER")
                             Dim Databasep As String = dtAllProjects.Rows(index)("PASSWORDDATABASE")
-                            ProjectName = dtAllProjects(index)("PROJECTNAME")
-                            ProjectId = dtAllProjects(index)("PROJECTID")
-                            License = dtAllProjects(index)("LICENSESERIAL")
+                            ProjectName = dtAllProjects.Rows(index)("PROJECTNAME")
+                            ProjectId = dtAllProjects.Rows(index)("PROJECTID")
+                            License = dtAllProjects.Rows(index)("LICENSESERIAL")
                             Try
                                 total += 1
                                 ' A project whose password server doesn't answer is marked failed
@@ -442,7 +442,7 @@ Public Class MigrateProjectsXtraUserControl
                                     If ProjectsPX IsNot Nothing AndAlso ProjectsPX.Length > 0 Then
                                         Status.Progress += 0.8
                                         SetProgressStatusDownload(Status)
-                                        dtProjectsToImport.ImportRow(dtAllProjects(index))
+                                        dtProjectsToImport.ImportRow(dtAllProjects.Rows(index))
                                         Dim rows As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
                                         If rows.Length > 0 Then
                                             rows(0)("Compartido") = "SI"
@@ -474,7 +474,7 @@ Public Class MigrateProjectsXtraUserControl
                                                     .DtUsuariosFinal = dtUsuariosToImport}
                                             frm.ShowDialog()
                                         End If
-                                        dtProjectsToImport.ImportRow(dtAllProjects(index))
+                                        dtProjectsToImport.ImportRow(dtAllProjects.Rows(index))
                                         Dim rowsP As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
                                         If rowsP.Length > 0 Then
                                             rowsP(0)("Compartido") = "NO"
@@ -491,10 +491,10 @@ Public Class MigrateProjectsXtraUserControl
                                         ' These eBook connection fields are set on the global
                                         ' config for this project before the satellite query, and
                                         ' they are left in place afterwards.
-                                        [GLOBAL].CONFIG.DbSystem = dtAllProjects(index)("EBOOKDATABASE")
-                                        [GLOBAL].CONFIG.Username = dtAllProjects(index)("EBOOKUSER")
-                                        [GLOBAL].CONFIG.Server = dtAllProjects(index)("EBOOKSERVER")
-                                        [GLOBAL].CONFIG.Password = dtAllProjects(index)("EBOOKPASSWORD")
+                                        [GLOBAL].CONFIG.DbSystem = dtAllProjects.Rows(index)("EBOOKDATABASE")
+                                        [GLOBAL].CONFIG.Username = dtAllProjects.Rows(index)("EBOOKUSER")
+                                        [GLOBAL].CONFIG.Server = dtAllProjects.Rows(index)("EBOOKSERVER")
+                                        [GLOBAL].CONFIG.Password = dtAllProjects.Rows(index)("EBOOKPASSWORD")
                                         [GLOBAL].CONFIG.LicenseSerial = License
 
                                         If SqlHelper.IsHostAvailable([GLOBAL].CONFIG.Server, 5) Then

@@ -216,17 +216,17 @@ Public Class UpdateProductsXtraUserControl
                 initialRow = 0
                 For initialRow = initialRow To finalRow
                     ' CDate throws on a null expiration, which ends the whole load with ERROR.
-                    Dim DateExpiration As Date = CDate(dtLocalProduct(initialRow).Item(ProductExpirationGridColumn.FieldName))
+                    Dim DateExpiration As Date = CDate(dtLocalProduct.Rows(initialRow).Item(ProductExpirationGridColumn.FieldName))
                     ' License status is 3 when already expired, 2 when expiring within 90 days,
                     ' and 1 otherwise. For example, an expiry 30 days from now gives 2.
                     If DateExpiration < Date.Now.AddDays(90) Then
                         If DateExpiration < Date.Now Then
-                            dtLocalProduct(initialRow).Item(ProductStatusLicenseGridColumn.FieldName) = 3
+                            dtLocalProduct.Rows(initialRow).Item(ProductStatusLicenseGridColumn.FieldName) = 3
                         Else
-                            dtLocalProduct(initialRow).Item(ProductStatusLicenseGridColumn.FieldName) = 2
+                            dtLocalProduct.Rows(initialRow).Item(ProductStatusLicenseGridColumn.FieldName) = 2
                         End If
                     Else
-                        dtLocalProduct(initialRow).Item(ProductStatusLicenseGridColumn.FieldName) = 1
+                        dtLocalProduct.Rows(initialRow).Item(ProductStatusLicenseGridColumn.FieldName) = 1
                     End If
                 Next
 

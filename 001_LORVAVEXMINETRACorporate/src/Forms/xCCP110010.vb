@@ -124,7 +124,7 @@ Public Class xCCP110010
             If bEnableEvents Then
                 bEnableEvents = False
 
-                Dim addUser As New xPWC100012
+                Dim addUser As New ABCP.Forms.UserConfigForm
                 addUser.ShowDialog()
 
                 LoadUsers()
@@ -149,7 +149,7 @@ Public Class xCCP110010
                 Dim User As CLS_USUARIO = CLS_User_BAL.GetUserByInitials(EditVal)
                 If User IsNot Nothing Then
                     If Not String.IsNullOrEmpty(User.Iniciales) Then
-                        Dim xModify As New xPWC100012
+                        Dim xModify As New ABCP.Forms.UserConfigForm
 
                         xModify.UserInitialsParm = User.Iniciales
                         xModify.ShowDialog()

@@ -24,7 +24,7 @@ Public Class xCCP180010
     Inherits MINETRA.WinForms.eBookGeneralRibbonForm
     Private UserInfo As New CLS_USUARIO
     Private ProjectBAL As New CLS_Proyecto_BAL
-    Private ProjectInfo As CLS_ProjectInfo
+    Private ProjectInfo As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
     Private MinetraWs As New CLS_TorsaVexWebService_BAL
     Private licenseInfoWs As New TorsaVexWebService.CLS_LicenseInfo
     Private Connection As CLS_SQLConnectionInfo
@@ -126,7 +126,7 @@ Public Class xCCP180010
             e.Valid = False
 
             Try
-                ProjectInfo = New CLS_ProjectInfo
+                ProjectInfo = New CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
                 With ProjectInfo
                     .MinetraServer = ServerHostTextEdit.Text.Trim
                     .MinetraUser = ServerUserTextEdit.Text.Trim

@@ -24,7 +24,7 @@ Public Class xCCP180011
     Private ProjectBAL As New CLS_Proyecto_BAL
     Private MinetraWs As New CLS_TorsaVexWebService_BAL
     Private licenseInfoWs As New LORVAVEX.MINETRA.Corporate.TorsaVexWebService.CLS_LicenseInfo
-    Private ProjectInfo As CLS_ProjectInfo
+    Private ProjectInfo As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
     Private Connection As LORVAVEX.MINETRA.Corporate.TorsaVexWebService.CLS_SQLConnectionInfo
     Private ConnectionId As Integer = 0
     Private CallBackDbMinetra As CLS_BackgroundCallBack
@@ -93,7 +93,7 @@ Public Class xCCP180011
             e.Valid = False
             Try
 
-                ProjectInfo = New CLS_ProjectInfo
+                ProjectInfo = New CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
 
                 With ProjectInfo
                     .MinetraServer = ServerHostTextEdit.Text.Trim

@@ -87,7 +87,7 @@ Public Class CLS_Usuario_BAL
         End Try
     End Function
 
-    Private Shared Function ConvertToUserWS(ByVal User As Classes.CLS_USUARIO) As Corporate.TorsaVexWebService.CLS_SuperUserInfo
+    Private Shared Function ConvertToUserWS(ByVal User As PROCNASA.Classes.CLS_USUARIO) As Corporate.TorsaVexWebService.CLS_SuperUserInfo
         Dim Admin As Corporate.TorsaVexWebService.CLS_SuperUserInfo
         Try
             Admin = New Corporate.TorsaVexWebService.CLS_SuperUserInfo

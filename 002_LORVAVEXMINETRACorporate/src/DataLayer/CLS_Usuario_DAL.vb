@@ -273,7 +273,7 @@ Public Class CLS_Usuario_DAL
 
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(sSql, ConnectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
-                Return CInt(dt(0)("ID"))
+                Return CInt(dt.Rows(0)("ID"))
             End If
             Return 0
         Catch ex As Exception
@@ -287,7 +287,7 @@ Public Class CLS_Usuario_DAL
                                  " FROM dbTABPASS"
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(sSql, [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
-                Return CLS_User_BAL.GetUserByInitials(dt(0)("INICPW").ToString.Trim)
+                Return CLS_User_BAL.GetUserByInitials(dt.Rows(0)("INICPW").ToString.Trim)
             End If
             Return Nothing
         Catch ex As Exception

@@ -1,0 +1,25 @@
+' Stand-in for DevExpress.LookAndFeel (skins): stored values only, the look stays the WinForms one.
+Namespace DevExpress.LookAndFeel
+
+    ''' <summary>Aspecto (piel) de los controles.</summary>
+    Public Class UserLookAndFeel
+        Public Property SkinName As String = String.Empty
+        Public Property UseDefaultLookAndFeel As Boolean = True
+        Public Property UseWindowsXPTheme As Boolean
+    End Class
+
+    ''' <summary>Aspecto por defecto de la aplicación.</summary>
+    Public Class DefaultLookAndFeel
+        Inherits Component
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal container As IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
+
+        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
+    End Class
+
+End Namespace

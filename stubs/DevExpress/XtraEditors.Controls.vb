@@ -1,0 +1,336 @@
+' Stand-in for DevExpress WinForms (XtraEditors.Controls helper classes and enums): plain .NET objects.
+Imports System.Collections.ObjectModel
+Imports DevExpress.Utils
+
+Namespace DevExpress.XtraEditors
+
+    ''' <summary>Position of a button image against its text (stored only).</summary>
+    Public Enum ImageAlignToText
+        None = 0
+        LeftTop
+        LeftCenter
+        LeftBottom
+        RightTop
+        RightCenter
+        RightBottom
+        TopLeft
+        TopCenter
+        TopRight
+        BottomLeft
+        BottomCenter
+        BottomRight
+    End Enum
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Mask
+
+    ''' <summary>Kind of input mask (stored only).</summary>
+    Public Enum MaskType
+        None = 0
+        DateTime
+        DateTimeAdvancingCaret
+        Numeric
+        RegEx
+        Regular
+        Simple
+        Custom
+    End Enum
+
+    ''' <summary>Mask settings of a text editor.</summary>
+    Public Class MaskProperties
+        Public Property EditMask As String = ""
+        Public Property MaskType As MaskType = MaskType.None
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Controls
+
+#Region "Enums"
+    Public Enum ButtonPredefines
+        Glyph = 0
+        Close
+        Right
+        Left
+        Up
+        Down
+        Ellipsis
+        Combo
+        Undo
+        Redo
+        Plus
+        Minus
+        OK
+        Delete
+        DropDown
+        Search
+        Clear
+        Separator
+        SpinUp
+        SpinDown
+        SpinRight
+        SpinLeft
+    End Enum
+
+    Public Enum BorderStyles
+        [Default] = 0
+        NoBorder
+        Simple
+        Flat
+        HotFlat
+        UltraFlat
+        Style3D
+        Office2003
+        Popup
+    End Enum
+
+    Public Enum CheckStyles
+        Standard = 0
+        Radio
+        UserDefined
+        Style1
+        Style2
+        Style3
+        Style4
+        Style5
+        Style6
+        Style7
+        Style8
+        Style9
+        Style10
+        Style11
+        Style12
+        Style13
+        Style14
+        Style15
+        Style16
+        Style17
+        Style18
+        Style19
+    End Enum
+
+    Public Enum ProgressViewStyle
+        Broken = 0
+        Solid
+    End Enum
+
+    Public Enum TextEditStyles
+        Standard = 0
+        DisableTextEditor
+        HideTextEditor
+    End Enum
+#End Region
+
+#Region "Editor buttons"
+    ''' <summary>Image settings of an editor button.</summary>
+    Public Class EditorButtonImageOptions
+        Public Property Image As Image
+        Public Property ImageIndex As Integer = -1
+        ''' <summary>An ImageCollection (typed Object so any image list is accepted).</summary>
+        Public Property ImageList As Object
+    End Class
+
+    ''' <summary>A button of a ButtonEdit (Kind, Caption, image options).</summary>
+    Public Class EditorButton
+        Public Property Kind As ButtonPredefines = ButtonPredefines.Ellipsis
+        Public Property Caption As String = ""
+        Public Property Enabled As Boolean = True
+        Public Property Visible As Boolean = True
+        Public Property ImageOptions As New EditorButtonImageOptions
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(kind As ButtonPredefines)
+            Me.Kind = kind
+        End Sub
+
+        ''' <summary>The designer's full constructor: kind, caption, enabled, visible and image options are kept; width, side, shortcut, appearances, tooltip, tag and super tip are not shown here.</summary>
+        Public Sub New(kind As ButtonPredefines, caption As String, width As Integer, enabled As Boolean, visible As Boolean, isLeft As Boolean,
+                       imageOptions As EditorButtonImageOptions, shortcut As KeyShortcut,
+                       appearance As SerializableAppearanceObject, appearanceHovered As SerializableAppearanceObject,
+                       appearancePressed As SerializableAppearanceObject, appearanceDisabled As SerializableAppearanceObject,
+                       toolTip As String, tag As Object, superTip As SuperToolTip, toolTipAnchor As ToolTipAnchor)
+            Me.Kind = kind
+            Me.Caption = caption
+            Me.Enabled = enabled
+            Me.Visible = visible
+            If imageOptions IsNot Nothing Then Me.ImageOptions = imageOptions
+        End Sub
+    End Class
+
+    Public Class EditorButtonCollection
+        Inherits Collection(Of EditorButton)
+
+        Public Sub AddRange(buttons As EditorButton())
+            If buttons Is Nothing Then Return
+            For Each b As EditorButton In buttons
+                Add(b)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Arguments of ButtonEdit.ButtonClick: the pressed button.</summary>
+    Public Class ButtonPressedEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property Button As EditorButton
+
+        Public Sub New(button As EditorButton)
+            Me.Button = button
+        End Sub
+    End Class
+
+    Public Delegate Sub ButtonPressedEventHandler(sender As Object, e As ButtonPressedEventArgs)
+#End Region
+
+#Region "Item classes"
+    ''' <summary>Item of an image combo box: description shown, value stored, image index.</summary>
+    Public Class ImageComboBoxItem
+        Public Property Description As String
+        Public Property Value As Object
+        Public Property ImageIndex As Integer = -1
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(description As String, value As Object, imageIndex As Integer)
+            Me.Description = description
+            Me.Value = value
+            Me.ImageIndex = imageIndex
+        End Sub
+
+        Public Overrides Function ToString() As String
+            Return Description
+        End Function
+    End Class
+
+    Public Class ImageComboBoxItemCollection
+        Inherits Collection(Of ImageComboBoxItem)
+
+        Public Sub AddRange(items As ImageComboBoxItem())
+            If items Is Nothing Then Return
+            For Each i As ImageComboBoxItem In items
+                Add(i)
+            Next
+        End Sub
+
+        ''' <summary>First item whose Value equals the given value (Object.Equals, then text compare), or Nothing.</summary>
+        Public Function GetItem(value As Object) As ImageComboBoxItem
+            For Each i As ImageComboBoxItem In Me
+                If Object.Equals(i.Value, value) Then Return i
+            Next
+            If value Is Nothing OrElse IsDBNull(value) Then Return Nothing
+            For Each i As ImageComboBoxItem In Me
+                If i.Value IsNot Nothing AndAlso String.Equals(i.Value.ToString(), value.ToString(), StringComparison.OrdinalIgnoreCase) Then Return i
+            Next
+            Return Nothing
+        End Function
+    End Class
+
+    ''' <summary>Item of a RadioGroup: value and description.</summary>
+    Public Class RadioGroupItem
+        Public Property Value As Object
+        Public Property Description As String
+        Public Property Enabled As Boolean = True
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(value As Object, description As String)
+            Me.Value = value
+            Me.Description = description
+        End Sub
+
+        Public Sub New(value As Object, description As String, enabled As Boolean)
+            Me.New(value, description)
+            Me.Enabled = enabled
+        End Sub
+    End Class
+
+    Public Class RadioGroupItemCollection
+        Inherits Collection(Of RadioGroupItem)
+        Friend Event CollectionChanged As EventHandler
+
+        Public Sub AddRange(items As RadioGroupItem())
+            If items Is Nothing Then Return
+            For Each i As RadioGroupItem In items
+                MyBase.Add(i)
+            Next
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As RadioGroupItem)
+            MyBase.InsertItem(index, item)
+            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    ''' <summary>Items of a combo box editor.</summary>
+    Public Class ComboBoxItemCollection
+        Inherits Collection(Of Object)
+        Friend Event CollectionChanged As EventHandler
+
+        Public Sub AddRange(items As Object())
+            If items Is Nothing Then Return
+            For Each i As Object In items
+                MyBase.Add(i)
+            Next
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As Object)
+            MyBase.InsertItem(index, item)
+            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    ''' <summary>Column of a lookup editor's drop-down (field name and caption).</summary>
+    Public Class LookUpColumnInfo
+        Public Property FieldName As String
+        Public Property Caption As String
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(fieldName As String, caption As String)
+            Me.FieldName = fieldName
+            Me.Caption = caption
+        End Sub
+
+        Public Sub New(fieldName As String)
+            Me.New(fieldName, fieldName)
+        End Sub
+    End Class
+
+    Public Class LookUpColumnInfoCollection
+        Inherits Collection(Of LookUpColumnInfo)
+
+        Public Sub AddRange(columns As LookUpColumnInfo())
+            If columns Is Nothing Then Return
+            For Each c As LookUpColumnInfo In columns
+                Add(c)
+            Next
+        End Sub
+    End Class
+#End Region
+
+End Namespace

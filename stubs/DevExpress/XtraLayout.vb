@@ -349,6 +349,7 @@ Namespace DevExpress.XtraLayout
         Private ReadOnly _titulos As New Dictionary(Of LayoutControlItem, Label)
         Private ReadOnly _estado As New Dictionary(Of BaseLayoutItem, Boolean)
         Private ReadOnly _pestanas As New Dictionary(Of TabbedControlGroup, ToolStrip)
+        Private _fuenteTitulo As Font
 
         Public Sub New()
             Root = New LayoutControlGroup With {.Name = "Root", .TextVisible = False, .GroupBordersVisible = False}
@@ -445,6 +446,7 @@ Namespace DevExpress.XtraLayout
                 Dim tabbed As TabbedControlGroup = TryCast(item, TabbedControlGroup)
                 If tabbed IsNot Nothing Then ColocarPestanas(tabbed, visible)
             Next
+            Invalidate()
         End Sub
 
         ''' <summary>
@@ -489,9 +491,12 @@ Namespace DevExpress.XtraLayout
                 etiqueta.ForeColor = item.AppearanceItemCaption.ForeColor
             End If
 
-            Dim medida As Size = TextRenderer.MeasureText(item.Text, etiqueta.Font)
+            Dim medida As Size = TextRenderer.MeasureText(item.Text, etiqueta.Font, Size.Empty, TextFormatFlags.NoPadding)
+            medida.Width += 4
             Dim ancho As Integer = medida.Width
-            If item.TextAlignMode <> TextAlignModeItem.AutoSize AndAlso item.TextSize.Width > 0 Then ancho = Math.Max(item.TextSize.Width, 1)
+            ' Con tamaño fijo se usa el ancho del diseño, pero nunca menos que el texto (la escala de
+            ' fuentes puede cambiar al mostrarse el formulario).
+            If item.TextAlignMode <> TextAlignModeItem.AutoSize AndAlso item.TextSize.Width > 0 Then ancho = Math.Max(item.TextSize.Width, medida.Width)
             Dim alto As Integer = Math.Max(medida.Height, item.TextSize.Height)
             Dim distancia As Integer = item.TextToControlDistance
 
@@ -514,6 +519,43 @@ Namespace DevExpress.XtraLayout
             etiqueta.Bounds = New Rectangle(Math.Max(0, posicion.X), Math.Max(0, posicion.Y), ancho, alto)
             etiqueta.Visible = True
         End Sub
+
+        ''' <summary>Dibuja el marco y el título de los grupos con borde alrededor de sus controles visibles.</summary>
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If _root Is Nothing Then Exit Sub
+            For Each item As BaseLayoutItem In GetItems()
+                Dim grupo As LayoutControlGroup = TryCast(item, LayoutControlGroup)
+                If grupo Is Nothing OrElse Not grupo.GroupBordersVisible OrElse Not grupo.Visible Then Continue For
+                If TypeOf grupo Is TabbedControlGroup OrElse TypeOf grupo.Parent Is TabbedControlGroup Then Continue For
+                Dim limites As Rectangle = LimitesDeGrupo(grupo)
+                If limites.IsEmpty Then Continue For
+                Dim marco As New Rectangle(limites.Left - 8, limites.Top - 22, limites.Width + 16, limites.Height + 30)
+                Using lapiz As New Pen(SystemColors.ControlDark)
+                    e.Graphics.DrawRectangle(lapiz, marco)
+                End Using
+                If grupo.TextVisible AndAlso grupo.Text.Length > 0 Then
+                    If _fuenteTitulo Is Nothing Then _fuenteTitulo = New Font(Font, FontStyle.Bold)
+                    TextRenderer.DrawText(e.Graphics, grupo.Text, _fuenteTitulo, New Point(marco.Left + 6, marco.Top + 3), SystemColors.ControlText)
+                End If
+            Next
+        End Sub
+
+        ''' <summary>Rectángulo que ocupan los controles visibles (y sus títulos) de un grupo.</summary>
+        Private Function LimitesDeGrupo(ByVal grupo As LayoutControlGroup) As Rectangle
+            Dim lista As New List(Of BaseLayoutItem)
+            Recorrer(grupo, lista)
+            Dim limites As Rectangle = Rectangle.Empty
+            For Each item As BaseLayoutItem In lista
+                Dim lci As LayoutControlItem = TryCast(item, LayoutControlItem)
+                If lci Is Nothing OrElse lci.Control Is Nothing OrElse lci.Control.Parent IsNot Me OrElse Not lci.Visible Then Continue For
+                Dim r As Rectangle = lci.Control.Bounds
+                Dim etiqueta As Label = Nothing
+                If _titulos.TryGetValue(lci, etiqueta) AndAlso etiqueta.Visible Then r = Rectangle.Union(r, etiqueta.Bounds)
+                limites = If(limites.IsEmpty, r, Rectangle.Union(limites, r))
+            Next
+            Return limites
+        End Function
 
         ''' <summary>Pone una fila de pestañas encima de las páginas de un grupo con pestañas.</summary>
         Private Sub ColocarPestanas(ByVal tabbed As TabbedControlGroup, ByVal visible As Boolean)

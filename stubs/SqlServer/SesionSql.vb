@@ -200,6 +200,14 @@ Friend Class SesionSql
         ElseIf TypeOf st Is AlterTableAddTableElementStatement Then
             RunAlterAdd(DirectCast(st, AlterTableAddTableElementStatement))
             w.Done(0, 0, False)
+        ElseIf TypeOf st Is AlterTableDropTableElementStatement Then
+            Dim ad = DirectCast(st, AlterTableDropTableElementStatement)
+            For Each e In ad.AlterTableDropTableElements
+                If e.TableElementType = TableElementType.Column Then
+                    _db.Execute($"ALTER TABLE {Traductor.Quote(ad.SchemaObjectName.BaseIdentifier.Value)} DROP COLUMN {Traductor.Quote(e.Name.Value)}")
+                End If
+            Next
+            w.Done(0, 0, False)
         ElseIf TypeOf st Is DropTableStatement Then
             Dim dt = DirectCast(st, DropTableStatement)
             For Each o In dt.Objects
@@ -210,7 +218,7 @@ Friend Class SesionSql
             Dim nombre = DirectCast(st, TruncateTableStatement).TableName.BaseIdentifier.Value
             _db.Execute($"DELETE FROM {Traductor.Quote(nombre)}")
             If Not nombre.StartsWith("#") AndAlso TieneIdentidad(nombre) Then
-                _db.Query("DELETE FROM sqlite_sequence WHERE name = @t COLLATE NOCASE", New Dictionary(Of String, Object) From {{"@t", nombre}})
+                _db.Query("DELETE FROM main.sqlite_sequence WHERE name = @t COLLATE NOCASE", New Dictionary(Of String, Object) From {{"@t", nombre}})
             End If
             w.Done(0, 0, False)
         ElseIf TypeOf st Is CreateIndexStatement Then
@@ -339,6 +347,8 @@ Friend Class SesionSql
         Dim res As New ResultadoSql
         For i = 0 To n - 1
             Dim t = If(tipos(i), TipoSql.FromName(raw.DeclTypes(i)))
+            ' only an IDENTITY column is declared INTEGER (INTEGER PRIMARY KEY AUTOINCREMENT); plain int columns are declared INT
+            If tipos(i) Is Nothing AndAlso t IsNot Nothing AndAlso String.Equals(raw.DeclTypes(i), "INTEGER", StringComparison.OrdinalIgnoreCase) Then t.Identity = True
             If t Is Nothing Then
                 Dim idx = i
                 Dim muestra = raw.Rows.Select(Function(f) f(idx)).FirstOrDefault(Function(v) v IsNot Nothing)
@@ -428,6 +438,14 @@ Friend Class SesionSql
         Next
         Dim temp = nombre.StartsWith("#")
         _db.Execute($"CREATE {If(temp, "TEMP ", "")}TABLE {Traductor.Quote(nombre)} ({String.Join(", ", partes)})")
+        ' IDENTITY(seed, 1): the next AUTOINCREMENT value starts at the seed
+        Dim conIdentidad = st.Definition.ColumnDefinitions.FirstOrDefault(Function(c) c.IdentityOptions IsNot Nothing AndAlso c.IdentityOptions.IdentitySeed IsNot Nothing)
+        If conIdentidad IsNot Nothing Then
+            Dim semilla As Long
+            If Long.TryParse(TryCast(conIdentidad.IdentityOptions.IdentitySeed, Literal)?.Value, semilla) AndAlso semilla <> 1 Then
+                _db.Query($"INSERT INTO {If(temp, "temp", "main")}.sqlite_sequence (name, seq) VALUES (@t, @s)", New Dictionary(Of String, Object) From {{"@t", nombre}, {"@s", semilla - 1}})
+            End If
+        End If
     End Sub
 
     ''' <summary>ALTER TABLE ... ADD columna(s).</summary>
@@ -435,6 +453,18 @@ Friend Class SesionSql
         Dim nombre = Traductor.Quote(st.SchemaObjectName.BaseIdentifier.Value)
         For Each c In st.Definition.ColumnDefinitions
             _db.Execute($"ALTER TABLE {nombre} ADD COLUMN {DefinicionColumna(c, False)}")
+            ' SQLite refuses a non-constant DEFAULT in ALTER TABLE ADD: new rows get it from a trigger instead
+            Dim defecto = If(c.DefaultConstraint, c.Constraints.OfType(Of DefaultConstraintDefinition)().FirstOrDefault())
+            If defecto IsNot Nothing Then
+                Dim tr As New Traductor(Me)
+                tr.Prepare(defecto.Expression)
+                Dim texto = tr.Part(defecto.Expression)
+                If texto.Contains("strftime") Then
+                    Dim col = Traductor.Quote(c.ColumnIdentifier.Value)
+                    Dim disparador = Traductor.Quote($"DF_{st.SchemaObjectName.BaseIdentifier.Value}_{c.ColumnIdentifier.Value}")
+                    _db.Execute($"CREATE TRIGGER IF NOT EXISTS {disparador} AFTER INSERT ON {nombre} FOR EACH ROW WHEN NEW.{col} IS NULL BEGIN UPDATE {nombre} SET {col} = ({texto}) WHERE rowid = NEW.rowid; END")
+                End If
+            End If
         Next
     End Sub
 

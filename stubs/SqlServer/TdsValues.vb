@@ -21,6 +21,8 @@ Friend Class TipoSql
     Public Length As Integer = -1
     Public Precision As Integer = 18
     Public Scale As Integer = 0
+    ''' <summary>Columna IDENTITY (se informa en COLMETADATA).</summary>
+    Public Identity As Boolean
 
     Public Sub New(tipo As SqlTipo, Optional length As Integer = -1, Optional precision As Integer = 18, Optional scale As Integer = 0)
         Me.Tipo = tipo : Me.Length = length : Me.Precision = precision : Me.Scale = scale

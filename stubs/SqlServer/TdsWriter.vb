@@ -133,7 +133,7 @@ Friend Class TdsWriter
         FlushDone(False)
         WriteByte(&H81) : WriteUShort(res.Columns.Count)
         For Each c In res.Columns
-            WriteInt(0) : WriteUShort(&H1)
+            WriteInt(0) : WriteUShort(If(c.Tipo.Identity, &H11, &H1))
             WriteTypeInfo(c.Tipo)
             WriteBVarchar(c.Name)
         Next
@@ -151,12 +151,29 @@ Friend Class TdsWriter
             Case SqlTipo.BigInt : WriteByte(&H26) : WriteByte(8)
             Case SqlTipo.Bit : WriteByte(&H68) : WriteByte(1)
             Case SqlTipo.NVarChar
-                WriteByte(&HE7) : WriteUShort(If(t.Length > 0 AndAlso t.Length <= 4000, t.Length * 2, 8000)) : WriteBytes(Collation)
+                WriteByte(&HE7) : WriteUShort(If(EsMax(t), &HFFFF, t.Length * 2)) : WriteBytes(Collation)
             Case SqlTipo.DateTime : WriteByte(&H6F) : WriteByte(8)
             Case SqlTipo.Decimal : WriteByte(&H6A) : WriteByte(17) : WriteByte(Math.Min(38, Math.Max(1, t.Precision))) : WriteByte(Math.Min(28, t.Scale))
             Case SqlTipo.Float : WriteByte(&H6D) : WriteByte(8)
-            Case Else : WriteByte(&HA5) : WriteUShort(8000)
+            Case Else : WriteByte(&HA5) : WriteUShort(If(EsMax(t), &HFFFF, t.Length))
         End Select
+    End Sub
+
+    ''' <summary>nvarchar(max) / varbinary(max): los valores van en formato PLP.</summary>
+    Private Shared Function EsMax(t As TipoSql) As Boolean
+        If t.Tipo = SqlTipo.NVarChar Then Return t.Length <= 0 OrElse t.Length > 4000
+        Return t.Length <= 0 OrElse t.Length > 8000
+    End Function
+
+    ''' <summary>Valor PLP: longitud total, un trozo y el terminador; NULL = 0xFFFFFFFFFFFFFFFF.</summary>
+    Private Sub WritePlp(b As Byte())
+        If b Is Nothing Then
+            WriteLong(-1)
+            Return
+        End If
+        WriteLong(b.Length)
+        If b.Length > 0 Then WriteInt(b.Length) : WriteBytes(b)
+        WriteInt(0)
     End Sub
 
     Private Sub WriteValue(t As TipoSql, v As Object)
@@ -169,11 +186,12 @@ Friend Class TdsWriter
             Case SqlTipo.Bit
                 If nulo Then WriteByte(0) Else WriteByte(1) : WriteByte(If(CBool(v), 1, 0))
             Case SqlTipo.NVarChar
-                If nulo Then
+                If EsMax(t) Then
+                    WritePlp(If(nulo, Nothing, Encoding.Unicode.GetBytes(CStr(v))))
+                ElseIf nulo Then
                     WriteUShort(&HFFFF)
                 Else
                     Dim b = Encoding.Unicode.GetBytes(CStr(v))
-                    If b.Length > 65534 Then ReDim Preserve b(65533)
                     WriteUShort(b.Length) : WriteBytes(b)
                 End If
             Case SqlTipo.DateTime
@@ -199,7 +217,9 @@ Friend Class TdsWriter
             Case SqlTipo.Float
                 If nulo Then WriteByte(0) Else WriteByte(8) : WriteBytes(BitConverter.GetBytes(CDbl(v)))
             Case Else
-                If nulo Then
+                If EsMax(t) Then
+                    WritePlp(If(nulo, Nothing, DirectCast(v, Byte())))
+                ElseIf nulo Then
                     WriteUShort(&HFFFF)
                 Else
                     Dim b = DirectCast(v, Byte())

@@ -17,6 +17,8 @@ Friend Class Traductor
     Private ReadOnly _prefix As New Dictionary(Of Integer, String)
     Private ReadOnly _suffix As New Dictionary(Of Integer, String)
     Private _profundidad As Integer
+    ''' <summary>Tokens que son nombres de función (no se ponen entre comillas).</summary>
+    Private ReadOnly _funciones As New HashSet(Of Integer)
     Public Const Ahora As String = "strftime('%Y-%m-%d %H:%M:%f','now','localtime')"
     ''' <summary>True si el fragmento consulta sys.databases / sys.tables / INFORMATION_SCHEMA.</summary>
     Public UsaSys As Boolean
@@ -83,14 +85,6 @@ Friend Class Traductor
         Return j
     End Function
 
-    Private Function NextToken(i As Integer) As Integer
-        Dim j = i + 1
-        While j < _tokens.Count AndAlso EsBlanco(_tokens(j))
-            j += 1
-        End While
-        Return j
-    End Function
-
     Private Shared Function EsBlanco(t As TSqlParserToken) As Boolean
         Return t.TokenType = TSqlTokenType.WhiteSpace OrElse t.TokenType = TSqlTokenType.SingleLineComment OrElse t.TokenType = TSqlTokenType.MultilineComment
     End Function
@@ -141,8 +135,7 @@ Friend Class Traductor
                 If t.Text.StartsWith("[") Then Return Quote(t.Text.Substring(1, t.Text.Length - 2).Replace("]]", "]"))
                 Return t.Text
             Case TSqlTokenType.Identifier
-                Dim n = NextToken(i)
-                If n < _tokens.Count AndAlso _tokens(n).TokenType = TSqlTokenType.LeftParenthesis AndAlso Not t.Text.StartsWith("#") Then Return t.Text
+                If _funciones.Contains(i) Then Return t.Text
                 Return Quote(t.Text)
             Case TSqlTokenType.AsciiStringLiteral, TSqlTokenType.UnicodeStringLiteral
                 Dim texto = If(t.TokenType = TSqlTokenType.UnicodeStringLiteral, t.Text.Substring(1), t.Text)
@@ -199,6 +192,7 @@ Friend Class Traductor
     End Sub
 
     Public Overrides Sub Visit(node As FunctionCall)
+        _funciones.Add(node.FunctionName.FirstTokenIndex)
         Dim nombre = node.FunctionName.Value.ToUpperInvariant()
         Select Case nombre
             Case "GETDATE", "SYSDATETIME", "CURRENT_TIMESTAMP", "GETUTCDATE"

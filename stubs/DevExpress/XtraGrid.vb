@@ -53,7 +53,7 @@ Namespace DevExpress.XtraGrid
     ''' actions are raised as view events (MouseDown with DXMouseEventArgs, Click, DoubleClick,
     ''' RowClick) after the clicked row gets the focus.
     ''' </summary>
-    Public Class GridControl
+    Partial Public Class GridControl
         Inherits Control
         Implements ISupportInitialize
 
@@ -259,6 +259,7 @@ Namespace DevExpress.XtraGrid
             Finally
                 _syncing = False
             End Try
+            RefreshDetail()
         End Sub
 
         Friend Sub BestFitColumns()

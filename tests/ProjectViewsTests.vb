@@ -109,6 +109,23 @@ Public Class ProjectViewsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub J14_AProjectWhoseServerDoesNotAnswer_ShowsTheErrorOnceTheCheckTimesOut()
+        ' A copy whose local project list names one project, on a server that has gone.
+        Environment.CurrentDirectory = InstalledCopy.NewFolder()
+        Call New ProjectDatabases().SerializeProjects(New List(Of CLS_ProjectInfo) From {NewProject(104, "J11-ESTE", "Obra Este", $"127.0.0.1,{InstalledCopy.FreePort()}")})
+        Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
+            Dim Watch As Stopwatch = Stopwatch.StartNew()
+            Dim View As Form = OpenFromMenu(Main, "ProyectosMigradosBarButtonItem")
+            ' The check's own 10 seconds (and the view's two 1-second pauses), not the driver's default 15.
+            Assert.InRange(Watch.Elapsed.TotalSeconds, 10, 15)
+            Dim Gone As DataRow = CType(Grid(View).DataSource, DataTable).Select("ProjectId = 104").Single()
+            Assert.StartsWith("CheckDataBase:", CStr(Gone("Message")))
+            Assert.False(CBool(Gone("MIGRADO")))
+            Assert.Empty(Boxes.Texts)
+        End Using
+    End Sub
+
     Private Sub PrepareLicensedCopy()
         Dim North As CLS_ProjectInfo = SaveProject(101, "J11-NORTE", "Obra Norte", True)
         Dim South As CLS_ProjectInfo = SaveProject(102, "J11-SUR", "Obra Sur", True)
@@ -145,14 +162,7 @@ Public Class ProjectViewsTests
 
     ''' <summary>A project as the import saves it (CLS_Proyecto_BAL.Save), its databases made by CoreFoundation.</summary>
     Private Function SaveProject(Id As Integer, Key As String, Name As String, WithDatabases As Boolean) As CLS_ProjectInfo
-        Dim Prefix As String = $"J11_{Id}_"
-        Dim Project As New CLS_ProjectInfo With {
-            .Id = Id, .ProjectKey = Key, .ProjectName = Name, .ConfigurationName = Name, .CreationDate = Now,
-            .Exe_Version = "1.0.0", .LicenseObjectId = "", .LicenseSerial = Serial,
-            .PasswordServer = Copy.Server, .PasswordUser = InstalledCopy.Login, .PasswordPassword = InstalledCopy.Password, .PasswordDatabase = Prefix & "Pass",
-            .EstuderServer = Copy.Server, .EstuderUser = InstalledCopy.Login, .EstuderPassword = InstalledCopy.Password, .EstuderDatabase = Prefix & "Estuder",
-            .EbookServer = Copy.Server, .EbookUser = InstalledCopy.Login, .EbookPassword = InstalledCopy.Password, .EbookDatabase = Prefix & "eBook",
-            .MinetraServer = Copy.Server, .MinetraUser = InstalledCopy.Login, .MinetraPassword = InstalledCopy.Password, .MinetraDatabase = InstalledCopy.Database}
+        Dim Project As CLS_ProjectInfo = NewProject(Id, Key, Name, Copy.Server)
         If WithDatabases Then
             Dim Databases As New ProjectDatabases
             Databases.CreatePassDatabase(Project)
@@ -161,6 +171,17 @@ Public Class ProjectViewsTests
         End If
         Assert.True(New CLS_Proyecto_BAL().Save(Project, Serial) > 0)
         Return Project
+    End Function
+
+    Private Shared Function NewProject(Id As Integer, Key As String, Name As String, Server As String) As CLS_ProjectInfo
+        Dim Prefix As String = $"J11_{Id}_"
+        Return New CLS_ProjectInfo With {
+            .Id = Id, .ProjectKey = Key, .ProjectName = Name, .ConfigurationName = Name, .CreationDate = Now,
+            .Exe_Version = "1.0.0", .LicenseObjectId = "", .LicenseSerial = Serial,
+            .PasswordServer = Server, .PasswordUser = InstalledCopy.Login, .PasswordPassword = InstalledCopy.Password, .PasswordDatabase = Prefix & "Pass",
+            .EstuderServer = Server, .EstuderUser = InstalledCopy.Login, .EstuderPassword = InstalledCopy.Password, .EstuderDatabase = Prefix & "Estuder",
+            .EbookServer = Server, .EbookUser = InstalledCopy.Login, .EbookPassword = InstalledCopy.Password, .EbookDatabase = Prefix & "eBook",
+            .MinetraServer = Server, .MinetraUser = InstalledCopy.Login, .MinetraPassword = InstalledCopy.Password, .MinetraDatabase = InstalledCopy.Database}
     End Function
 
     Private Shared Sub SaveProduct(Project As CLS_ProjectInfo, Code As String, License As String, Expiration As Date)

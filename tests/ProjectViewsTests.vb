@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraGrid
 Imports DevExpress.XtraGrid.Views.Grid
@@ -208,7 +207,7 @@ Public Class ProjectViewsTests
         Dim View As Form = Main.MdiChildren.Single()
         Dim Callback As BackgroundTask.CLS_BackgroundCallBack = CallByName(View, "Callback", CallType.Get)
         Dim Limit As Date = Now.AddSeconds(60)
-        While (Callback.ThreadToRun.IsAlive OrElse Not View.Enabled) AndAlso Now < Limit
+        While Callback.ThreadToRun.IsAlive AndAlso Now < Limit
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
@@ -216,7 +215,7 @@ Public Class ProjectViewsTests
         Return View
     End Function
 
-    ''' <summary>The background colour that the grid paints for the row of a product (not the focused row).</summary>
+    ''' <summary>The background colour that the grid paints for the row of a product.</summary>
     Private Shared Function RowColour(View As Form, ProgramCode As String) As Color
         Dim Control As GridControl = Grid(View)
         Dim Rows As DataGridView = Control.Controls.OfType(Of DataGridView).Single()

@@ -531,16 +531,21 @@ Friend Class SesionSql
 #End Region
 
 #Region "Catalog views"
-    ''' <summary>Llena las tablas temporales que hacen de sys.databases, sys.tables, sys.objects, INFORMATION_SCHEMA.TABLES y COLUMNS.</summary>
+    ''' <summary>Llena las tablas temporales que hacen de sys.databases, sys.tables, sys.objects, sys.database_files, INFORMATION_SCHEMA.TABLES y COLUMNS.</summary>
     Private Sub RefreshSys()
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_databases"" (name NVARCHAR(128) COLLATE CI_AS, database_id INT, collation_name NVARCHAR(128), state INT, state_desc NVARCHAR(60))")
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_tables"" (name NVARCHAR(128) COLLATE CI_AS, object_id INT, type NVARCHAR(2), type_desc NVARCHAR(60), schema_id INT)")
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_objects"" (name NVARCHAR(128) COLLATE CI_AS, object_id INT, type NVARCHAR(2), type_desc NVARCHAR(60), schema_id INT)")
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""information_schema_tables"" (TABLE_CATALOG NVARCHAR(128) COLLATE CI_AS, TABLE_SCHEMA NVARCHAR(128) COLLATE CI_AS, TABLE_NAME NVARCHAR(128) COLLATE CI_AS, TABLE_TYPE NVARCHAR(20))")
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""information_schema_columns"" (TABLE_CATALOG NVARCHAR(128) COLLATE CI_AS, TABLE_SCHEMA NVARCHAR(128) COLLATE CI_AS, TABLE_NAME NVARCHAR(128) COLLATE CI_AS, COLUMN_NAME NVARCHAR(128) COLLATE CI_AS, ORDINAL_POSITION INT, DATA_TYPE NVARCHAR(128), CHARACTER_MAXIMUM_LENGTH INT, IS_NULLABLE NVARCHAR(3))")
-        For Each t In {"sys_databases", "sys_tables", "sys_objects", "information_schema_tables", "information_schema_columns"}
+        _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_database_files"" (file_id INT, type INT, name NVARCHAR(128) COLLATE CI_AS, physical_name NVARCHAR(260), size INT)")
+        For Each t In {"sys_databases", "sys_tables", "sys_objects", "information_schema_tables", "information_schema_columns", "sys_database_files"}
             _db.Execute($"DELETE FROM ""{t}""")
         Next
+        ' sys.database_files: el archivo SQLite de la base de datos actual; size en páginas de 8 KB.
+        Dim archivo As New FileInfo(_server.Catalog.FilePath(Database))
+        _db.Query("INSERT INTO ""sys_database_files"" VALUES (1, 0, @n, @f, @s)",
+                  New Dictionary(Of String, Object) From {{"@n", Database}, {"@f", archivo.FullName}, {"@s", CInt(Math.Ceiling(If(archivo.Exists, archivo.Length, 0) / 8192.0))}})
         For Each nombre In _server.Catalog.ListDatabases()
             _db.Query("INSERT INTO ""sys_databases"" VALUES (@n, @id, 'SQL_Latin1_General_CP1_CI_AS', 0, 'ONLINE')",
                       New Dictionary(Of String, Object) From {{"@n", nombre}, {"@id", DatabaseId(nombre)}})

@@ -104,9 +104,10 @@ Public Class CLS_SatelliteInstaller
 
 #Region "Métodos públicos"
     ''' <summary>
-    ''' Busca la versión más reciente publicada de cada producto de los proyectos. A cada producto
-    ''' le asigna NewVersion (igual a su versión actual cuando no hay una más reciente) y regresa la
-    ''' lista, sin repetir, de los productos que tienen una versión nueva para descargar.
+    ''' Busca la versión más reciente publicada de cada producto de los proyectos y la compara con la
+    ''' versión instalada en la base de datos eBook del proyecto. A cada producto le asigna NewVersion
+    ''' (igual a la versión instalada cuando no hay una más reciente) y regresa la lista, sin repetir,
+    ''' de los productos que tienen una versión nueva para descargar.
     ''' </summary>
     ''' <param name="Projects">Proyectos con sus productos.</param>
     Public Shared Function GetAllSatellitesUpdates(Projects As List(Of CLS_ProjectInfo)) As List(Of CLS_ProductInfo)
@@ -115,15 +116,18 @@ Public Class CLS_SatelliteInstaller
             If Projects Is Nothing Then Return result
             For Each project In Projects
                 If project.ProductsListInfo Is Nothing Then Continue For
+                Dim installed As Dictionary(Of String, String) = GetInstalledVersions(project)
                 For Each product In project.ProductsListInfo
+                    Dim current As String = String.Empty
+                    installed.TryGetValue(product.Name, current)
                     Dim latest As String = CLS_ProductPackageSource.GetLatestVersion(product.Name)
-                    If latest IsNot Nothing AndAlso CLS_ProductPackageSource.CompareVersions(latest, product.Version) > 0 Then
+                    If latest IsNot Nothing AndAlso CLS_ProductPackageSource.CompareVersions(latest, current) > 0 Then
                         product.NewVersion = latest
                         If Not result.Exists(Function(x) String.Equals(x.Name, product.Name, StringComparison.OrdinalIgnoreCase) AndAlso x.NewVersion = latest) Then
                             result.Add(CLS_ProductInfo.Convert(product))
                         End If
                     Else
-                        product.NewVersion = If(product.Version, String.Empty)
+                        product.NewVersion = If(current, String.Empty)
                     End If
                 Next
             Next
@@ -201,8 +205,8 @@ Public Class CLS_SatelliteInstaller
     End Sub
 
     ''' <summary>
-    ''' Actualiza cada proyecto: respalda sus bases de datos si se pidió, instala en su base de datos
-    ''' del sistema el paquete de cada producto con versión nueva y registra la versión. Al terminar elimina
+    ''' Actualiza cada proyecto: respalda sus bases de datos si se pidió e instala en su base de datos
+    ''' del sistema el paquete de cada producto con una versión más reciente que la instalada. Al terminar elimina
     ''' los paquetes descargados (salvo KeepDownloadedFile). Reporta PROGRESS por paso y termina con
     ''' FINISHED.
     ''' </summary>
@@ -219,8 +223,11 @@ Public Class CLS_SatelliteInstaller
                     project.UpdateCompleted = 1
                     Dim allOk As Boolean = True
                     Dim config As CLS_Config99 = projectBAL.GetConnectionStringsObject(project)
-                    ' Mientras se instala, el proyecto en curso es el de la configuración global.
+                    Dim installed As Dictionary(Of String, String) = GetInstalledVersions(project)
+                    ' Mientras se instala, el proyecto en curso es el de la configuración global y el de
+                    ' LORVAVEX.sys, que es de donde lo toman los instaladores de los productos.
                     [GLOBAL].CONFIG = config
+                    config.Save()
 
                     ' Respaldo de las bases de datos del proyecto.
                     Dim backupOk As Boolean = True
@@ -250,9 +257,19 @@ Public Class CLS_SatelliteInstaller
                                 FireStep(project.Id, product.Name, product.NewVersion, CLS_Process.StepTypeUpdate.SetNewVersion, CLS_Process.StatusStepType.ErrorStep, "No se actualizó porque falló el respaldo.", 0)
                                 Continue For
                             End If
-                            If String.IsNullOrEmpty(product.NewVersion) OrElse CLS_ProductPackageSource.CompareVersions(product.NewVersion, product.Version) <= 0 Then
-                                product.UpdateCompleted = 2
-                                FireStep(project.Id, product.Name, product.NewVersion, CLS_Process.StepTypeUpdate.SetNewVersion, CLS_Process.StatusStepType.CompletedStep, "Ya cuenta con la versión más reciente.", 100)
+                            Dim current As String = String.Empty
+                            installed.TryGetValue(product.Name, current)
+                            If String.IsNullOrEmpty(product.NewVersion) OrElse CLS_ProductPackageSource.CompareVersions(product.NewVersion, current) <= 0 Then
+                                ' Sin una versión publicada más reciente que la instalada: está al día si la
+                                ' instalada alcanza la registrada; si no, no hay paquete con qué actualizar.
+                                If current <> "" AndAlso CLS_ProductPackageSource.CompareVersions(current, product.Version) >= 0 Then
+                                    product.UpdateCompleted = 2
+                                    FireStep(project.Id, product.Name, product.NewVersion, CLS_Process.StepTypeUpdate.SetNewVersion, CLS_Process.StatusStepType.CompletedStep, "Ya cuenta con la versión más reciente.", 100)
+                                Else
+                                    product.UpdateCompleted = 3
+                                    allOk = False
+                                    FireStep(project.Id, product.Name, product.NewVersion, CLS_Process.StepTypeUpdate.SetNewVersion, CLS_Process.StatusStepType.ErrorStep, $"No hay un paquete publicado de {product.Name} más reciente que la versión instalada.", 0)
+                                End If
                                 Continue For
                             End If
 
@@ -298,6 +315,18 @@ Public Class CLS_SatelliteInstaller
 #End Region 'Métodos públicos
 
 #Region "Métodos privados"
+    ''' <summary>
+    ''' Versión instalada de cada producto en la base de datos eBook del proyecto (DBSATELLITES), por nombre.
+    ''' </summary>
+    Private Shared Function GetInstalledVersions(Project As CLS_ProjectInfo) As Dictionary(Of String, String)
+        Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Dim connectionString As String = DataAccess.SqlHelper.BuildSQLConnectionString(Project.EbookServer, Project.EbookUser, Project.EbookPassword, Project.EbookDatabase)
+        For Each satellite In New CoreFoundation.CHK_NET.BusinessLayer.CLS_SatelliteBAL().GetSatellites(connectionString)
+            result(If(satellite.ProgramCode, String.Empty).Trim) = If(satellite.Version, String.Empty).Trim
+        Next
+        Return result
+    End Function
+
     ''' <summary>
     ''' Copia los valores de las propiedades públicas de lectura y escritura de BaseType.
     ''' </summary>

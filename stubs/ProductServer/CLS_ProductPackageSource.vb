@@ -1,14 +1,13 @@
-' Stand-in for the maker's product download server and product installers, which can't be had: packages are read from a local folder.
+' Stand-in for the maker's product download server and product installers, which can't be had: packages are
+' read from a local folder and installing one registers its version in the project, which is what the program reads back.
 Imports System.IO
-Imports LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer.DataAccess.SQL
 
 Namespace Chk_Net.Classes
 ''' <summary>
 ''' Origen local de los paquetes de actualización de los productos (satélites) y su instalación.
 ''' Un paquete es la carpeta Products\&lt;producto&gt;\&lt;versión&gt;\ bajo el directorio de trabajo. La
-''' descarga copia esa carpeta a Downloads\&lt;producto&gt;\&lt;versión&gt;\; la instalación ejecuta los
-''' scripts .sql del paquete descargado (en orden de nombre) sobre la base de datos del sistema del proyecto
-''' actual y registra la versión nueva del producto en su tabla DBSATELLITES.
+''' descarga copia esa carpeta a Downloads\&lt;producto&gt;\&lt;versión&gt;\; la instalación registra la
+''' versión nueva del producto en la tabla DBSATELLITES de la base de datos del sistema del proyecto actual.
 ''' </summary>
 Public Class CLS_ProductPackageSource
 
@@ -106,24 +105,16 @@ Public Class CLS_ProductPackageSource
     End Sub
 
     ''' <summary>
-    ''' Instala el paquete descargado en el proyecto actual ([GLOBAL].CONFIG): ejecuta sus scripts
-    ''' .sql sobre la base de datos del sistema del proyecto y registra la versión nueva del producto en su
-    ''' tabla DBSATELLITES (CLS_SatelliteBAL.RegisterSatellite).
+    ''' Instala el paquete descargado en el proyecto actual ([GLOBAL].CONFIG): registra la versión nueva
+    ''' del producto en su tabla DBSATELLITES (CLS_SatelliteBAL.RegisterSatellite).
     ''' </summary>
     ''' <param name="ProductName">Nombre del producto (PROGRAMCODE).</param>
     ''' <param name="Version">Versión del paquete.</param>
     Public Shared Sub ApplyPackage(ProductName As String, Version As String)
         Try
-            Dim folder As String = GetDownloadFolder(ProductName, Version)
-            If Not Directory.Exists(folder) Then
+            If Not Directory.Exists(GetDownloadFolder(ProductName, Version)) Then
                 Throw New Exception($"El paquete de {ProductName} versión {Version} no ha sido descargado.")
             End If
-
-            Dim scripts As String() = Directory.GetFiles(folder, "*.sql", SearchOption.TopDirectoryOnly)
-            Array.Sort(scripts, StringComparer.OrdinalIgnoreCase)
-            For Each script As String In scripts
-                SQLDisconectedSchema.ExecuteNonQuery(File.ReadAllText(script), LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
-            Next
 
             Dim satelliteBAL As New CoreFoundation.CHK_NET.BusinessLayer.CLS_SatelliteBAL
             satelliteBAL.RegisterSatellite(ProductName, Version)

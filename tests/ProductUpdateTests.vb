@@ -22,6 +22,7 @@ Imports LORVAVEX.PROCNASA.BackgroundTask
 <Collection("Program")>
 Public Class ProductUpdateTests
     Implements IClassFixture(Of InstalledCopy)
+    Implements IDisposable
 
     Private ReadOnly Copy As InstalledCopy
 
@@ -32,8 +33,13 @@ Public Class ProductUpdateTests
         InstalledCopy.WriteSettings(Copy.Server)
         [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
         [GLOBAL].CONFIG_CORP.Read()
-        [GLOBAL].CONFIG = Nothing
         [GLOBAL].gUsuario = New PROCNASA.Classes.CLS_USUARIO With {.ID = 1, .Iniciales = "ADMIN"}
+    End Sub
+
+    ''' <summary>The grid's load leaves GLOBAL.CONFIG at Nothing; the program's start (other tests) needs the one it starts with.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        [GLOBAL].CONFIG = New PROCNASA.BusinessLayer.CLS_Config99
+        [GLOBAL].gUsuario = Nothing
     End Sub
 
     <Fact>

@@ -5,11 +5,12 @@
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 port=${MINETRA_SQL_PORT:-1433}
+password=${MINETRA_SQL_PASSWORD:-StandIn#2026}
 workdir=${MINETRA_WORKDIR:-$here/run}
 dotnet build "$here/004_LORVAVEXMINETRACorporate/src/LORVAVEXMINETRACorporate.vbproj" -nologo -v q
 dotnet build "$here/stubs/SqlServer/SqlServer.vbproj" -nologo -v q
 mkdir -p "$workdir"
-mono "$here/stubs/SqlServer/bin/Debug/net48/SqlServer.exe" "$port" "$workdir/sqlserver-data" &
+mono "$here/stubs/SqlServer/bin/Debug/net48/SqlServer.exe" "$port" "$workdir/sqlserver-data" sa "$password" &
 sqlpid=$!
 trap 'kill $sqlpid 2>/dev/null || true' EXIT
 sleep 2

@@ -215,7 +215,7 @@ Namespace ABCP.Forms
                                     txtIniJefe.Focus()
                                     Exit Sub
                                 Else
-                                    mUSER.IdJefe = userLeaderNew.ID
+                                    mUSER.InicialesJefe = userLeaderNew.Iniciales
                                 End If
                             End If
                             mUSER.ID = BusinessLayer.CLS_Usuario_BAL.Insert(mUSER)

@@ -100,6 +100,7 @@ Public Class UserGroupPositionTests
                     Text(Form, "txtMail") = "nuevo@empresa.com"
                     Text(Form, "txtIniJefe") = "J6J"
                     Member(Form, "cmbPuesto").SelectedValue = "J6P"
+                    Member(Form, "chkDia6").Checked = False
                     ClickItem(Form, "SaveBarButtonItem")
                 End Sub)
                 ClickItem(Screen, "AddBarButtonItem")
@@ -113,6 +114,7 @@ Public Class UserGroupPositionTests
             Using New Dialog(Of ABCP.Forms.UserConfigForm)(
                 Sub(Form)
                     Assert.Equal("Usuario Nuevo", Text(Form, "txtNombre"))
+                    Assert.False(Member(Form, "chkDia6").Checked)
                     Text(Form, "txtNombre") = "Usuario Editado"
                     ClickItem(Form, "SaveBarButtonItem")
                 End Sub)
@@ -125,6 +127,7 @@ Public Class UserGroupPositionTests
         Assert.Equal("Usuario Editado", Row("NOMBREPW"))
         Assert.Equal("J6P", Row("CVEPUESS"))
         Assert.Equal("J6J", Row("INICPW_JEFE"))
+        Assert.Equal("XXXXXX", CStr(Row("DIAS")).TrimEnd())
         Assert.Equal("Clave6", Funciones.Decodifica_(CStr(Row("PASET"))))
         Assert.Equal("Grupo Default", Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6N'").Rows(0)(0))
     End Sub
@@ -383,7 +386,8 @@ Public Class UserGroupPositionTests
 
     ''' <summary>
     ''' Drives the modal form of type T that the code under test opens: a timer on the test's thread finds it in
-    ''' Application.OpenForms, runs the action on it and closes it if the action left it open.
+    ''' Application.OpenForms, runs the action on it and closes it if the action left it open; what the action throws
+    ''' is thrown again when the driver is disposed.
     ''' </summary>
     Private Class Dialog(Of T As Form)
         Implements IDisposable
@@ -391,6 +395,7 @@ Public Class UserGroupPositionTests
         Private ReadOnly Action As Action(Of T)
         Private WithEvents Ticker As New Timer With {.Interval = 50}
         Private Opened As Boolean
+        Private Failure As Exception
 
         Public Sub New(Action As Action(Of T))
             Me.Action = Action
@@ -404,6 +409,8 @@ Public Class UserGroupPositionTests
             Opened = True
             Try
                 Action(Form)
+            Catch ex As Exception
+                Failure = ex
             Finally
                 If Form.Visible Then Form.Close()
             End Try
@@ -411,6 +418,7 @@ Public Class UserGroupPositionTests
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Ticker.Dispose()
+            If Failure IsNot Nothing Then Throw Failure
             Assert.True(Opened, $"{GetType(T).Name} did not open")
         End Sub
     End Class

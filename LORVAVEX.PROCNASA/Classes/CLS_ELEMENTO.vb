@@ -31,13 +31,78 @@ Namespace Classes
         Public Property MinutoInicial As Integer
         Public Property HoraFinal As Integer = 23
         Public Property MinutoFinal As Integer = 59
+        ''' <summary>Los días de la semana se guardan en Dias (posición 1 = lunes ... 7 = domingo).</summary>
         Public Property Lunes As Boolean
+            Get
+                Return GetDia(1)
+            End Get
+            Set(value As Boolean)
+                SetDia(1, value)
+            End Set
+        End Property
         Public Property Martes As Boolean
+            Get
+                Return GetDia(2)
+            End Get
+            Set(value As Boolean)
+                SetDia(2, value)
+            End Set
+        End Property
         Public Property Miercoles As Boolean
+            Get
+                Return GetDia(3)
+            End Get
+            Set(value As Boolean)
+                SetDia(3, value)
+            End Set
+        End Property
         Public Property Jueves As Boolean
+            Get
+                Return GetDia(4)
+            End Get
+            Set(value As Boolean)
+                SetDia(4, value)
+            End Set
+        End Property
         Public Property Viernes As Boolean
+            Get
+                Return GetDia(5)
+            End Get
+            Set(value As Boolean)
+                SetDia(5, value)
+            End Set
+        End Property
         Public Property Sabado As Boolean
+            Get
+                Return GetDia(6)
+            End Get
+            Set(value As Boolean)
+                SetDia(6, value)
+            End Set
+        End Property
         Public Property Domingo As Boolean
+            Get
+                Return GetDia(7)
+            End Get
+            Set(value As Boolean)
+                SetDia(7, value)
+            End Set
+        End Property
+#End Region
+
+#Region "   DAYS"
+        ''' <summary>True cuando la posición del día en Dias no está en blanco.</summary>
+        Private Function GetDia(ByVal position As Integer) As Boolean
+            Return Trim(Mid(If(m_DIAS, String.Empty), position, 1)) <> ""
+        End Function
+
+        ''' <summary>Marca ("X") o desmarca (" ") la posición del día en Dias; la deja igual si ya vale eso.</summary>
+        Private Sub SetDia(ByVal position As Integer, ByVal value As Boolean)
+            If GetDia(position) = value Then Exit Sub
+            Dim days As Char() = If(m_DIAS, String.Empty).PadRight(7).ToCharArray()
+            days(position - 1) = If(value, "X"c, " "c)
+            m_DIAS = New String(days)
+        End Sub
 #End Region
 
 #Region "   DATABASE CHOICE"

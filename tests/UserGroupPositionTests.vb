@@ -155,6 +155,38 @@ Public Class UserGroupPositionTests
         End Using
         Assert.Equal(0, Count("SELECT COUNT(*) FROM dbTABPASS WHERE INICPW = 'J6X'"))
     End Sub
+
+    <Fact>
+    Public Sub J6_AUserInSeveralGroups_GetsARelationForEachGroup()
+        AddGroup("J6 Compras")
+        Using Boxes As New MessageBoxes, Form As New ABCP.Forms.UserConfigForm
+            Form.Show()
+            Text(Form, "InicialesTextEdit") = "J6G"
+            ' Leaving the initials looks the user up (InicialesTextEdit_LostFocus), as tabbing on does.
+            Member(Form, "txtNombre").Focus()
+            Application.DoEvents()
+            Text(Form, "txtNombre") = "Usuario Grupos"
+            Text(Form, "txtLogin") = "j6g"
+            Text(Form, "txtPassword") = "Clave6"
+            Text(Form, "txtMail") = "grupos@empresa.com"
+            Dim Groups As ComboBox = Member(Form, "cmbGroup")
+            Groups.SelectedValue = "<Más de un Grupo>"
+            Using New Dialog(Of ABCP.Forms.xPWC320010)(
+                Sub(Choice)
+                    Dim View As GridView = Member(Choice, "GroupsGridView")
+                    View.SelectRow(RowOf(View, "GROUP_NAME", "Grupo Default"))
+                    View.SelectRow(RowOf(View, "GROUP_NAME", "J6 Compras"))
+                    ClickItem(Choice, "AcceptBarButtonItem")
+                End Sub)
+                GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Groups, {EventArgs.Empty})
+            End Using
+            Assert.Equal("<Más de un Grupo>", Groups.SelectedValue)
+            ClickItem(Form, "SaveBarButtonItem")
+            Assert.True(Boxes.Shown("La información ha sido actualizada."), String.Join("|", Boxes.Texts))
+        End Using
+        Dim Relations As DataTable = Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6G' ORDER BY GROUP_NAME")
+        Assert.Equal({"Grupo Default", "J6 Compras"}, Relations.Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
+    End Sub
 #End Region
 
 #Region "J8 Grupos"

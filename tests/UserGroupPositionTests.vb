@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Reflection
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraGrid.Views.Grid

@@ -256,6 +256,8 @@ Namespace DevExpress.XtraGrid
                 End If
                 _grid.Invalidate()
             Catch ex As InvalidOperationException
+            Catch ex As ArgumentOutOfRangeException
+                ' Mono's DataGridView may still point at a row the data source has just lost: the view keeps the focus.
             Finally
                 _syncing = False
             End Try

@@ -237,6 +237,31 @@ Friend Class SesionSql
                 _server.Catalog.DropDatabase(d.Value, dd.IsIfExists)
             Next
             w.Done(0, 0, False)
+        ElseIf TypeOf st Is BackupDatabaseStatement Then
+            ' BACKUP DATABASE [x] TO DISK = '...': the backup is a copy of the database file (WITH INIT: it replaces the file)
+            Dim bd = DirectCast(st, BackupDatabaseStatement)
+            Dim real = _server.Catalog.FindDatabase(bd.DatabaseName.Value)
+            If real Is Nothing Then Throw New SqlError(911, $"Database '{bd.DatabaseName.Value}' does not exist. Make sure that the name is entered correctly.")
+            Dim archivo = CStr(Evaluate(bd.Devices(0).PhysicalDevice, New TipoSql(SqlTipo.NVarChar)))
+            If File.Exists(archivo) Then File.Delete(archivo)
+            Using origen As New SqliteDb(_server.Catalog.FilePath(real))
+                origen.Execute($"VACUUM INTO '{archivo.Replace("'", "''")}'")
+            End Using
+            w.Done(0, 0, False)
+        ElseIf TypeOf st Is RestoreStatement Then
+            ' RESTORE DATABASE [x] FROM DISK = '...': the database's content is replaced by the backup copy (created when missing)
+            Dim rs = DirectCast(st, RestoreStatement)
+            Dim archivo = CStr(Evaluate(rs.Devices(0).PhysicalDevice, New TipoSql(SqlTipo.NVarChar)))
+            If Not File.Exists(archivo) Then Throw New SqlError(3201, $"Cannot open backup device '{archivo}'. Operating system error 2(The system cannot find the file specified.).", 16)
+            Dim real = _server.Catalog.FindDatabase(rs.DatabaseName.Value)
+            If real Is Nothing Then
+                real = rs.DatabaseName.Value
+                _server.Catalog.CreateDatabase(real)
+            End If
+            Using destino As New SqliteDb(_server.Catalog.FilePath(real))
+                destino.CopyFrom(archivo)
+            End Using
+            w.Done(0, 0, False)
         ElseIf TypeOf st Is AlterDatabaseStatement Then
             ' ALTER DATABASE ... SET SINGLE_USER WITH ROLLBACK IMMEDIATE and the like: nothing to do on SQLite
         ElseIf TypeOf st Is UseStatement Then

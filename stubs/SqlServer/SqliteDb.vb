@@ -140,6 +140,15 @@ Friend Module SqliteNative
     <DllImport("sqlite3", CallingConvention:=CallingConvention.Cdecl)>
     Friend Function sqlite3_bind_null(stmt As IntPtr, i As Integer) As Integer
     End Function
+    <DllImport("sqlite3", CallingConvention:=CallingConvention.Cdecl)>
+    Friend Function sqlite3_backup_init(dest As IntPtr, destName As Byte(), source As IntPtr, sourceName As Byte()) As IntPtr
+    End Function
+    <DllImport("sqlite3", CallingConvention:=CallingConvention.Cdecl)>
+    Friend Function sqlite3_backup_step(backup As IntPtr, pages As Integer) As Integer
+    End Function
+    <DllImport("sqlite3", CallingConvention:=CallingConvention.Cdecl)>
+    Friend Function sqlite3_backup_finish(backup As IntPtr) As Integer
+    End Function
 End Module
 #End Region
 
@@ -335,6 +344,18 @@ Friend Class SqliteDb
             Dim s = Convert.ToString(valor, Globalization.CultureInfo.InvariantCulture)
             sqlite3_bind_text16(stmt, i, s, s.Length * 2, SQLITE_TRANSIENT)
         End If
+    End Sub
+
+    ''' <summary>Reemplaza el contenido de esta base de datos por el de otro archivo SQLite (API de respaldo de SQLite).</summary>
+    Public Sub CopyFrom(archivo As String)
+        Using origen As New SqliteDb(archivo)
+            Dim principal = Encoding.ASCII.GetBytes("main" & ChrW(0))
+            Dim respaldo = sqlite3_backup_init(_db, principal, origen._db, principal)
+            If respaldo = IntPtr.Zero Then Throw New SqliteException(Marshal.PtrToStringUni(sqlite3_errmsg16(_db)))
+            sqlite3_backup_step(respaldo, -1)
+            Dim rc = sqlite3_backup_finish(respaldo)
+            If rc <> SQLITE_OK Then Throw New SqliteException(Marshal.PtrToStringUni(sqlite3_errmsg16(_db)))
+        End Using
     End Sub
 #End Region
 

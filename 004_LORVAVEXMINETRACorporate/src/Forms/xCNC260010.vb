@@ -5,8 +5,8 @@ Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Namespace Forms
 ''' <summary>
 ''' Restauración de un proyecto de la licencia a partir de los respaldos que escribe
-''' CLS_Project.BackupProject (un archivo .xml por base de datos en la carpeta de respaldos). Cada base
-''' se restaura sobre el servidor y con las credenciales que el proyecto tiene configurados.
+''' CLS_Project.BackupProject (un archivo .bak por base de datos en la carpeta de respaldos). Cada base
+''' se restaura con RESTORE DATABASE sobre el servidor y con las credenciales que el proyecto tiene configurados.
 ''' </summary>
 Public Class xCNC260010
 
@@ -59,7 +59,7 @@ Public Class xCNC260010
         Try
             Dim edit As DevExpress.XtraEditors.ButtonEdit = CType(sender, DevExpress.XtraEditors.ButtonEdit)
             Dim backupFolder As String = Path.Combine(Directory.GetCurrentDirectory(), CoreFoundation.Chk_Net.BusinessLayer.CLS_Project.BACKUP_FOLDER_NAME)
-            Using dialog As New OpenFileDialog With {.Filter = "Respaldo de base de datos (*.xml)|*.xml", .Title = "Seleccione el archivo de respaldo"}
+            Using dialog As New OpenFileDialog With {.Filter = "Respaldo de base de datos (*.bak)|*.bak", .Title = "Seleccione el archivo de respaldo"}
                 If Directory.Exists(backupFolder) Then dialog.InitialDirectory = backupFolder
                 ' Se propone el respaldo más reciente de la base de datos que el proyecto tiene configurada.
                 Dim project As CLS_ProjectInfo = TryCast(ProjectsLookUpEdit.GetSelectedDataRow(), CLS_ProjectInfo)
@@ -95,7 +95,7 @@ Public Class xCNC260010
                     PasswordBackupButtonEdit.Focus()
                     Return
                 End If
-                If MessageBox.Show(String.Format("Confirma que desea restaurar el proyecto [{0}]. Las tablas de las bases de datos con respaldo indicado se reemplazarán, por lo que LOS DATOS ACTUALES SE PERDERAN. {1}{1}¿Confirma que desea restaurar el proyecto?", project.ConfigurationName, vbNewLine),
+                If MessageBox.Show(String.Format("Confirma que desea restaurar el proyecto [{0}]. Las bases de datos con respaldo indicado se reemplazarán, por lo que LOS DATOS ACTUALES SE PERDERAN. {1}{1}¿Confirma que desea restaurar el proyecto?", project.ConfigurationName, vbNewLine),
                                    "Importante", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     If Not String.IsNullOrWhiteSpace(PasswordBackupButtonEdit.Text) Then
                         SetProgramMessage("Restaurando la base de datos de password...")
@@ -137,85 +137,36 @@ Public Class xCNC260010
     End Function
 
     ''' <summary>
-    ''' Archivo de respaldo más reciente (&lt;base de datos&gt;.xml en la carpeta de respaldos o sus
+    ''' Archivo de respaldo más reciente (&lt;base de datos&gt;.bak en la carpeta de respaldos o sus
     ''' subcarpetas) de una base de datos, o Nothing si no hay ninguno.
     ''' </summary>
     Private Shared Function LatestBackupFile(BackupFolder As String, Database As String) As String
         If String.IsNullOrWhiteSpace(Database) OrElse Not Directory.Exists(BackupFolder) Then Return Nothing
-        Return Directory.GetFiles(BackupFolder, Database & ".xml", SearchOption.AllDirectories).
+        Return Directory.GetFiles(BackupFolder, Database & ".bak", SearchOption.AllDirectories).
             OrderByDescending(Function(f) File.GetLastWriteTime(f)).FirstOrDefault()
     End Function
 
     ''' <summary>
-    ''' Restaura una base de datos desde un respaldo de CLS_Project.BackupProject (un DataSet escrito
-    ''' con su esquema): cada tabla del respaldo se vacía y se vuelve a llenar con sus filas,
-    ''' conservando los valores de las columnas de identidad.
+    ''' Restaura una base de datos desde su respaldo (.bak) con RESTORE DATABASE ... FROM DISK en la
+    ''' base master del servidor del proyecto; WITH REPLACE sobrescribe la base de datos existente.
     ''' </summary>
     Private Shared Sub RestoreDatabase(Server As String, User As String, Password As String, Database As String, BackupFile As String)
         Try
             If String.IsNullOrWhiteSpace(Database) Then Throw New Exception("El proyecto no tiene el nombre de la base de datos.")
             If Not File.Exists(BackupFile) Then Throw New Exception($"No existe el archivo de respaldo [{BackupFile}].")
 
-            Dim backup As New DataSet()
-            backup.ReadXml(BackupFile, XmlReadMode.ReadSchema)
-            If backup.Tables.Count = 0 Then Throw New Exception($"El archivo [{BackupFile}] no contiene tablas.")
-
-            Using connection As New SqlConnection(PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(Server, User, Password, Database))
+            ' El nombre de la base de datos no puede ir como parámetro: va entre corchetes.
+            Using connection As New SqlConnection(PROCNASA.DataAccess.SqlHelper.BuildSQLConnectionString(Server, User, Password, "master"))
                 connection.Open()
-                For Each table As DataTable In backup.Tables
-                    RestoreTable(connection, table)
-                Next
+                Using command As New SqlCommand($"RESTORE DATABASE [{Database.Replace("]", "]]")}] FROM DISK = @Path WITH REPLACE", connection)
+                    command.Parameters.AddWithValue("@Path", Path.GetFullPath(BackupFile))
+                    command.ExecuteNonQuery()
+                End Using
             End Using
         Catch ex As Exception
             Throw New Exception($"RestoreDatabase [{Database}]: {ex.Message}")
         End Try
     End Sub
-
-    ''' <summary>
-    ''' Reemplaza las filas de una tabla por las del respaldo. IDENTITY_INSERT se activa en la misma
-    ''' conexión cuando la tabla tiene columna de identidad (si no la tiene, el servidor rechaza la
-    ''' instrucción y las filas se insertan sin ella).
-    ''' </summary>
-    Private Shared Sub RestoreTable(Connection As SqlConnection, Table As DataTable)
-        Dim tableName As String = QuoteName(Table.TableName)
-        ExecuteCommand(Connection, $"DELETE FROM {tableName}")
-
-        Dim identityInsert As Boolean = True
-        Try
-            ExecuteCommand(Connection, $"SET IDENTITY_INSERT {tableName} ON")
-        Catch
-            identityInsert = False
-        End Try
-
-        Dim columns As String = String.Join(", ", Table.Columns.Cast(Of DataColumn).Select(Function(c) QuoteName(c.ColumnName)))
-        Dim values As String = String.Join(", ", Enumerable.Range(0, Table.Columns.Count).Select(Function(i) $"@p{i}"))
-        For Each row As DataRow In Table.Rows
-            Using command As New SqlCommand($"INSERT INTO {tableName} ({columns}) VALUES ({values})", Connection)
-                For i As Integer = 0 To Table.Columns.Count - 1
-                    command.Parameters.AddWithValue($"@p{i}", row(i))
-                Next
-                command.ExecuteNonQuery()
-            End Using
-        Next
-
-        If identityInsert Then ExecuteCommand(Connection, $"SET IDENTITY_INSERT {tableName} OFF")
-    End Sub
-
-    ''' <summary>
-    ''' Ejecuta una instrucción sin parámetros en la conexión indicada.
-    ''' </summary>
-    Private Shared Sub ExecuteCommand(Connection As SqlConnection, CommandText As String)
-        Using command As New SqlCommand(CommandText, Connection)
-            command.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' Delimita un nombre de tabla o columna tomado del respaldo.
-    ''' </summary>
-    Private Shared Function QuoteName(Name As String) As String
-        Return "[" & Name.Replace("]", "]]") & "]"
-    End Function
 
 #End Region
 

@@ -301,9 +301,9 @@ Namespace CHK_NET.BusinessLayer
             Try
                 Dim Folder As String = NewBackupFolder()
 
-                BackupDatabase(SqlHelper.BuildSQLConnectionString(Server, User, Password, PassDatabase), PassDatabase, Folder, CLS_ProjectScripts.GetPasswordScripts())
-                BackupDatabase(SqlHelper.BuildSQLConnectionString(Server, User, Password, EstuderDatabase), EstuderDatabase, Folder, CLS_ProjectScripts.ESTUDER_SCRIPT)
-                BackupDatabase(SqlHelper.BuildSQLConnectionString(Server, User, Password, EbookDatabase), EbookDatabase, Folder, CLS_ProjectScripts.EBOOK_SCRIPT)
+                BackupDatabase(SqlHelper.BuildSQLConnectionString(Server, User, Password, PassDatabase), PassDatabase, Folder)
+                BackupDatabase(SqlHelper.BuildSQLConnectionString(Server, User, Password, EstuderDatabase), EstuderDatabase, Folder)
+                BackupDatabase(SqlHelper.BuildSQLConnectionString(Server, User, Password, EbookDatabase), EbookDatabase, Folder)
 
                 Return True
             Catch ex As Exception
@@ -320,9 +320,9 @@ Namespace CHK_NET.BusinessLayer
 
                 Dim Folder As String = NewBackupFolder()
 
-                BackupDatabase(Config.PassConnectionString, Config.DbPass, Folder, CLS_ProjectScripts.GetPasswordScripts())
-                BackupDatabase(Config.EstuderConnectionString, Config.DbEstuder, Folder, CLS_ProjectScripts.ESTUDER_SCRIPT)
-                BackupDatabase(Config.SystemConnectionString, Config.DbSystem, Folder, CLS_ProjectScripts.EBOOK_SCRIPT)
+                BackupDatabase(Config.PassConnectionString, Config.DbPass, Folder)
+                BackupDatabase(Config.EstuderConnectionString, Config.DbEstuder, Folder)
+                BackupDatabase(Config.SystemConnectionString, Config.DbSystem, Folder)
 
                 Return True
             Catch ex As Exception
@@ -340,21 +340,13 @@ Namespace CHK_NET.BusinessLayer
         End Function
 
         ''' <summary>
-        ''' Backup of one database. BACKUP DATABASE cannot run on the SQL Server stand-in this
-        ''' build uses, so a backup here is a copy of the rows of every table that the database's
-        ''' structure scripts define, read with SELECT and written with DataSet.WriteXml (schema
-        ''' included) to &lt;folder&gt;\&lt;database&gt;.xml.
+        ''' Backup of one database: BACKUP DATABASE ... TO DISK on its server, to
+        ''' &lt;folder&gt;\&lt;database&gt;.bak (WITH INIT: an earlier file of that name is replaced).
         ''' </summary>
-        Private Shared Sub BackupDatabase(ByVal ConnectionString As String, ByVal Database As String, ByVal Folder As String, ByVal ParamArray Scripts As String())
-            Dim Data As New DataSet(Database)
-
-            For Each TableName As String In CLS_ProjectScripts.GetTableNames(Scripts)
-                Dim Table As DataTable = CLS_SqlCommandHelper.ExecuteDatatable($"SELECT * FROM [{TableName}]", ConnectionString)
-                Table.TableName = TableName
-                Data.Tables.Add(Table)
-            Next
-
-            Data.WriteXml(Path.Combine(Folder, Database & ".xml"), XmlWriteMode.WriteSchema)
+        Private Shared Sub BackupDatabase(ByVal ConnectionString As String, ByVal Database As String, ByVal Folder As String)
+            ' A database name cannot travel as a parameter; it goes as a bracketed identifier.
+            CLS_SqlCommandHelper.ExecuteNonQuery($"BACKUP DATABASE [{Database.Replace("]", "]]")}] TO DISK = @Path WITH INIT", ConnectionString,
+                                                 CLS_SqlCommandHelper.Param("@Path", Path.Combine(Folder, Database & ".bak")))
         End Sub
 
 #End Region

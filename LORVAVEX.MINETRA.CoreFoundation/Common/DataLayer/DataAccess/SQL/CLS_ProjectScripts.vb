@@ -60,23 +60,6 @@ Namespace Common.DataLayer.DataAccess.SQL
         End Function
 
         ''' <summary>
-        ''' Names of the tables that the given scripts create (CREATE TABLE [dbo].[name]), in
-        ''' script order and without repeats.
-        ''' </summary>
-        Friend Shared Function GetTableNames(ByVal ParamArray FileNames As String()) As List(Of String)
-            Dim Result As New List(Of String)
-
-            For Each FileName As String In FileNames
-                For Each Found As Match In Regex.Matches(GetScript(FileName), "CREATE\s+TABLE\s+(?:\[?dbo\]?\.)?\[?(\w+)\]?", RegexOptions.IgnoreCase)
-                    Dim TableName As String = Found.Groups(1).Value
-                    If Not Result.Exists(Function(x) String.Compare(x, TableName, True) = 0) Then Result.Add(TableName)
-                Next
-            Next
-
-            Return Result
-        End Function
-
-        ''' <summary>
         ''' Columns that a script defines for one table: those of its CREATE TABLE statement and
         ''' those its ALTER TABLE ... ADD statements add.
         ''' </summary>

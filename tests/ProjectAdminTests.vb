@@ -149,6 +149,17 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
+    Public Sub J25_PrefabricatedPrograms_InstallOnTheProjectDatabases()
+        Dim Project As CLS_ProjectInfo = MakeProject(25)
+        Using Boxes As New MessageBoxes, Driver As New Dialogs, Screen As Forms.xCNC180010 = OpenScreen(Project)
+            Driver.OnOpen(Of Forms.xCNC100014)(Sub(Dialog) CType(Member(Dialog, "InstallSimpleButton"), SimpleButton).PerformClick())
+            Click(Screen, "PluginsBarButtonItem")
+            Assert.True(Boxes.Shown("Programas prefabricados instalados correctamente."), String.Join("|", Boxes.Texts))
+            Assert.Equal(0, Driver.Pending)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J19_J21_J23_J25_TheLicenceServerRefusesCreateCopyAndDelete_AndAnOldProjectMustBeUpdatedFirst()
         Dim Project As CLS_ProjectInfo = MakeProject(23)
         Using Boxes As New MessageBoxes, Screen As Forms.xCNC180010 = OpenScreen(Project)
@@ -167,16 +178,16 @@ Public Class ProjectAdminTests
     End Sub
 
     ''' <summary>
-    ''' A project of the licence with its three databases made through the creation dialog, registered in the central
-    ''' database with the id that the licence server would have given it.
+    ''' A project of the licence with its three databases made through the creation dialog, as the licence server would
+    ''' list it once registered (with the id it gives), and saved in the central database.
     ''' </summary>
     Private Function MakeProject(Number As Integer) As CLS_ProjectInfo
         Using Boxes As New MessageBoxes
             Dim Project As CLS_ProjectInfo = CreateProject($"Proyecto {Number}", $"dbP{Number}", $"dbS{Number}", $"dbE{Number}")
             Project.Id = Number
             Call New CLS_Proyecto_BAL().Save(Project, License.SerialKey)
+            Return Project
         End Using
-        Return New CLS_Proyecto_BAL().GetProjects(License.SerialKey).Single(Function(p) p.Id = Number)
     End Function
 
     ''' <summary>

@@ -10,8 +10,8 @@ Imports LORVAVEX.PROCNASA.Classes
 ''' <summary>
 ''' Project administration (J17 to J25). The licence server's stand-in refuses every request (no licence, no project
 ''' list, no quota, no registration), so these tests begin BEHIND the licence check: they hand the screens the
-''' CLS_LicenseInfo that a licensed copy gets from that server, and put in the screen's list the projects of the central
-''' database (saved with the program's own CLS_Proyecto_BAL.Save, with the id the server would have given).
+''' CLS_LicenseInfo that a licensed copy gets from that server, and put in the screen's list a project as that server
+''' lists it (made through the creation dialog, with the id the server gives, saved with CLS_Proyecto_BAL.Save).
 ''' </summary>
 <Collection("Program")>
 Public Class ProjectAdminTests
@@ -49,6 +49,8 @@ Public Class ProjectAdminTests
         For Each Database As String In {"dbP19", "dbS19", "dbE19"}
             Assert.True(DataAccess.SqlHelper.VerifyDatabaseConnection(Copy.Server, InstalledCopy.Login, InstalledCopy.Password, Database), Database)
         Next
+        Dim Books As DataTable = DataAccess.SqlHelper.ExecuteDatatable("SELECT * FROM DBINTERNALBOOKS", DataAccess.SqlHelper.BuildSQLConnectionString(Copy.Server, InstalledCopy.Login, InstalledCopy.Password, "dbE19"))
+        Assert.NotEqual(0, Books.Rows.Count)
         Dim Saved As New PROCNASA.BusinessLayer.CLS_Config99("LORVAVEX")
         Saved.Read()
         Assert.Equal("dbE19", Saved.DbSystem)

@@ -113,7 +113,7 @@ Public Class ProductUpdateTests
         Dim Log As DataTable = Query("SELECT USUARIO, PROJECT, PRODUCT, STATUS FROM BitacoraProductos WHERE PROJECT_ID = 1511", [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
         Assert.Equal({"ADMIN", Behind.ProjectKey, "Nomina", "CompletedStep"}, Log.Rows(0).ItemArray.Select(Function(v) v.ToString()).ToArray())
         ' The backup that was asked for, and the current project's LORVAVEX.sys put back after the update.
-        Assert.Single(Directory.GetFiles(Path.Combine(Environment.CurrentDirectory, CLS_Project.BACKUP_FOLDER_NAME), Behind.EbookDatabase & ".xml", SearchOption.AllDirectories))
+        Assert.Single(Directory.GetFiles(Path.Combine(Environment.CurrentDirectory, CLS_Project.BACKUP_FOLDER_NAME), Behind.EbookDatabase & ".bak", SearchOption.AllDirectories))
         Dim AfterUpdate As New PROCNASA.BusinessLayer.CLS_Config99("LORVAVEX")
         AfterUpdate.Read()
         Assert.Equal("Otro proyecto", AfterUpdate.DbSystem)

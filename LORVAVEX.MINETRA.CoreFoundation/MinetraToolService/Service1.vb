@@ -3,7 +3,8 @@ Namespace MinetraToolService
     ''' <summary>
     ''' SOAP client of the tool service. Forms only create it and set Url and credentials.
     ''' </summary>
-    <System.ComponentModel.DesignerCategory("code")>
+    <System.ComponentModel.DesignerCategory("code"),
+     System.Web.Services.WebServiceBinding(Name:="Service1Soap", [Namespace]:="http://tempuri.org/")>
     Public Class Service1
         Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
 

@@ -176,3 +176,4 @@ CREATE TABLE [dbo].[dbLICENSEINFO] (
 )
 INSERT INTO [dbLEVELS] ([LEVEL], [LEVEL_PARENT], [LEVEL_SUM], [CLAVE], [ALIAS], [LICENSE]) VALUES ('A', '', 1, 'ORG', 'ORGANIZACION', '')
 INSERT INTO [dbLICENSEINFO] ([MAX_USERS]) VALUES (-1)
+INSERT INTO [dbCONFIG99] ([smtpserver], [smtpport], [smtpssl], [isproxy], [proxyport]) VALUES ('', 0, 0, 0, 80)

@@ -48,6 +48,8 @@ Public Class GeneralConfigTests
                                                Read("ProxyPass") = CType(Field(Wizard, "ProxyConfigurationXtraUserControl1"), ProxyConfigurationXtraUserControl).ProxyPass
                                                Wizard.Close()
                                            End Sub)
+            ' The window's activation puts the focus in its MDI area (Xvfb has no window manager to activate it).
+            Main.Controls.OfType(Of MdiClient).Single().Focus()
             PressKey(Main, Keys.F5)
             Assert.Empty(Boxes.Texts)
         End Using
@@ -148,9 +150,15 @@ Public Class GeneralConfigTests
         Return StartTests.Member(Target, Name)
     End Function
 
-    ''' <summary>Raises the window's KeyDown as the key does.</summary>
+    ''' <summary>Hands the key to the window's focused control as a key press (WM_KEYDOWN) arrives.</summary>
     Private Shared Sub PressKey(Target As Form, Key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {New KeyEventArgs(Key)})
+        Application.DoEvents()
+        Dim Focused As Control = Target
+        While Focused.Controls.Cast(Of Control).Any(Function(Child) Child.ContainsFocus)
+            Focused = Focused.Controls.Cast(Of Control).First(Function(Child) Child.ContainsFocus)
+        End While
+        Dim KeyDown As Message = Message.Create(Focused.Handle, &H100, New IntPtr(Key), IntPtr.Zero)
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Focused, {KeyDown})
     End Sub
 
     ''' <summary>

@@ -97,6 +97,7 @@ Partial Class MinetraMainMenuRibbonMDIForm
         Me.Controls.Add(Me.RibbonStatusBar)
         Me.Controls.Add(Me.RibbonControl)
         Me.IsMdiContainer = True
+        Me.KeyPreview = True
         Me.Name = "MinetraMainMenuRibbonMDIForm"
         Me.Ribbon = Me.RibbonControl
         Me.StatusBar = Me.RibbonStatusBar

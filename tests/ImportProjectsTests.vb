@@ -1,0 +1,110 @@
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraGrid
+Imports DevExpress.XtraGrid.Views.Grid
+Imports DevExpress.XtraWizard
+Imports LORVAVEX.MINETRA.Corporate.BusinessLayer
+Imports LORVAVEX.PROCNASA
+Imports LORVAVEX.PROCNASA.BackgroundTask
+Imports LORVAVEX.PROCNASA.Classes
+Imports LicenseInfo = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_LicenseInfo
+Imports ProjectInfo = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
+
+''' <summary>
+''' Proyectos > Migrar proyectos (J4): the import wizard page and its importer. The menu opens the wizard only when the
+''' licence server validates the licence, and the server lists the licence's projects; its stand-in refuses both.
+''' These tests begin behind that check: they open xCCP180011 as the menu does with a LicenseInfo object, and hand
+''' the import control the list of projects (whose databases they made with CoreFoundation's create methods) as
+''' the importer hands on the server's answer.
+''' </summary>
+<Collection("Program")>
+Public Class ImportProjectsTests
+    Implements IClassFixture(Of InstalledCopy)
+
+    Private Const Serial As String = "J4-SERIE"
+    Private ReadOnly Copy As InstalledCopy
+
+    Public Sub New(Copy As InstalledCopy)
+        Me.Copy = Copy
+        Environment.CurrentDirectory = Copy.Folder
+        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
+        [GLOBAL].CONFIG_CORP.Read()
+        ' A licensed, installed copy with its administrator logged in.
+        [GLOBAL].CONFIG_CORP.LicenseSerial = Serial
+        [GLOBAL].gUsuario = New CLS_USUARIO With {.ID = 1, .Iniciales = "ADMIN"}
+    End Sub
+
+    <Fact>
+    Public Sub J4_ImportOfTwoProjects_WithAUserConflictResolved_FillsTheCentralDatabase()
+        Dim ProjectA As ProjectInfo = NewProject(Copy, 401, "PA4", Serial)
+        AddProjectData(ProjectA, "CONTABILIDAD", "CONT", "ANA:ana@empresa.mx", "LUIS:luis@empresa.mx")
+        Dim ProjectB As ProjectInfo = NewProject(Copy, 402, "PB4", Serial)
+        AddProjectData(ProjectB, "VENTAS", "VEND", "LUIS:luis@empresa.mx", "EVA:eva@empresa.mx")
+
+        Using Boxes As New MessageBoxes,
+              Conflicts As New WhenShown(Of Forms.xCCP190011)(Sub(Window) ChooseProject(Window, "LUIS", "PB4")),
+              Result As New WhenShown(Of Forms.xCCP240011)(Sub(Window) Window.Close())
+            Using Wizard As Forms.xCCP180011 = OpenWizard(Boxes)
+                Dim Control As WizardControl = Member(Wizard, "WizardControl")
+                Dim ImportControl As ImportProjectsXtraUserControl = Member(Wizard, "ImportProjectsXtraUserControl1")
+                HandProjects(ImportControl, ProjectA, ProjectB)
+                Dim View As GridView = Member(ImportControl, "ProjectsGridView")
+                View.SelectRow(0)
+                View.SelectRow(1)
+                CType(Member(Wizard, "ImportSimpleButton"), SimpleButton).PerformClick()
+                WaitFor(Function() Result.Count = 1, Boxes)
+                WaitForWork(ImportControl, Boxes)
+                Assert.Equal(1, Conflicts.Count)
+                Assert.Equal({"IMPORTACIÓN COMPLETA", "IMPORTACIÓN COMPLETA"}, {View.GetRowCellValue(0, "Message"), View.GetRowCellValue(1, "Message")})
+                Control.PerformNextClick()
+                Assert.Same(Member(Wizard, "UpdateProductsWizardPage"), Control.SelectedPage)
+                WaitForWork(Member(Wizard, "UpdateProductsXtraUserControl1"), Boxes)
+                ' The licence server's refusal, the end of the import, then the product update page (J15) finds nothing to update.
+                Assert.Equal({"La licnecia J4-SERIE no tiene proyectos.", "Importación finalizada.", "No hay productos para cargar"},
+                             Boxes.Texts.Select(Function(Text) Text.Split(ControlChars.Lf)(0)).ToArray())
+            End Using
+        End Using
+
+        Assert.Equal("PA4,PB4", Central("SELECT PROJECTKEY FROM dbPROJECTS WHERE PROJECTKEY IN ('PA4','PB4') ORDER BY PROJECTKEY"))
+        Assert.Equal("ANA Usuario ANA de PA4 CONT,EVA Usuario EVA de PB4 VEND,LUIS Usuario LUIS de PB4 VEND",
+                     Central("SELECT INICPW + ' ' + NOMBREPW + ' ' + CVEPUESS FROM dbTABPASS WHERE INICPW IN ('ANA','LUIS','EVA') ORDER BY INICPW"))
+        Assert.Equal("CONTABILIDAD,VENTAS", Central("SELECT GROUP_NAME FROM dbGROUPS WHERE GROUP_NAME IN ('CONTABILIDAD','VENTAS') ORDER BY GROUP_NAME"))
+        Assert.Equal("CONT,VEND", Central("SELECT CVEPUESS FROM dbTABPUESS WHERE CVEPUESS IN ('CONT','VEND') ORDER BY CVEPUESS"))
+        Assert.Equal("ANA CONTABILIDAD,EVA VENTAS,LUIS VENTAS", Central("SELECT INICPW + ' ' + GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW IN ('ANA','LUIS','EVA') ORDER BY INICPW"))
+        Assert.Equal("ANA PA4,EVA PB4,LUIS PA4,LUIS PB4", Central("SELECT INICIALES + ' ' + PROJECTKEY FROM dbPROJECTPERMIT WHERE INICIALES IN ('ANA','LUIS','EVA') ORDER BY INICIALES, PROJECTKEY"))
+    End Sub
+
+    ''' <summary>Opens the wizard as Proyectos > Migrar proyectos does once the licence is validated; Siguiente leads to the import page.</summary>
+    Private Function OpenWizard(Boxes As MessageBoxes) As Forms.xCCP180011
+        Dim License As New LicenseInfo With {.Id = 40, .ClientId = 4, .SerialKey = Serial, .MaximumUsers = 50, .MaximumProjects = 5, .ExpirationDate = #2030-01-01#}
+        Dim Wizard As New Forms.xCCP180011 With {.LicenseInfo = License, .LicenseServiceProxy = New CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy, .IsFirstImport = False}
+        Wizard.Show()
+        CType(Member(Wizard, "WizardControl"), WizardControl).PerformNextClick()
+        WaitFor(Function() Boxes.Shown($"La licnecia {Serial} no tiene proyectos."), Boxes)
+        WaitForWork(Member(Wizard, "ImportProjectsXtraUserControl1"), Boxes)
+        Return Wizard
+    End Function
+
+    ''' <summary>The licence's project list, handed to the control's load callback as the importer does with the server's answer.</summary>
+    Private Shared Sub HandProjects(ImportControl As ImportProjectsXtraUserControl, ParamArray Projects As ProjectInfo())
+        Dim CallBack As CLS_BackgroundCallBack = GetType(ImportProjectsXtraUserControl).GetField("m_CallBack", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ImportControl)
+        CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "LOAD_PROJECTS", .Obj = CLS_ProjectImporter.CLS_ProjectInfo.ConvertList(Projects.ToList())})
+    End Sub
+
+    ''' <summary>In the conflicts window: the user's row, then the Selección cell of the chosen project's row, then Guardar.</summary>
+    Private Shared Sub ChooseProject(Window As Forms.xCCP190011, Initials As String, ProjectKey As String)
+        Dim Users As GridView = Member(Window, "UsersGridView")
+        Dim UsersGrid As GridControl = Member(Window, "UsersGridControl")
+        Dim Row As Integer = Enumerable.Range(0, Users.RowCount).First(Function(i) CStr(Users.GetRowCellValue(i, "INICPW")).Trim() = Initials)
+        ClickCell(UsersGrid, Row, "INICPW")
+        Dim Projects As GridView = Member(Window, "uProjectsConflictGridView")
+        Dim ProjectRow As Integer = Enumerable.Range(0, Projects.RowCount).First(Function(i) CStr(Projects.GetRowCellValue(i, "ProjectKey")) = ProjectKey)
+        ClickCell(Member(Window, "uProjectsConflictGridControl"), ProjectRow, "Select")
+        CType(Member(Window, "SaveBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick()
+    End Sub
+
+    ''' <summary>The values of a query on the central database, one per row, comma separated.</summary>
+    Private Shared Function Central(Sql As String) As String
+        Dim Table As DataTable = DataAccess.SqlHelper.ExecuteDatatable(Sql, [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
+        Return String.Join(",", Table.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString().Trim()))
+    End Function
+End Class

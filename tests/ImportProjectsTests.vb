@@ -73,6 +73,56 @@ Public Class ImportProjectsTests
         Assert.Equal("ANA PA4,EVA PB4,LUIS PA4,LUIS PB4", Central("SELECT INICIALES + ' ' + PROJECTKEY FROM dbPROJECTPERMIT WHERE INICIALES IN ('ANA','LUIS','EVA') ORDER BY INICIALES, PROJECTKEY"))
     End Sub
 
+    <Fact>
+    Public Sub J29_LegacyWizard_ARenamedConflictingUserIsImportedBesideTheFirst()
+        Dim ProjectA As ProjectInfo = NewProject(Copy, 291, "PA29", Serial)
+        AddProjectData(ProjectA, "COMPRAS", "COMP", "RAUL:raul@empresa.mx", "MARA:mara@empresa.mx")
+        Dim ProjectB As ProjectInfo = NewProject(Copy, 292, "PB29", Serial)
+        AddProjectData(ProjectB, "ALMACEN", "ALMA", "RAUL:raul.ortiz@empresa.mx")
+
+        Using Boxes As New MessageBoxes,
+              Conflicts As New WhenShown(Of Forms.xCCP190010)(Sub(Window) Window.BeginInvoke(Sub() EditSecondUser(Window))),
+              UserEdit As New WhenShown(Of Forms.xCCP200010)(Sub(Window) Window.BeginInvoke(Sub() CType(Member(Window, "SaveBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick())),
+              Result As New WhenShown(Of Forms.xCCP240010)(Sub(Window) Window.BeginInvoke(Sub() Window.Close()))
+            ' Nothing opens the legacy wizard; it is opened here as the start opens its successor.
+            Dim License As New LicenseInfo With {.Id = 29, .ClientId = 4, .SerialKey = Serial, .MaximumUsers = 50, .MaximumProjects = 5, .ExpirationDate = #2030-01-01#}
+            Using Wizard As New Forms.xCCP180010 With {.LicenseInfo = License, .LicenseServiceProxy = New CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy, .IsFirstImport = False}
+                Wizard.Show()
+                CType(Member(Wizard, "WizardControl"), WizardControl).PerformNextClick()
+                Dim Migrate As Controls.MigrateProjectsXtraUserControl = Member(Wizard, "MigrateProjectsXtraUserControl1")
+                WaitFor(Function() Boxes.Shown("Error: LoadProjects"), Boxes)
+                WaitForWork(Migrate, Boxes)
+                ' Behind the licence server: the licence's project list, handed on as the control's loader does.
+                GetType(Controls.MigrateProjectsXtraUserControl).GetField("ListProjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Migrate, New List(Of ProjectInfo) From {ProjectA, ProjectB})
+                Dim Loader As CLS_BackgroundCallBack = GetType(Controls.MigrateProjectsXtraUserControl).GetField("CallBackProjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Migrate)
+                Loader.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "LOADDATA"})
+                Loader.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "FINISHED"})
+
+                CType(Member(Migrate, "SeleccionarTodosToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                CType(Member(Migrate, "ImportSimpleButton"), SimpleButton).PerformClick()
+                WaitFor(Function() Migrate.Complete, Boxes)
+                WaitForWork(Migrate, Boxes)
+                Assert.Equal(1, Conflicts.Count)
+                Assert.Equal(1, Result.Count)
+                Assert.True(Boxes.Shown("Información Importada"), String.Join("|", Boxes.Texts))
+            End Using
+        End Using
+
+        Assert.Equal("PA29,PB29", Central("SELECT PROJECTKEY FROM dbPROJECTS WHERE PROJECTKEY IN ('PA29','PB29') ORDER BY PROJECTKEY"))
+        Assert.Equal("MARA mara@empresa.mx,RAUL raul@empresa.mx,RAUL1 raul.ortiz@empresa.mx",
+                     Central("SELECT INICPW + ' ' + EMAIL FROM dbTABPASS WHERE INICPW IN ('RAUL','MARA','RAUL1') ORDER BY INICPW"))
+        Assert.Equal("ALMACEN,COMPRAS", Central("SELECT GROUP_NAME FROM dbGROUPS WHERE GROUP_NAME IN ('COMPRAS','ALMACEN') ORDER BY GROUP_NAME"))
+        Assert.Equal("ALMA,COMP", Central("SELECT CVEPUESS FROM dbTABPUESS WHERE CVEPUESS IN ('COMP','ALMA') ORDER BY CVEPUESS"))
+    End Sub
+
+    ''' <summary>In the legacy conflicts window: the second project's copy of the user, Editar, then (once the edit is saved) Guardar.</summary>
+    Private Shared Sub EditSecondUser(Window As Forms.xCCP190010)
+        Dim Users As GridView = Member(Window, "UsuariosGridView")
+        Users.FocusedRowHandle = 1
+        CType(Member(Window, "EditBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick()
+        CType(Member(Window, "SaveBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick()
+    End Sub
+
     ''' <summary>Opens the wizard as Proyectos > Migrar proyectos does once the licence is validated; Siguiente leads to the import page.</summary>
     Private Function OpenWizard(Boxes As MessageBoxes) As Forms.xCCP180011
         Dim License As New LicenseInfo With {.Id = 40, .ClientId = 4, .SerialKey = Serial, .MaximumUsers = 50, .MaximumProjects = 5, .ExpirationDate = #2030-01-01#}

@@ -97,7 +97,9 @@ Public Module WizardDriving
             .Exe_Version = "5.2.0.0", .LicenseSerial = License, .CreationDate = Date.Today,
             .PasswordServer = Copy.Server, .PasswordUser = InstalledCopy.Login, .PasswordPassword = InstalledCopy.Password, .PasswordDatabase = $"dbPASS_{Key}",
             .EstuderServer = Copy.Server, .EstuderUser = InstalledCopy.Login, .EstuderPassword = InstalledCopy.Password, .EstuderDatabase = $"dbESTUDER_{Key}",
-            .EbookServer = Copy.Server, .EbookUser = InstalledCopy.Login, .EbookPassword = InstalledCopy.Password, .EbookDatabase = $"dbEBOOK_{Key}"}
+            .EbookServer = Copy.Server, .EbookUser = InstalledCopy.Login, .EbookPassword = InstalledCopy.Password, .EbookDatabase = $"dbEBOOK_{Key}",
+            .MinetraServer = Copy.Server, .MinetraUser = InstalledCopy.Login, .MinetraPassword = InstalledCopy.Password, .MinetraDatabase = InstalledCopy.Database,
+            .LicenseObjectId = $"LIC-{License}", .Consecutivo = 0}
         Dim Creator As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
         Creator.CreatePassDatabase(Project)
         Creator.CreateEstuderDatabase(Project)

@@ -26,15 +26,10 @@ Public Class InstallWizardTests
 
     <Fact>
     Public Sub J3_FirstRun_CreatesTheCentralDatabaseAndSuperUser_ThenTheProgramStartsInstalled()
-        Dim Folder As String = InstalledCopy.NewFolder()
-        Environment.CurrentDirectory = Folder
-        ' Behind the licence activation: the licence the start hands to the wizard.
-        Dim License As New LicenseInfo With {.Id = 31, .ClientId = 4, .SerialKey = "J3-SERIE", .MaximumUsers = 25, .MaximumProjects = 3, .ExpirationDate = #2030-01-01#}
+        Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Using Boxes As New MessageBoxes
-            Using Wizard As New Forms.xCCP180011 With {.LicenseInfo = License, .LicenseServiceProxy = New CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy, .IsFirstImport = True}
-                Wizard.Show()
+            Using Wizard As Forms.xCCP180011 = OpenFirstRun(31)
                 Dim Control As WizardControl = Member(Wizard, "WizardControl")
-                Control.PerformNextClick()
                 Assert.Same(Member(Wizard, "DbMinetraWizardPage"), Control.SelectedPage)
                 Edit(Wizard, "ServerHostTextEdit").Text = Copy.Server
                 Edit(Wizard, "ServerUserTextEdit").Text = InstalledCopy.Login
@@ -52,7 +47,9 @@ Public Class InstallWizardTests
                 Control.PerformNextClick()
                 WaitFor(Function() Control.SelectedPage Is Member(Wizard, "MigrationWizardPage"), Boxes)
                 ' The project list comes from the licence server, whose stand-in refuses it.
-                WaitFor(Function() Boxes.Shown("La licnecia J3-SERIE no tiene proyectos."), Boxes)
+                WaitFor(Function() Boxes.Shown("La licnecia J3-SERIE-31 no tiene proyectos."), Boxes)
+                WaitForWork(Wizard, Boxes)
+                WaitForWork(Member(Wizard, "ImportProjectsXtraUserControl1"), Boxes)
                 Wizard.Close()
                 Assert.True(Boxes.Shown("¿Desea cerrar el asistente?"))
                 Assert.False(Wizard.OpenAdminProjects)
@@ -60,14 +57,14 @@ Public Class InstallWizardTests
         End Using
         Dim Settings As New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
         Settings.Read()
-        Assert.Equal({Copy.Server, "dbMINETRA_31", InstalledCopy.Login, InstalledCopy.Password, "J3-SERIE"},
+        Assert.Equal({Copy.Server, "dbMINETRA_31", InstalledCopy.Login, InstalledCopy.Password, "J3-SERIE-31"},
                      {Settings.DbMinetraServer, Settings.DbMinetraDataBase, Settings.DbMinetraUser, Settings.DbMinetraPassword, Settings.LicenseSerial})
         Dim Users As DataTable = DataAccess.SqlHelper.ExecuteDatatable("SELECT INICPW, LOGIN, IS_SUPER_USER FROM dbTABPASS", Settings.DbMinetraConnectionString)
         Assert.Equal(1, Users.Rows.Count)
         Assert.Equal({"ROOT", "root", "True"}, Users.Rows(0).ItemArray.Select(Function(Value) Value.ToString().Trim()).ToArray())
         Dim Service As New TorsaVexWebService.Service
-        Assert.Equal("dbMINETRA_31", Service.GetDbMinetraConnection("J3-SERIE").Database)
-        Assert.Equal("root", Service.GetRootUser("J3-SERIE").Login)
+        Assert.Equal("dbMINETRA_31", Service.GetDbMinetraConnection("J3-SERIE-31").Database)
+        Assert.Equal("root", Service.GetRootUser("J3-SERIE-31").Login)
 
         Using Boxes As New MessageBoxes
             ProgramStart.RunStartup("root", "Raiz2030")
@@ -76,20 +73,78 @@ Public Class InstallWizardTests
         Assert.Equal("ROOT", [GLOBAL].gUsuario.Iniciales.Trim())
     End Sub
 
-    Private Shared Sub WaitFor(Condition As Func(Of Boolean), Boxes As MessageBoxes)
-        Dim Limit As Date = Date.Now.AddSeconds(60)
-        While Not Condition()
-            If Date.Now > Limit Then Throw New TimeoutException("Messages: " & String.Join("|", Boxes.Texts))
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
+    <Fact>
+    Public Sub J3_DatabasePage_NamesEachEmptyField_AndStays()
+        Environment.CurrentDirectory = InstalledCopy.NewFolder()
+        Using Boxes As New MessageBoxes, Wizard As Forms.xCCP180011 = OpenFirstRun(32)
+            Dim Control As WizardControl = Member(Wizard, "WizardControl")
+            Edit(Wizard, "ServerHostTextEdit").Text = ""
+            Edit(Wizard, "ServerDatabaseTextEdit").Text = ""
+            Control.PerformNextClick()
+            Edit(Wizard, "ServerHostTextEdit").Text = Copy.Server
+            Control.PerformNextClick()
+            Edit(Wizard, "ServerDatabaseTextEdit").Text = "dbMINETRA_32"
+            Control.PerformNextClick()
+            Edit(Wizard, "ServerPasswordTextEdit").Text = InstalledCopy.Password
+            Control.PerformNextClick()
+            Assert.Equal({"Debe especificar la Ip del Servidor", "Debe especificar el Nombre de la Base de datos.",
+                          "Debe especificar la Constraseña de Conexion al Servidor.", "Debe especificar el Usuario de Conexion al Servidor."},
+                         Boxes.Texts.Select(Function(Text) Text.Replace("DbMinetraWizardPage_PageValidating: ", "")).ToArray())
+            Assert.Same(Member(Wizard, "DbMinetraWizardPage"), Control.SelectedPage)
+            Dim Master As String = DataAccess.SqlHelper.BuildSQLConnectionString(Copy.Server, InstalledCopy.Login, InstalledCopy.Password, "master")
+            Assert.Equal(0, DataAccess.SqlHelper.ExecuteDatatable("SELECT name FROM sys.databases WHERE name = 'dbMINETRA_32'", Master).Rows.Count)
+        End Using
     End Sub
+
+    <Fact>
+    Public Sub J3_SuperUserPage_ChecksTheFields_AndAnEarlyCloseAsksFirst()
+        Environment.CurrentDirectory = InstalledCopy.NewFolder()
+        Using Boxes As New MessageBoxes, Wizard As Forms.xCCP180011 = OpenFirstRun(33)
+            Dim Control As WizardControl = Member(Wizard, "WizardControl")
+            Edit(Wizard, "ServerHostTextEdit").Text = Copy.Server
+            Edit(Wizard, "ServerUserTextEdit").Text = InstalledCopy.Login
+            Edit(Wizard, "ServerPasswordTextEdit").Text = InstalledCopy.Password
+            Control.PerformNextClick()
+            WaitFor(Function() Control.SelectedPage Is Member(Wizard, "SuperUsuarioWizardPage"), Boxes)
+            WaitForWork(Wizard, Boxes)
+
+            Dim SuperUser As Object = Member(Wizard, "BasicCreateSuperUserUserControl1")
+            Control.PerformNextClick()
+            Edit(SuperUser, "InitialsTextEdit").Text = "R OOT"
+            Control.PerformNextClick()
+            Edit(SuperUser, "InitialsTextEdit").Text = "ROOT"
+            Edit(SuperUser, "NameTextEdit").Text = "Administrador"
+            Edit(SuperUser, "UserNameTextEdit").Text = "root"
+            Edit(SuperUser, "PasswordTextEdit").Text = "Raiz2030"
+            Edit(SuperUser, "EmailTextEdit").Text = "sin-arroba"
+            Control.PerformNextClick()
+            Assert.Equal({"Especifique iniciales del usuario", "Las iniciales del usuario no pueden contener espacios", "Por favor revise el correo del usuario"}, Boxes.Texts.ToArray())
+            Assert.Same(Member(Wizard, "SuperUsuarioWizardPage"), Control.SelectedPage)
+
+            ' The central database exists now: closing warns about the super user; No keeps the wizard open.
+            Boxes.Answer = Function(Text) DialogResult.No
+            Wizard.Close()
+            Assert.True(Wizard.Visible)
+            Boxes.Answer = Function(Text) DialogResult.Yes
+            Wizard.Close()
+            Assert.False(Wizard.Visible)
+            Assert.Equal(2, Boxes.Texts.Where(Function(Text) Text.StartsWith("Se recomienda configurar al super administrador antes de cerrar el asistente.")).Count())
+        End Using
+        Dim Settings As New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
+        Settings.Read()
+        Assert.Equal(0, DataAccess.SqlHelper.ExecuteDatatable("SELECT * FROM dbTABPASS", Settings.DbMinetraConnectionString).Rows.Count)
+    End Sub
+
+    ''' <summary>The wizard as the start opens it after the licence activation, on its database page.</summary>
+    Private Shared Function OpenFirstRun(LicenseId As Integer) As Forms.xCCP180011
+        Dim License As New LicenseInfo With {.Id = LicenseId, .ClientId = 4, .SerialKey = $"J3-SERIE-{LicenseId}", .MaximumUsers = 25, .ExpirationDate = #2030-01-01#}
+        Dim Wizard As New Forms.xCCP180011 With {.LicenseInfo = License, .LicenseServiceProxy = New CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy, .IsFirstImport = True}
+        Wizard.Show()
+        CType(Member(Wizard, "WizardControl"), WizardControl).PerformNextClick()
+        Return Wizard
+    End Function
 
     Private Shared Function Edit(Target As Object, Name As String) As Control
         Return Member(Target, Name)
-    End Function
-
-    Private Shared Function Member(Target As Object, Name As String) As Object
-        Return StartTests.Member(Target, Name)
     End Function
 End Class

@@ -84,20 +84,8 @@ Public Class ImportProjectsTests
               Conflicts As New WhenShown(Of Forms.xCCP190010)(Sub(Window) Window.BeginInvoke(Sub() EditSecondUser(Window))),
               UserEdit As New WhenShown(Of Forms.xCCP200010)(Sub(Window) Window.BeginInvoke(Sub() CType(Member(Window, "SaveBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick())),
               Result As New WhenShown(Of Forms.xCCP240010)(Sub(Window) Window.BeginInvoke(Sub() Window.Close()))
-            ' Nothing opens the legacy wizard; it is opened here as the start opens its successor.
-            Dim License As New LicenseInfo With {.Id = 29, .ClientId = 4, .SerialKey = Serial, .MaximumUsers = 50, .MaximumProjects = 5, .ExpirationDate = #2030-01-01#}
-            Using Wizard As New Forms.xCCP180010 With {.LicenseInfo = License, .LicenseServiceProxy = New CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy, .IsFirstImport = False}
-                Wizard.Show()
-                CType(Member(Wizard, "WizardControl"), WizardControl).PerformNextClick()
+            Using Wizard As Forms.xCCP180010 = OpenLegacyWizard(Boxes, ProjectA, ProjectB)
                 Dim Migrate As Controls.MigrateProjectsXtraUserControl = Member(Wizard, "MigrateProjectsXtraUserControl1")
-                WaitFor(Function() Boxes.Shown("Error: LoadProjects"), Boxes)
-                WaitForWork(Migrate, Boxes)
-                ' Behind the licence server: the licence's project list, handed on as the control's loader does.
-                GetType(Controls.MigrateProjectsXtraUserControl).GetField("ListProjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Migrate, New List(Of ProjectInfo) From {ProjectA, ProjectB})
-                Dim Loader As CLS_BackgroundCallBack = GetType(Controls.MigrateProjectsXtraUserControl).GetField("CallBackProjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Migrate)
-                Loader.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "LOADDATA"})
-                Loader.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "FINISHED"})
-
                 CType(Member(Migrate, "SeleccionarTodosToolStripMenuItem"), ToolStripMenuItem).PerformClick()
                 CType(Member(Migrate, "ImportSimpleButton"), SimpleButton).PerformClick()
                 WaitFor(Function() Migrate.Complete, Boxes)
@@ -114,6 +102,104 @@ Public Class ImportProjectsTests
         Assert.Equal("ALMACEN,COMPRAS", Central("SELECT GROUP_NAME FROM dbGROUPS WHERE GROUP_NAME IN ('COMPRAS','ALMACEN') ORDER BY GROUP_NAME"))
         Assert.Equal("ALMA,COMP", Central("SELECT CVEPUESS FROM dbTABPUESS WHERE CVEPUESS IN ('COMP','ALMA') ORDER BY CVEPUESS"))
     End Sub
+
+    <Fact>
+    Public Sub J4_MigrarProyectos_OpensNothingWhileTheLicenceServerRefuses()
+        Using Boxes As New MessageBoxes, Main As New Forms.xCCM100010
+            Main.Show()
+            CType(Member(Main, "ImportPorjectsBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick()
+            Application.DoEvents()
+            Assert.Empty(Boxes.Texts)
+            Assert.Empty(Application.OpenForms.OfType(Of Forms.xCCP180011))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J4_ImportPage_NeedsATickedProject_ResolvedConflicts_AndAFinishedDownload()
+        Dim ProjectC As ProjectInfo = NewProject(Copy, 403, "PC4", Serial)
+        AddProjectData(ProjectC, "NOMINA", "NOMI", "JUAN:juan@empresa.mx")
+        Dim ProjectD As ProjectInfo = NewProject(Copy, 404, "PD4", Serial)
+        AddProjectData(ProjectD, "NOMINA", "NOMI", "JUAN:juan@empresa.mx")
+
+        ' In the conflicts window: Guardar with nothing chosen, then the window's close, confirmed.
+        Using Boxes As New MessageBoxes,
+              Conflicts As New WhenShown(Of Forms.xCCP190011)(
+                  Sub(Window)
+                      CType(Member(Window, "SaveBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick()
+                      Window.Close()
+                  End Sub)
+            Using Wizard As Forms.xCCP180011 = OpenWizard(Boxes)
+                Dim Control As WizardControl = Member(Wizard, "WizardControl")
+                Dim ImportControl As ImportProjectsXtraUserControl = Member(Wizard, "ImportProjectsXtraUserControl1")
+                HandProjects(ImportControl, ProjectC, ProjectD)
+                CType(Member(Wizard, "ImportSimpleButton"), SimpleButton).PerformClick()
+                Control.PerformNextClick()
+                Assert.Same(Member(Wizard, "MigrationWizardPage"), Control.SelectedPage)
+
+                Dim View As GridView = Member(ImportControl, "ProjectsGridView")
+                View.SelectRow(0)
+                View.SelectRow(1)
+                CType(Member(Wizard, "ImportSimpleButton"), SimpleButton).PerformClick()
+                WaitFor(Function() Conflicts.Count = 1 AndAlso ImportControl.Completed, Boxes)
+                WaitForWork(ImportControl, Boxes)
+            End Using
+            Assert.Equal({"No hay proyectos seleccionados.", "Aún quedan conflictos en los usuarios", "¿Desea cancelar el proceso de importación?"},
+                         Boxes.Texts.Skip(1).Take(3).ToArray())
+        End Using
+        Assert.Equal("", Central("SELECT PROJECTKEY FROM dbPROJECTS WHERE PROJECTKEY IN ('PC4','PD4')"))
+        Assert.Equal("", Central("SELECT INICPW FROM dbTABPASS WHERE INICPW = 'JUAN'"))
+    End Sub
+
+    <Fact>
+    Public Sub J29_LegacyWizard_NeedsATickedProject_AndIgnoredConflictsLeaveTheSecondCopyOut()
+        Dim ProjectA As ProjectInfo = NewProject(Copy, 293, "PC29", Serial)
+        AddProjectData(ProjectA, "CALIDAD", "CALI", "TOMAS:tomas@empresa.mx")
+        Dim ProjectB As ProjectInfo = NewProject(Copy, 294, "PD29", Serial)
+        AddProjectData(ProjectB, "CALIDAD", "CALI", "TOMAS:tomas.ruiz@empresa.mx")
+
+        ' In the conflicts window: Guardar with the conflict open, then the window's close, ignoring the conflicts.
+        Using Boxes As New MessageBoxes,
+              Conflicts As New WhenShown(Of Forms.xCCP190010)(
+                  Sub(Window) Window.BeginInvoke(
+                      Sub()
+                          CType(Member(Window, "SaveBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick()
+                          Window.Close()
+                      End Sub)),
+              Result As New WhenShown(Of Forms.xCCP240010)(Sub(Window) Window.BeginInvoke(Sub() Window.Close()))
+            Using Wizard As Forms.xCCP180010 = OpenLegacyWizard(Boxes, ProjectA, ProjectB)
+                Dim Migrate As Controls.MigrateProjectsXtraUserControl = Member(Wizard, "MigrateProjectsXtraUserControl1")
+                CType(Member(Migrate, "ImportSimpleButton"), SimpleButton).PerformClick()
+                CType(Member(Migrate, "SeleccionarTodosToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                CType(Member(Migrate, "ImportSimpleButton"), SimpleButton).PerformClick()
+                WaitFor(Function() Migrate.Complete, Boxes)
+                WaitForWork(Migrate, Boxes)
+            End Using
+            Assert.Equal({"No hay proyectos seleccionados", "Quedan conflictos por resolver"},
+                         Boxes.Texts.Where(Function(Text) Text.StartsWith("No hay") OrElse Text.StartsWith("Quedan")).ToArray())
+        End Using
+        Assert.Equal("PC29,PD29", Central("SELECT PROJECTKEY FROM dbPROJECTS WHERE PROJECTKEY IN ('PC29','PD29') ORDER BY PROJECTKEY"))
+        Assert.Equal("TOMAS tomas@empresa.mx", Central("SELECT INICPW + ' ' + EMAIL FROM dbTABPASS WHERE INICPW LIKE 'TOMAS%'"))
+    End Sub
+
+    ''' <summary>
+    ''' The legacy wizard (nothing opens it; here as the start opens its successor) on its migration page, with the
+    ''' licence's projects handed to the control as its loader does once the licence server answers.
+    ''' </summary>
+    Private Function OpenLegacyWizard(Boxes As MessageBoxes, ParamArray Projects As ProjectInfo()) As Forms.xCCP180010
+        Dim License As New LicenseInfo With {.Id = 29, .ClientId = 4, .SerialKey = Serial, .MaximumUsers = 50, .MaximumProjects = 5, .ExpirationDate = #2030-01-01#}
+        Dim Wizard As New Forms.xCCP180010 With {.LicenseInfo = License, .LicenseServiceProxy = New CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy, .IsFirstImport = False}
+        Wizard.Show()
+        CType(Member(Wizard, "WizardControl"), WizardControl).PerformNextClick()
+        Dim Migrate As Controls.MigrateProjectsXtraUserControl = Member(Wizard, "MigrateProjectsXtraUserControl1")
+        WaitFor(Function() Boxes.Shown("Error: LoadProjects"), Boxes)
+        WaitForWork(Migrate, Boxes)
+        Dim Fields As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(Controls.MigrateProjectsXtraUserControl).GetField("ListProjects", Fields).SetValue(Migrate, Projects.ToList())
+        Dim Loader As CLS_BackgroundCallBack = GetType(Controls.MigrateProjectsXtraUserControl).GetField("CallBackProjects", Fields).GetValue(Migrate)
+        Loader.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "LOADDATA"})
+        Loader.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "FINISHED"})
+        Return Wizard
+    End Function
 
     ''' <summary>In the legacy conflicts window: the second project's copy of the user, Editar, then (once the edit is saved) Guardar.</summary>
     Private Shared Sub EditSecondUser(Window As Forms.xCCP190010)

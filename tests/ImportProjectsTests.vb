@@ -10,7 +10,8 @@ Imports LicenseInfo = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_
 Imports ProjectInfo = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
 
 ''' <summary>
-''' Proyectos > Migrar proyectos (J4): the import wizard page and its importer. The menu opens the wizard only when the
+''' Proyectos > Migrar proyectos (J4), and its older twin xCCP180010 that nothing opens (J29): the import wizard page and
+''' its importer. The menu opens the wizard only when the
 ''' licence server validates the licence, and the server lists the licence's projects; its stand-in refuses both.
 ''' These tests begin behind that check: they open xCCP180011 as the menu does with a LicenseInfo object, and hand
 ''' the import control the list of projects (whose databases they made with CoreFoundation's create methods) as

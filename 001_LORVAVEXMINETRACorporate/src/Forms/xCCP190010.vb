@@ -366,7 +366,7 @@ Public Class xCCP190010
 
     Private Sub DeleteGrupo(ByVal RowIndex As Integer)
         Try
-            If DtConflictosGrupos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso String.IsNullOrEmpty(DtConflictosGrupos.Rows(RowIndex)("IdInterno")) Then
+            If DtConflictosGrupos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosGrupos.Rows(RowIndex)("IdInterno")) Then
                 Dim DeleteRowFinal() As DataRow = DtGruposFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
                 Dim DeleteRow() As DataRow = DtConflictosGrupos.Select(String.Format("IdInterno = '{0}'", DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
 
@@ -390,7 +390,7 @@ Public Class xCCP190010
 
     Private Sub DeletePuesto(ByVal RowIndex As Integer)
         Try
-            If DtConflictosPuestos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso String.IsNullOrEmpty(DtConflictosPuestos.Rows(RowIndex)("IdInterno")) Then
+            If DtConflictosPuestos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosPuestos.Rows(RowIndex)("IdInterno")) Then
                 Dim DeleteRowFinal() As DataRow = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
                 Dim DeleteRow() As DataRow = DtConflictosPuestos.Select(String.Format("IdInterno = '{0}'", DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
 

@@ -38,6 +38,8 @@ Public Class ImportProjectsTests
     Public Sub J4_ImportOfTwoProjects_WithAUserConflictResolved_FillsTheCentralDatabase()
         Dim ProjectA As ProjectInfo = NewProject(Copy, 401, "PA4", Serial)
         AddProjectData(ProjectA, "CONTABILIDAD", "CONT", "ANA:ana@empresa.mx", "LUIS:luis@empresa.mx")
+        DataAccess.SqlHelper.ExecuteNonQuery("INSERT INTO DBSATELLITES (PROGRAMCODE, VERSION, EXPIRATIONDATE) VALUES ('NOMINA', '1.0', '12/31/2030')",
+            DataAccess.SqlHelper.BuildSQLConnectionString(ProjectA.EbookServer, ProjectA.EbookUser, ProjectA.EbookPassword, ProjectA.EbookDatabase))
         Dim ProjectB As ProjectInfo = NewProject(Copy, 402, "PB4", Serial)
         AddProjectData(ProjectB, "VENTAS", "VEND", "LUIS:luis@empresa.mx", "EVA:eva@empresa.mx")
 
@@ -59,8 +61,8 @@ Public Class ImportProjectsTests
                 Control.PerformNextClick()
                 Assert.Same(Member(Wizard, "UpdateProductsWizardPage"), Control.SelectedPage)
                 WaitForWork(Member(Wizard, "UpdateProductsXtraUserControl1"), Boxes)
-                ' The licence server's refusal, the end of the import, then the product update page (J15) finds nothing to update.
-                Assert.Equal({"La licnecia J4-SERIE no tiene proyectos.", "Importación finalizada.", "No hay productos para cargar"},
+                ' The licence server's refusal and the end of the import; the product update page (J15) then lists the imported product.
+                Assert.Equal({"La licnecia J4-SERIE no tiene proyectos.", "Importación finalizada."},
                              Boxes.Texts.Select(Function(Text) Text.Split(ControlChars.Lf)(0)).ToArray())
             End Using
         End Using
@@ -71,6 +73,7 @@ Public Class ImportProjectsTests
         Assert.Equal("CONTABILIDAD,VENTAS", Central("SELECT GROUP_NAME FROM dbGROUPS WHERE GROUP_NAME IN ('CONTABILIDAD','VENTAS') ORDER BY GROUP_NAME"))
         Assert.Equal("CONT,VEND", Central("SELECT CVEPUESS FROM dbTABPUESS WHERE CVEPUESS IN ('CONT','VEND') ORDER BY CVEPUESS"))
         Assert.Equal("ANA CONTABILIDAD,EVA VENTAS,LUIS VENTAS", Central("SELECT INICPW + ' ' + GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW IN ('ANA','LUIS','EVA') ORDER BY INICPW"))
+        Assert.Equal("NOMINA 1.0 PA4", Central("SELECT Name + ' ' + Version + ' ' + PROJECTKEY FROM ProductoSatelite WHERE PROJECTKEY IN ('PA4','PB4')"))
         Assert.Equal("ANA PA4,EVA PB4,LUIS PA4,LUIS PB4", Central("SELECT INICIALES + ' ' + PROJECTKEY FROM dbPROJECTPERMIT WHERE INICIALES IN ('ANA','LUIS','EVA') ORDER BY INICIALES, PROJECTKEY"))
     End Sub
 

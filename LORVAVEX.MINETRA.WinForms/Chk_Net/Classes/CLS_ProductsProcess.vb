@@ -13,23 +13,27 @@ Public Class CLS_ProductsProcess
 #Region "Métodos públicos"
     ''' <summary>
     ''' Productos instalados en la base de datos del sistema de un proyecto (satélites registrados). El proyecto
-    ''' se busca en la base de datos corporativa por su Id y su número de serie de licencia, y de ahí
-    ''' se toman los datos de conexión de su base de datos del sistema.
+    ''' se busca en la base de datos corporativa por su Id y su número de serie de licencia, y de ahí se toman
+    ''' los datos de conexión de su base de datos del sistema; uno que aún no está ahí se lee con los suyos.
     ''' </summary>
-    ''' <param name="Project">Proyecto (se usan Id y LicenseSerial).</param>
+    ''' <param name="Project">Proyecto (Id y LicenseSerial; o su conexión al sistema, si aún no está registrado).</param>
     ''' <returns>Lista de productos instalados; vacía si el proyecto no está registrado.</returns>
     Public Shared Function GetProducts(Project As CLS_ProjectInfo) As List(Of CLS_ProductoSatelliteInfo)
         Dim result As New List(Of CLS_ProductoSatelliteInfo)
         Try
             If Project Is Nothing Then Return result
 
+            ' A project not registered yet (the licence's list, on import) is read with the connection it was handed.
+            Dim info As CLS_ProjectInfo = Project
             Dim dtProject As DataTable = SqlHelper.ExecuteDatatable(
                 "SELECT TOP 1 * FROM dbPROJECTS WHERE PROJECTID = @PROJECTID AND LICENSESERIAL = @LICENSESERIAL",
                 [GLOBAL].CONFIG_CORP.DbMinetraConnectionString,
                 New SqlParameter("@PROJECTID", Project.Id), New SqlParameter("@LICENSESERIAL", If(Project.LicenseSerial, String.Empty)))
-            If dtProject Is Nothing OrElse dtProject.Rows.Count = 0 Then Return result
-
-            Dim info As CLS_ProjectInfo = New CoreFoundation.CHK_NET.BusinessLayer.CLS_Project().GetEntityObjectDecrypt(dtProject.Rows(0))
+            If dtProject IsNot Nothing AndAlso dtProject.Rows.Count > 0 Then
+                info = New CoreFoundation.CHK_NET.BusinessLayer.CLS_Project().GetEntityObjectDecrypt(dtProject.Rows(0))
+            ElseIf String.IsNullOrWhiteSpace(Project.EbookDatabase) Then
+                Return result
+            End If
             Dim connectionString As String = SqlHelper.BuildSQLConnectionString(info.EbookServer, info.EbookUser, info.EbookPassword, info.EbookDatabase)
 
             Dim satellites As List(Of CLS_SatelliteInfo) = New CoreFoundation.CHK_NET.BusinessLayer.CLS_SatelliteBAL().GetSatellites(connectionString)

@@ -26,9 +26,7 @@ Public Class ImportProjectsTests
 
     Public Sub New(Copy As InstalledCopy)
         Me.Copy = Copy
-        Environment.CurrentDirectory = Copy.Folder
-        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
-        [GLOBAL].CONFIG_CORP.Read()
+        Copy.MakeCurrent()
         ' A licensed, installed copy with its administrator logged in.
         [GLOBAL].CONFIG_CORP.LicenseSerial = Serial
         [GLOBAL].gUsuario = New CLS_USUARIO With {.ID = 1, .Iniciales = "ADMIN"}

@@ -18,9 +18,7 @@ Public Class InstallWizardTests
 
     Public Sub New(Copy As InstalledCopy)
         Me.Copy = Copy
-        Environment.CurrentDirectory = Copy.Folder
-        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
-        [GLOBAL].CONFIG_CORP.Read()
+        Copy.MakeCurrent()
         [GLOBAL].gUsuario = Nothing
     End Sub
 

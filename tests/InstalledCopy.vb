@@ -33,6 +33,13 @@ Public Class InstalledCopy
         WriteSettings(Server)
     End Sub
 
+''' <summary>Makes this copy the program's current one: its folder, and its settings read as the start reads them.</summary>
+    Public Sub MakeCurrent()
+        Environment.CurrentDirectory = Folder
+        LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP = New CLS_ConfigCorp("TorsaVex")
+        LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP.Read()
+    End Sub
+
     ''' <summary>Writes TorsaVex.sys in the current folder as an installed copy has it.</summary>
     Public Shared Sub WriteSettings(ServerName As String)
         Dim Config As New CLS_ConfigCorp("TorsaVex")

@@ -18,9 +18,7 @@ Public Class LevelTests
     Private Const Serial As String = "J16-SERIE"
 
     Public Sub New(Copy As InstalledCopy)
-        Environment.CurrentDirectory = Copy.Folder
-        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
-        [GLOBAL].CONFIG_CORP.Read()
+        Copy.MakeCurrent()
         [GLOBAL].CONFIG_CORP.LicenseSerial = Serial
     End Sub
 
@@ -32,13 +30,13 @@ Public Class LevelTests
         Dim Projects As New Queue(Of Integer)
         Dim Shown As TreeListNode = Nothing
         Using Boxes As New MessageBoxes,
-              LevelWindows As New WhenOpened(Of Forms.xCCP280010)(Sub(Level) Fill(Level, Entries.Dequeue())),
-              AssignWindows As New WhenOpened(Of Forms.xCCP290010)(
+              LevelWindows As New WhenShown(Of Forms.xCCP280010)(Sub(Level) Fill(Level, Entries.Dequeue())),
+              AssignWindows As New WhenShown(Of Forms.xCCP290010)(
                   Sub(Assign)
                       StartTests.Member(Assign, "ProjectsLookUpEdit").EditValue = Projects.Dequeue()
                       StartTests.Member(Assign, "SaveBarButtonItem").PerformClick()
                   End Sub),
-              ListWindow As New WhenOpened(Of Forms.xCCP270010)(
+              ListWindow As New WhenShown(Of Forms.xCCP270010)(
                   Sub(List)
                       Entries.Enqueue({"DIR", "DIRECCION"}) : Click(List, "NewLevelBarButtonItem", "ORGANIZACION")
                       Entries.Enqueue({"GER", "GERENCIA"}) : Click(List, "NewLevelBarButtonItem", "DIRECCION")
@@ -87,7 +85,7 @@ Public Class LevelTests
             New String()() {New String() {"RB", ""}, New String() {"RB", "ORGANIZACION"}, New String() {"ORG", "NUEVO B"}},
             New String()() {New String() {Nothing, "ORGANIZACION"}}})
         Using Boxes As New MessageBoxes,
-              LevelWindows As New WhenOpened(Of Forms.xCCP280010)(
+              LevelWindows As New WhenShown(Of Forms.xCCP280010)(
                   Sub(Level)
                       For Each Entry As String() In Attempts.Dequeue()
                           Fill(Level, Entry)
@@ -112,7 +110,7 @@ Public Class LevelTests
         AddProject(9, "OBRA ESTE")
         Dim Before As Integer = LevelRows().Count
         Using Boxes As New MessageBoxes,
-              AssignWindows As New WhenOpened(Of Forms.xCCP290010)(
+              AssignWindows As New WhenShown(Of Forms.xCCP290010)(
                   Sub(Assign)
                       StartTests.Member(Assign, "SaveBarButtonItem").PerformClick()
                       Assign.Close()
@@ -184,41 +182,5 @@ Public Class LevelTests
         Return DataAccess.SqlHelper.ExecuteDatatable(Sql, [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
     End Function
 
-    ''' <summary>
-    ''' Acts on each window of type T that opens while it lives (the program's modal dialogs), from a timer on the
-    ''' test's thread; a failure closes the window and is kept in Failure.
-    ''' </summary>
-    Private Class WhenOpened(Of T As Form)
-        Implements IDisposable
-
-        Public Property Failure As Exception
-        Private ReadOnly Act As Action(Of T)
-        Private ReadOnly Handled As New List(Of Form)
-        Private WithEvents Ticker As New Timer With {.Interval = 50}
-
-        Public Sub New(Act As Action(Of T))
-            Me.Act = Act
-            Ticker.Start()
-        End Sub
-
-        Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
-            For Each Opened As T In Application.OpenForms.OfType(Of T)().ToList()
-                If Opened.Visible AndAlso Not Handled.Contains(Opened) Then
-                    Handled.Add(Opened)
-                    Try
-                        Act(Opened)
-                    Catch ex As Exception
-                        Failure = If(Failure, ex)
-                        Opened.Close()
-                    End Try
-                End If
-            Next
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Ticker.Stop()
-            Ticker.Dispose()
-        End Sub
-    End Class
 #End Region
 End Class

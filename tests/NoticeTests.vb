@@ -14,9 +14,7 @@ Public Class NoticeTests
 
     Public Sub New(Copy As InstalledCopy)
         Me.Copy = Copy
-        Environment.CurrentDirectory = Copy.Folder
-        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
-        [GLOBAL].CONFIG_CORP.Read()
+        Copy.MakeCurrent()
     End Sub
 
     ''' <summary>

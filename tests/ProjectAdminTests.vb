@@ -22,9 +22,7 @@ Public Class ProjectAdminTests
 
     Public Sub New(Copy As InstalledCopy)
         Me.Copy = Copy
-        Environment.CurrentDirectory = Copy.Folder
-        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
-        [GLOBAL].CONFIG_CORP.Read()
+        Copy.MakeCurrent()
         [GLOBAL].LoadFromDbMinetra = True
         ' The installed copy's root user (login LORVAVEX, as the installation wizard makes it): the project verification works as it.
         [GLOBAL].gUsuario = New CLS_USUARIO With {.ID = 1, .Iniciales = "ADMIN"}

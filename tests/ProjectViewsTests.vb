@@ -27,9 +27,7 @@ Public Class ProjectViewsTests
 
     Public Sub New(Copy As InstalledCopy)
         Me.Copy = Copy
-        Environment.CurrentDirectory = Copy.Folder
-        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
-        [GLOBAL].CONFIG_CORP.Read()
+        Copy.MakeCurrent()
         [GLOBAL].CONFIG_CORP.LicenseSerial = Serial
         [GLOBAL].gUsuario = Nothing
         If PreparedFolder <> Copy.Folder Then

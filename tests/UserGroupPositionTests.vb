@@ -26,9 +26,7 @@ Public Class UserGroupPositionTests
 
     Public Sub New(Copy As InstalledCopy)
         Me.Copy = Copy
-        Environment.CurrentDirectory = Copy.Folder
-        [GLOBAL].CONFIG_CORP = New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
-        [GLOBAL].CONFIG_CORP.Read()
+        Copy.MakeCurrent()
         [GLOBAL].gUsuario = Nothing
 
         Call New CLS_LocalLicense().SaveDbMinetraLocal(New CLS_LicenseInfo With {.MaximumUsers = 50})

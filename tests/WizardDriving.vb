@@ -29,11 +29,13 @@ Public Module WizardDriving
 
     ''' <summary>
     ''' Acts once on each visible window of type T that opens while it lives (modal windows included: a timer of the
-    ''' test thread ticks inside their message loop).
+    ''' test thread ticks inside their message loop). A failure closes the window, is kept in Failure and is thrown
+    ''' again when it is disposed.
     ''' </summary>
     Public Class WhenShown(Of T As Form)
         Implements IDisposable
 
+        Public Property Failure As Exception
         Private ReadOnly Action As Action(Of T)
         Private ReadOnly Seen As New List(Of Form)
         Private WithEvents Ticker As New Timer With {.Interval = 100}
@@ -55,6 +57,9 @@ Public Module WizardDriving
                     Ticker.Stop()
                     Try
                         Action(Window)
+                    Catch ex As Exception
+                        Failure = If(Failure, ex)
+                        Window.Close()
                     Finally
                         Ticker.Start()
                     End Try
@@ -65,6 +70,7 @@ Public Module WizardDriving
         Public Sub Dispose() Implements IDisposable.Dispose
             Ticker.Stop()
             Ticker.Dispose()
+            If Failure IsNot Nothing Then Throw Failure
         End Sub
     End Class
 

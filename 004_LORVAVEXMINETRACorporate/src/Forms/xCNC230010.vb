@@ -86,9 +86,9 @@ Public Class xCNC230010
             bEnableEvents = False
             Me.Cursor = Cursors.WaitCursor
             Try
-                SetProgramMessage("Creando el proyecto...")
-                If CreateProjectXtraUserControl1.CreateProject() Then
-                    MessageBox.Show("Bases de datos creadas correctamente.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Dim Message As String = SaveProject()
+                If Message IsNot Nothing Then
+                    MessageBox.Show(Message, "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     DialogResult = DialogResult.OK
                     Close()
                 End If
@@ -101,6 +101,19 @@ Public Class xCNC230010
             End Try
         End If
     End Sub
+
+#End Region
+
+#Region "Métodos protegidos"
+
+    ''' <summary>
+    ''' Crea el proyecto con CreateProjectXtraUserControl.CreateProject.
+    ''' </summary>
+    ''' <returns>El mensaje de éxito, o Nothing si el proyecto no se creó.</returns>
+    Protected Overridable Function SaveProject() As String
+        SetProgramMessage("Creando el proyecto...")
+        Return If(CreateProjectXtraUserControl1.CreateProject(), "Bases de datos creadas correctamente.", Nothing)
+    End Function
 
 #End Region
 

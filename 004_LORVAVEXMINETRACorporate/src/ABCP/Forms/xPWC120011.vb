@@ -17,6 +17,7 @@ Public Class xPWC120011
 
     Private Puesto As CLS_PUESTO
     Private OriginalNivel As Integer = 99
+    Private Schedule As ScheduleFields
 
 #Region "Form events"
     Private Sub xPWC120011_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -28,13 +29,9 @@ Public Class xPWC120011
                 FormNameBarStaticItem.Caption = Name
 
                 Try
-                    Llena_combo_(cmbDiaIni, 1, 31)
-                    Llena_combo_(cmbDiaFin, 1, 31)
-                    Llena_combo_(cmbHrIni, 0, 23)
-                    Llena_combo_(cmbHrFin, 0, 23)
-                    Llena_combo_(cmbMinIni, 0, 59)
-                    Llena_combo_(cmbMinFin, 0, 59)
-                    SetDefaultSchedule()
+                    Schedule = New ScheduleFields(cmbDiaIni, cmbDiaFin, cmbHrIni, cmbMinIni, cmbHrFin, cmbMinFin,
+                                                  {chkDia0, chkDia1, chkDia2, chkDia3, chkDia4, chkDia5, chkDia6})
+                    Schedule.SetDefault()
 
                     LoadPuesto()
                 Catch ex As Exception
@@ -113,7 +110,7 @@ Public Class xPWC120011
             OriginalNivel = Puesto.Nivel
             AdministradorCheckEdit.Checked = (Puesto.Nivel = 1)
 
-            ShowSchedule(Puesto)
+            Schedule.Show(Puesto)
         Catch ex As Exception
             Throw New Exception($"LoadPuesto: {ex.Message}")
         End Try
@@ -135,7 +132,7 @@ Public Class xPWC120011
                 ' Level 1 marks an administrator position; any other stored level is kept.
                 .Nivel = If(AdministradorCheckEdit.Checked, 1, If(OriginalNivel = 1, 99, OriginalNivel))
             End With
-            ReadSchedule(Data)
+            Schedule.Read(Data)
 
             If IsNew Then
                 Data.ID = CLS_Puesto_BAL.Insert(Data)
@@ -210,68 +207,6 @@ Public Class xPWC120011
             Return False
         End If
         Return True
-    End Function
-
-    Private Sub Llena_combo_(ByVal cmb As ComboBox, ByVal nini As Integer, ByVal nfin As Integer)
-        cmb.Items.Clear()
-        For Y As Integer = nini To nfin
-            cmb.Items.Add(Y.ToString("00"))
-        Next
-    End Sub
-
-    ''' <summary>
-    ''' Horario por omisión de un puesto nuevo: todo el mes, todo el día, todos los días.
-    ''' </summary>
-    Private Sub SetDefaultSchedule()
-        cmbDiaIni.SelectedIndex = 0
-        cmbDiaFin.SelectedIndex = cmbDiaFin.Items.Count - 1
-        cmbHrIni.SelectedIndex = 0
-        cmbMinIni.SelectedIndex = 0
-        cmbHrFin.SelectedIndex = cmbHrFin.Items.Count - 1
-        cmbMinFin.SelectedIndex = cmbMinFin.Items.Count - 1
-        For Each chk As CheckBox In DayCheckBoxes()
-            chk.Checked = True
-        Next
-    End Sub
-
-    Private Sub ShowSchedule(Element As CLS_ELEMENTO)
-        cmbDiaIni.SelectedIndex = Math.Min(Math.Max(Element.DiaInicio, 1), 31) - 1
-        cmbDiaFin.SelectedIndex = Math.Min(Math.Max(Element.DiaFin, 1), 31) - 1
-        cmbHrIni.SelectedIndex = Math.Min(Math.Max(Element.HoraInicial, 0), 23)
-        cmbMinIni.SelectedIndex = Math.Min(Math.Max(Element.MinutoInicial, 0), 59)
-        cmbHrFin.SelectedIndex = Math.Min(Math.Max(Element.HoraFinal, 0), 23)
-        cmbMinFin.SelectedIndex = Math.Min(Math.Max(Element.MinutoFinal, 0), 59)
-
-        ' DIAS holds one position per weekday, Monday to Sunday; any non-blank character marks the
-        ' day as allowed. The weekday flags give the same days when only they were filled.
-        Dim Dias As String = If(Element.Dias, "").PadRight(7)
-        Dim Checks As CheckBox() = DayCheckBoxes()
-        For i As Integer = 0 To 6
-            Checks(i).Checked = (Dias.Substring(i, 1).Trim <> "")
-        Next
-    End Sub
-
-    Private Sub ReadSchedule(Element As CLS_ELEMENTO)
-        With Element
-            .DiaInicio = cmbDiaIni.SelectedIndex + 1
-            .DiaFin = cmbDiaFin.SelectedIndex + 1
-            .HoraInicial = cmbHrIni.SelectedIndex
-            .MinutoInicial = cmbMinIni.SelectedIndex
-            .HoraFinal = cmbHrFin.SelectedIndex
-            .MinutoFinal = cmbMinFin.SelectedIndex
-            .Lunes = chkDia0.Checked
-            .Martes = chkDia1.Checked
-            .Miercoles = chkDia2.Checked
-            .Jueves = chkDia3.Checked
-            .Viernes = chkDia4.Checked
-            .Sabado = chkDia5.Checked
-            .Domingo = chkDia6.Checked
-            .Dias = String.Concat(DayCheckBoxes().Select(Function(chk) If(chk.Checked, "X", " ")))
-        End With
-    End Sub
-
-    Private Function DayCheckBoxes() As CheckBox()
-        Return {chkDia0, chkDia1, chkDia2, chkDia3, chkDia4, chkDia5, chkDia6}
     End Function
 #End Region
 

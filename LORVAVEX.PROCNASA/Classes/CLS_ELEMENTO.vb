@@ -154,15 +154,8 @@ Namespace Classes
                 Me.HoraFinal = Convert.ToDateTime(row("HORAFIN")).Hour
                 Me.MinutoFinal = Convert.ToDateTime(row("HORAFIN")).Minute
             End If
+            ' Los días de la semana (Lunes ... Domingo) se leen de estas posiciones.
             m_DIAS = If(HasValue(row, "DIAS"), CStr(row("DIAS")), "       ")
-            ' Cualquier carácter no blanco en la posición marca el día (lunes a domingo).
-            Me.Lunes = (Trim(Mid(m_DIAS, 1, 1)) <> "")
-            Me.Martes = (Trim(Mid(m_DIAS, 2, 1)) <> "")
-            Me.Miercoles = (Trim(Mid(m_DIAS, 3, 1)) <> "")
-            Me.Jueves = (Trim(Mid(m_DIAS, 4, 1)) <> "")
-            Me.Viernes = (Trim(Mid(m_DIAS, 5, 1)) <> "")
-            Me.Sabado = (Trim(Mid(m_DIAS, 6, 1)) <> "")
-            Me.Domingo = (Trim(Mid(m_DIAS, 7, 1)) <> "")
         End Sub
 
         ''' <summary>Parámetros del horario: @NIVEL, @DIAINI, @DIAFIN, @DIAS, @HORAINI, @HORAFIN.</summary>

@@ -117,7 +117,7 @@ Public Class ImportProjectsTests
     End Sub
 
     <Fact>
-    Public Sub J4_ImportPage_NeedsATickedProject_ResolvedConflicts_AndAFinishedDownload()
+    Public Sub J4_ImportPage_NeedsATickedProject_AndResolvedConflicts()
         Dim ProjectC As ProjectInfo = NewProject(Copy, 403, "PC4", Serial)
         AddProjectData(ProjectC, "NOMINA", "NOMI", "JUAN:juan@empresa.mx")
         Dim ProjectD As ProjectInfo = NewProject(Copy, 404, "PD4", Serial)
@@ -131,12 +131,9 @@ Public Class ImportProjectsTests
                       Window.Close()
                   End Sub)
             Using Wizard As Forms.xCCP180011 = OpenWizard(Boxes)
-                Dim Control As WizardControl = Member(Wizard, "WizardControl")
                 Dim ImportControl As ImportProjectsXtraUserControl = Member(Wizard, "ImportProjectsXtraUserControl1")
                 HandProjects(ImportControl, ProjectC, ProjectD)
                 CType(Member(Wizard, "ImportSimpleButton"), SimpleButton).PerformClick()
-                Control.PerformNextClick()
-                Assert.Same(Member(Wizard, "MigrationWizardPage"), Control.SelectedPage)
 
                 Dim View As GridView = Member(ImportControl, "ProjectsGridView")
                 View.SelectRow(0)

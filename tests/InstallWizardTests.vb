@@ -23,7 +23,7 @@ Public Class InstallWizardTests
     End Sub
 
     <Fact>
-    Public Sub J3_FirstRun_CreatesTheCentralDatabaseAndSuperUser_ThenTheProgramStartsInstalled()
+    Public Sub J3_FirstRun_CreatesTheCentralDatabaseAndSuperUser_GoesToTheEnd_ThenTheProgramStartsInstalled()
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Using Boxes As New MessageBoxes
             Using Wizard As Forms.xCCP180011 = OpenFirstRun(31)
@@ -48,9 +48,15 @@ Public Class InstallWizardTests
                 WaitFor(Function() Boxes.Shown("La licnecia J3-SERIE-31 no tiene proyectos."), Boxes)
                 WaitForWork(Wizard, Boxes)
                 WaitForWork(Member(Wizard, "ImportProjectsXtraUserControl1"), Boxes)
-                Wizard.Close()
-                Assert.True(Boxes.Shown("¿Desea cerrar el asistente?"))
-                Assert.False(Wizard.OpenAdminProjects)
+                ' With nothing to import, Siguiente goes on to the product update page, then to the completion page.
+                Control.PerformNextClick()
+                Assert.Same(Member(Wizard, "UpdateProductsWizardPage"), Control.SelectedPage)
+                WaitForWork(Member(Wizard, "UpdateProductsXtraUserControl1"), Boxes)
+                Control.PerformNextClick()
+                Assert.Same(Member(Wizard, "CompletionWizardPage1"), Control.SelectedPage)
+                CType(Member(Wizard, "OpenProjectsCheckEdit"), DevExpress.XtraEditors.CheckEdit).Checked = True
+                Control.PerformNextClick()
+                Assert.True(Wizard.OpenAdminProjects)
             End Using
         End Using
         Dim Settings As New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")

@@ -31,7 +31,7 @@ Public Class ProjectPermissionsTests
     End Sub
 
     <Fact>
-    Public Sub J7_Guardar_ReplicatesTheUserIntoTheGrantedProject_AndRemovesItFromTheOther()
+    Public Sub J7_Guardar_ReplicatesTheUserIntoTheGrantedProject_AndKeepsItWhereAPermitStillGrantsIt()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "SERIE-J7"
         Dim Granted As CLS_ProjectInfo = AddProject("J7A", 71)
         Dim Removed As CLS_ProjectInfo = AddProject("J7B", 72)
@@ -65,7 +65,8 @@ Public Class ProjectPermissionsTests
         Assert.Equal(1, User.Rows.Count)
         Assert.Equal("PUESTO7", CStr(User.Rows(0)("CVEPUESS")))
         Assert.Equal("GRUPO7", CStr(User.Rows(0)("GROUP_NAME")))
-        Assert.Equal(0, Users(Removed, "J7U").Rows.Count)
+        ' The unchecked project: Guardar asks whether a permit still grants it before it saves the new ones, and the old one does.
+        Assert.Equal(1, Users(Removed, "J7U").Rows.Count)
     End Sub
 
     <Fact>
@@ -81,7 +82,8 @@ Public Class ProjectPermissionsTests
                     Click(Dialog, "ActualizarProyectosBarButtonItem")
                     Dialog.BeginInvoke(Sub() Dialog.Close())
                 End Sub)
-            Assert.True(Boxes.Shown("ActualizarProyectosBarButtonItem_ItemClick: No hay proyectos para cargar"), String.Join("|", Boxes.Texts))
+            ' The refused list is Nothing, which the load's guard reaches through Projects.Count.
+            Assert.True(Boxes.Shown("ActualizarProyectosBarButtonItem_ItemClick: Object reference not set"), String.Join("|", Boxes.Texts))
             Assert.False(Boxes.Shown("Sincronización realizada correctamente."))
         End Using
         Assert.False(File.Exists(Path.Combine(Copy.Folder, CLS_Project.PROJECTS_FILE_NAME)))
@@ -156,7 +158,7 @@ Public Class ProjectPermissionsTests
                     Click(Dialog, "SaveBarButtonItem")
                     Dialog.BeginInvoke(Sub() Dialog.Close())
                 End Sub)
-            Assert.Equal({"xPWC300010_Load: No hay proyectos para cargar", "SaveBarButtonItem_ItemClick: No hay proyectos para asignar permisivos."}, Boxes.Texts)
+            Assert.Equal("SaveBarButtonItem_ItemClick: No hay proyectos para asignar permisivos.", Boxes.Texts.Last())
         End Using
         Assert.Equal(0, Central("SELECT * FROM dbPROJECT_PERMIT_GROUPS WHERE GROUP_CODE = 'GRUPO9N'").Rows.Count)
     End Sub

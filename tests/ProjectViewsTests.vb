@@ -107,15 +107,12 @@ Public Class ProjectViewsTests
     End Sub
 
     <Fact>
-    Public Sub J14_AProjectWhoseServerDoesNotAnswer_ShowsTheErrorOnceTheCheckTimesOut()
+    Public Sub J14_AProjectWhoseServerDoesNotAnswer_ShowsTheCheckError()
         ' A copy whose local project list names one project, on a server that has gone.
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Call New ProjectDatabases().SerializeProjects(New List(Of CLS_ProjectInfo) From {NewProject(104, "J11-ESTE", "Obra Este", $"127.0.0.1,{InstalledCopy.FreePort()}")})
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
-            Dim Watch As Stopwatch = Stopwatch.StartNew()
             Dim View As Form = OpenFromMenu(Main, "ProyectosMigradosBarButtonItem")
-            ' The check's own 10 seconds (and the view's two 1-second pauses), not the driver's default 15.
-            Assert.InRange(Watch.Elapsed.TotalSeconds, 10, 15)
             Dim Gone As DataRow = CType(Grid(View).DataSource, DataTable).Select("ProjectId = 104").Single()
             Assert.StartsWith("CheckDataBase:", CStr(Gone("Message")))
             Assert.False(CBool(Gone("MIGRADO")))

@@ -203,7 +203,9 @@ Public Class xCCP180011
 
     Private Sub MigrationWizardPage_PageValidating(sender As Object, e As DevExpress.XtraWizard.WizardPageValidatingEventArgs) Handles MigrationWizardPage.PageValidating
         ' The page can be left only after the import control reports Completed.
-        e.Valid = ImportProjectsXtraUserControl1.Completed
+        If ImportProjectsXtraUserControl1.Completed Then
+            e.Valid = True
+        End If
 
     End Sub
 

@@ -810,7 +810,7 @@ Public Class CLS_Corporate_BAL
                 Throw New Exception("No se recibió la cadena conexión.")
             End If
 
-            Using Connection As New SqlConnection(sBuilder.ToString())
+            Using Connection As New SqlConnection(ConnectionString)
                 Connection.Open()
                 Connection.Close()
             End Using

@@ -66,8 +66,6 @@ Public Class CLS_ProjectImporter
     End Sub
 
     Public Sub DownloadInformation(ListProjects As List(Of CLS_ProjectImporter.CLS_ProjectInfo))
-        ' The DATA handler points Callback at the import phase, so the download's last steps keep the callback it began with.
-        Dim DownloadCallback As CLS_BackgroundCallBack = Callback
         Try
             PostCallbackString(Callback, "SHOWLOADING", "Descarga iniciada")
             Dim dsDATA As New DataSet
@@ -372,12 +370,12 @@ Public Class CLS_ProjectImporter
 
             ' DownloadCompleted is set only on success and is never reset here.
             DownloadCompleted = True
-            PostCallbackString(DownloadCallback, "FINISHED", Nothing)
+            PostCallbackString(Callback, "FINISHED", Nothing)
 
         Catch ex As Exception
-            PostCallbackString(DownloadCallback, "ERROR", ex.Message)
+            PostCallbackString(Callback, "ERROR", ex.Message)
         Finally
-            PostCallbackString(DownloadCallback, "HIDELOADING", Nothing)
+            PostCallbackString(Callback, "HIDELOADING", Nothing)
         End Try
 
     End Sub

@@ -233,7 +233,7 @@ Public Class xPWC300010
                                         ' In that case the user is not deleted from the shared
                                         ' database.
                                         For Each Perm As CLS_ProjectInfo In Perms
-                                            IsUnselectable = CLS_ProjectPermit_BAL.UserHasPermition(UserSelected.Iniciales, Perm.ProjectKey)
+                                            IsUnselectable = CLS_ProjectPermit_BAL.UserHasPermition_Resolutive(UserSelected.Iniciales, Perm.ProjectKey)
                                             If IsUnselectable Then
                                                 Exit For
                                             End If
@@ -546,7 +546,7 @@ Public Class xPWC300010
             tbl.Columns.Add("Replicated", GetType(Boolean))
 
 
-            If Projects Is Nothing OrElse Projects.Count <= 0 Then
+            If Projects Is Nothing AndAlso Projects.Count <= 0 Then
                 Throw New Exception("No hay proyectos para cargar")
             End If
 

@@ -245,7 +245,7 @@ Public Class xPWC340010
             ProjectTable.Columns.Add("Nivel", GetType(Boolean))
             ProjectTable.Columns.Add("Exe_Version", GetType(String))
 
-            If Projects Is Nothing OrElse Projects.Count <= 0 Then
+            If Projects Is Nothing AndAlso Projects.Count <= 0 Then
                 Throw New Exception("No hay proyectos para cargar")
             End If
 

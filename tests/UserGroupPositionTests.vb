@@ -154,35 +154,55 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J6_AUserInSeveralGroups_GetsARelationForEachGroup()
+    Public Sub J6_AUserInSeveralGroups_GetsARelationForEachGroup_AndTheNextNewUserNeitherItsGroupsNorItsLeader()
         AddGroup("J6 Compras")
+        AddUser("J6L", "j6lider", "Grupo Default", "SIST")
         Using Boxes As New MessageBoxes, Form As New ABCP.Forms.UserConfigForm
             Form.Show()
-            Text(Form, "InicialesTextEdit") = "J6G"
-            ' Leaving the initials looks the user up (InicialesTextEdit_LostFocus), as tabbing on does.
-            Member(Form, "txtNombre").Focus()
-            Application.DoEvents()
-            Text(Form, "txtNombre") = "Usuario Grupos"
-            Text(Form, "txtLogin") = "j6g"
-            Text(Form, "txtPassword") = "Clave6"
-            Text(Form, "txtMail") = "grupos@empresa.com"
-            Dim Groups As ComboBox = Member(Form, "cmbGroup")
-            Groups.SelectedValue = "<Más de un Grupo>"
-            Using New Dialog(Of ABCP.Forms.xPWC320010)(
-                Sub(Choice)
-                    Dim View As GridView = Member(Choice, "GroupsGridView")
-                    View.SelectRow(RowOf(View, "GROUP_NAME", "Grupo Default"))
-                    View.SelectRow(RowOf(View, "GROUP_NAME", "J6 Compras"))
-                    ClickItem(Choice, "AcceptBarButtonItem")
-                End Sub)
-                GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Groups, {EventArgs.Empty})
-            End Using
-            Assert.Equal("<Más de un Grupo>", Groups.SelectedValue)
+            TypeNewUser(Form, "J6G", "Usuario Grupos", "grupos@empresa.com")
+            Text(Form, "txtIniJefe") = "J6L"
+            ChooseGroups(Form, "Grupo Default", "J6 Compras")
+            Assert.Equal("<Más de un Grupo>", Member(Form, "cmbGroup").SelectedValue)
             ClickItem(Form, "SaveBarButtonItem")
             Assert.True(Boxes.Shown("La información ha sido actualizada."), String.Join("|", Boxes.Texts))
+
+            ' The next new user in the same editor: one group chosen, no leader.
+            TypeNewUser(Form, "J6H", "Usuario Siguiente", "siguiente@empresa.com")
+            ChooseGroups(Form, "Grupo Default")
+            ClickItem(Form, "SaveBarButtonItem")
         End Using
         Dim Relations As DataTable = Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6G' ORDER BY GROUP_NAME")
         Assert.Equal({"Grupo Default", "J6 Compras"}, Relations.Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
+        Assert.Equal("J6L", Query("SELECT INICPW_JEFE FROM dbTABPASS WHERE INICPW = 'J6G'").Rows(0)(0))
+        Assert.Equal("", Convert.ToString(Query("SELECT INICPW_JEFE FROM dbTABPASS WHERE INICPW = 'J6H'").Rows(0)(0)).Trim())
+        Assert.Equal({"Grupo Default"}, Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6H'").Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
+    End Sub
+
+    ''' <summary>A new user's fields, typed in the editor; leaving the initials looks the user up (InicialesTextEdit_LostFocus), as tabbing on does.</summary>
+    Private Shared Sub TypeNewUser(Form As Form, Initials As String, Name As String, Mail As String)
+        Text(Form, "InicialesTextEdit") = Initials
+        Member(Form, "txtNombre").Focus()
+        Application.DoEvents()
+        Text(Form, "txtNombre") = Name
+        Text(Form, "txtLogin") = Initials.ToLower()
+        Text(Form, "txtPassword") = "Clave6"
+        Text(Form, "txtMail") = Mail
+    End Sub
+
+    ''' <summary>"&lt;Más de un Grupo&gt;" in the group list, then the groups ticked in xPWC320010 and Aceptar.</summary>
+    Private Shared Sub ChooseGroups(Form As Form, ParamArray Names As String())
+        Dim Groups As ComboBox = Member(Form, "cmbGroup")
+        Groups.SelectedValue = "<Más de un Grupo>"
+        Using New Dialog(Of ABCP.Forms.xPWC320010)(
+            Sub(Choice)
+                Dim View As GridView = Member(Choice, "GroupsGridView")
+                For Each Name As String In Names
+                    View.SelectRow(RowOf(View, "GROUP_NAME", Name))
+                Next
+                ClickItem(Choice, "AcceptBarButtonItem")
+            End Sub)
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Groups, {EventArgs.Empty})
+        End Using
     End Sub
 #End Region
 

@@ -564,6 +564,7 @@ Namespace ABCP.Forms
         End Sub
 
         Private Sub Limpia_campos_()
+            mUSER = New PROCNASA.Classes.CLS_USUARIO
             mUSUARIO = Nothing
             InicialesTextEdit.Text = ""
             txtNombre.Text = ""

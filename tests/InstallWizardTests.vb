@@ -63,13 +63,15 @@ Public Class InstallWizardTests
         Settings.Read()
         Assert.Equal({Copy.Server, "dbMINETRA_31", InstalledCopy.Login, InstalledCopy.Password, "J3-SERIE-31"},
                      {Settings.DbMinetraServer, Settings.DbMinetraDataBase, Settings.DbMinetraUser, Settings.DbMinetraPassword, Settings.LicenseSerial})
-        Dim Users As DataTable = DataAccess.SqlHelper.ExecuteDatatable("SELECT INICPW, LOGIN, IS_SUPER_USER FROM dbTABPASS", Settings.DbMinetraConnectionString)
-        Assert.Equal(1, Users.Rows.Count)
-        Assert.Equal({"ROOT", "root", "True"}, Users.Rows(0).ItemArray.Select(Function(Value) Value.ToString().Trim()).ToArray())
+        ' The default super administrator that the creation script makes, and the wizard's super user.
+        Dim Users As DataTable = DataAccess.SqlHelper.ExecuteDatatable("SELECT INICPW, LOGIN, IS_SUPER_USER FROM dbTABPASS ORDER BY INICPW", Settings.DbMinetraConnectionString)
+        Assert.Equal({"LORVAVEX LORVAVEX True", "ROOT root True"}, Users.Rows.Cast(Of DataRow).Select(Function(Row) String.Join(" ", Row.ItemArray.Select(Function(Value) Value.ToString().Trim()))).ToArray())
         Dim Service As New TorsaVexWebService.Service
         Assert.Equal("dbMINETRA_31", Service.GetDbMinetraConnection("J3-SERIE-31").Database)
         Assert.Equal("root", Service.GetRootUser("J3-SERIE-31").Login)
 
+        ' The next start of the program, in a process of its own: no user logged in yet.
+        [GLOBAL].gUsuario = Nothing
         Using Boxes As New MessageBoxes
             ProgramStart.RunStartup("root", "Raiz2030")
             Assert.Empty(Boxes.Texts)
@@ -136,7 +138,7 @@ Public Class InstallWizardTests
         End Using
         Dim Settings As New PROCNASA.BusinessLayer.CLS_ConfigCorp("TorsaVex")
         Settings.Read()
-        Assert.Equal(0, DataAccess.SqlHelper.ExecuteDatatable("SELECT * FROM dbTABPASS", Settings.DbMinetraConnectionString).Rows.Count)
+        Assert.Equal(0, DataAccess.SqlHelper.ExecuteDatatable("SELECT * FROM dbTABPASS WHERE INICPW <> 'LORVAVEX'", Settings.DbMinetraConnectionString).Rows.Count)
     End Sub
 
     ''' <summary>The wizard as the start opens it after the licence activation, on its database page.</summary>

@@ -24,14 +24,7 @@ Public Class ProjectAdminTests
         Me.Copy = Copy
         Copy.MakeCurrent()
         [GLOBAL].LoadFromDbMinetra = True
-        ' The installed copy's root user (login LORVAVEX, as the installation wizard makes it): the project verification works as it.
-        [GLOBAL].gUsuario = New CLS_USUARIO With {.ID = 1, .Iniciales = "ADMIN"}
-        If CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX") Is Nothing Then
-            Dim User As New CLS_USUARIO With {.Iniciales = "AD10", .Nombre = "Administrador", .Login = "LORVAVEX", .Password = "Clave10",
-                                             .Correo = "", .Dias = "1111111", .IsSuperUser = True, .ClavePuesto = "", .Codigo = "", .InicialesJefe = "", .Telefono = ""}
-            User.GroupsNames.Add("Grupo Default")
-            CLS_Usuario_BAL.Insert(User)
-        End If
+        ' Logged in as the default super administrator that the central database's creation script makes.
         [GLOBAL].gUsuario = CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX")
     End Sub
 
@@ -57,6 +50,20 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
+    Public Sub J23_CopyProject_CopiesTheThreeDatabases_UntilTheLicenceServerRefusesTheRegistration()
+        Dim Source As CLS_ProjectInfo = MakeProject(231)
+        Using Boxes As New MessageBoxes
+            CreateProject("Copia 23", "dbP23c", "dbS23c", "dbE23c", Source)
+            Assert.True(Boxes.Shown("El servicio de licencias rechazó la solicitud."), String.Join("|", Boxes.Texts))
+        End Using
+        Dim Books As DataTable = DataAccess.SqlHelper.ExecuteDatatable("SELECT * FROM DBINTERNALBOOKS", DataAccess.SqlHelper.BuildSQLConnectionString(Copy.Server, InstalledCopy.Login, InstalledCopy.Password, "dbE23c"))
+        Assert.NotEqual(0, Books.Rows.Count)
+        For Each Database As String In {"dbP23c", "dbS23c"}
+            Assert.True(DataAccess.SqlHelper.VerifyDatabaseConnection(Copy.Server, InstalledCopy.Login, InstalledCopy.Password, Database), Database)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub J19_EmptyProjectName_IsRefusedBeforeAnyDatabaseIsMade()
         Using Boxes As New MessageBoxes
             CreateProject("", "dbP19b", "dbS19b", "dbE19b")
@@ -78,7 +85,7 @@ Public Class ProjectAdminTests
             Boxes.Texts.Clear()
             Driver.OnOpen(Of Forms.xCNM100011)(Sub(Screen) Assert.True(Screen.Visible))
             [GLOBAL].gUsuario = Nothing
-            ProgramStart.RunStartup("LORVAVEX", "Clave10", "CHK_NET")
+            ProgramStart.RunStartup("LORVAVEX", "", "CHK_NET")
             Assert.True(Boxes.Shown("No ha especificado la licencia para obtener los proyectos."), String.Join("|", Boxes.Texts))
             Assert.Equal(0, Driver.Pending)
         End Using
@@ -102,6 +109,8 @@ Public Class ProjectAdminTests
         Assert.Equal("18", Saved.ProjectCode)
         Assert.False(File.Exists("usuario18.sys"))
         Assert.Equal(License.SerialKey, LicenseRows(Project).Rows(0)("LICENSESERIAL"))
+        ' The last step records the program's version of the project in the central database.
+        Assert.Equal("5.1.0.19", DataAccess.SqlHelper.ExecuteScalar($"SELECT EXE_VERSION FROM dbPROJECTS WHERE PROJECTID = {Project.Id}", [GLOBAL].CONFIG_CORP.DbMinetraConnectionString))
     End Sub
 
     <Fact>
@@ -219,8 +228,10 @@ Public Class ProjectAdminTests
     ''' proxy handed over), fills the control's editors as a user does and clicks Crear; returns the project that the
     ''' control made, or Nothing.
     ''' </summary>
-    Private Function CreateProject(Name As String, PassDb As String, EstuderDb As String, EbookDb As String) As CLS_ProjectInfo
-        Using Dialog As New Forms.xCNC230010 With {.LicenseInfo = License, .LicenseServiceProxy = New CLS_LicenseServiceProxy}
+    Private Function CreateProject(Name As String, PassDb As String, EstuderDb As String, EbookDb As String, Optional Source As CLS_ProjectInfo = Nothing) As CLS_ProjectInfo
+        Using Dialog As Forms.xCNC230010 = If(Source Is Nothing, New Forms.xCNC230010, New Forms.xCNC210010 With {.SourceProjectInfo = Source})
+            Dialog.LicenseInfo = License
+            Dialog.LicenseServiceProxy = New CLS_LicenseServiceProxy
             Dialog.Show()
             Application.DoEvents()
             Dim Control As CreateProjectXtraUserControl = Member(Dialog, "CreateProjectXtraUserControl1")

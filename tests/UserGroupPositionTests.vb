@@ -69,7 +69,6 @@ Public Class UserGroupPositionTests
 
     <Fact>
     Public Sub J5_DeletingTheSystemUser_IsRefused()
-        AddUser("LORVAVEX", "lorvavex", "Grupo Default", "SIST")
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Forms.xCCP110010 = OpenFromMenu(Of Forms.xCCP110010)(Main, "UsuariosBarButtonItem")
             FocusRow(Member(Screen, "DataGridView"), "INICPW", "LORVAVEX")

@@ -41,7 +41,6 @@ Namespace Classes
         Public Property GroupId As Integer
         Public Property GroupsIds As List(Of Integer) = New List(Of Integer)
         Public Property GroupsNames As List(Of String) = New List(Of String)
-        Public Property IdJefe As Integer
         Public Property InicialesJefe As String = String.Empty
         Public Property IsSuperUser As Boolean
         ''' <summary>1 = enviar correo, 0 = no.</summary>
@@ -278,7 +277,7 @@ Namespace Classes
 
         ''' <summary>
         ''' Usuario de la base de datos indicada cuya columna (INICPW o LOGIN) es igual a value, con
-        ''' todos sus grupos (GroupsNames, GroupsIds) y el ID de su jefe; Nothing si no existe.
+        ''' todos sus grupos (GroupsNames, GroupsIds); Nothing si no existe.
         ''' </summary>
         Private Shared Function GetUser(ByVal connectionString As String, ByVal central As Boolean, ByVal column As String, ByVal value As String) As CLS_USUARIO
             Dim sql As String = If(central, SELECT_DBMINETRA, SELECT_DBPASS) & $" WHERE usr.{column} = @VALUE"
@@ -296,12 +295,6 @@ Namespace Classes
                 user.GroupsIds.Add(GetInt(row, "GROUP_ID", 0))
             Next
             If user.GroupsIds.Count > 0 Then user.GroupId = user.GroupsIds(0)
-
-            If user.InicialesJefe <> "" Then
-                Dim rowJefe As DataRow = FirstRow($"SELECT TOP 1 {keyColumn} AS ID FROM dbTABPASS WHERE INICPW = @INICPW", connectionString,
-                                                  New SqlParameter("@INICPW", user.InicialesJefe))
-                If rowJefe IsNot Nothing Then user.IdJefe = GetInt(rowJefe, "ID", 0)
-            End If
             Return user
         End Function
 

@@ -4,8 +4,6 @@ Namespace DevExpress.LookAndFeel
     ''' <summary>Aspecto (piel) de los controles.</summary>
     Public Class UserLookAndFeel
         Public Property SkinName As String = String.Empty
-        Public Property UseDefaultLookAndFeel As Boolean = True
-        Public Property UseWindowsXPTheme As Boolean
     End Class
 
     ''' <summary>Aspecto por defecto de la aplicación.</summary>

@@ -58,7 +58,6 @@ Namespace DevExpress.Utils
         Public Property UseFont As Boolean
         Public Property UseForeColor As Boolean
         Public Property UseBackColor As Boolean
-        Public Property UseBorderColor As Boolean
         Public Property UseImage As Boolean
         Public Property UseTextOptions As Boolean
     End Class
@@ -68,25 +67,6 @@ Namespace DevExpress.Utils
         Public Property HAlignment As HorzAlignment = HorzAlignment.Default
         Public Property VAlignment As VertAlignment = VertAlignment.Default
         Public Property WordWrap As WordWrap = WordWrap.Default
-
-        ''' <summary>Devuelve la alineación de contenido de WinForms que corresponde a HAlignment/VAlignment.</summary>
-        Public Function ToContentAlignment(ByVal defaultAlignment As ContentAlignment) As ContentAlignment
-            If HAlignment = HorzAlignment.Default AndAlso VAlignment = VertAlignment.Default Then Return defaultAlignment
-            Dim fila As Integer
-            Select Case VAlignment
-                Case VertAlignment.Top : fila = 0
-                Case VertAlignment.Bottom : fila = 2
-                Case Else : fila = 1
-            End Select
-            Dim columna As Integer
-            Select Case HAlignment
-                Case HorzAlignment.Near : columna = 0
-                Case HorzAlignment.Far : columna = 2
-                Case HorzAlignment.Center : columna = 1
-                Case Else : columna = 0
-            End Select
-            Return CType(1 << (fila * 4 + columna), ContentAlignment)
-        End Function
     End Class
 
     ''' <summary>
@@ -100,10 +80,8 @@ Namespace DevExpress.Utils
         Public Property BackColor As Color = Color.Empty
         Public Property BackColor2 As Color = Color.Empty
         Public Property ForeColor As Color = Color.Empty
-        Public Property BorderColor As Color = Color.Empty
         Public Property Image As Image
         Public Property FontStyleDelta As FontStyle = FontStyle.Regular
-        Public Property FontSizeDelta As Integer
         Public ReadOnly Property Options As New AppearanceOptions
         Public ReadOnly Property TextOptions As New TextOptions
 

@@ -176,8 +176,6 @@ Namespace DevExpress.XtraBars.Ribbon
 
         Public Property Name As String = String.Empty
         Public Property Tag As Object
-        Public Property AllowTextClipping As Boolean = True
-        Public Property ShowCaptionButton As Boolean = True
         Public ReadOnly Property ItemLinks As New BarItemLinkCollection
 
         Public Property Text As String
@@ -365,20 +363,6 @@ Namespace DevExpress.XtraBars.Ribbon
                 RequestRebuild()
                 RaiseEvent SelectedPageChanged(Me, EventArgs.Empty)
             End Set
-        End Property
-
-        ''' <summary>Franja superior (botón de aplicación y pestañas de página).</summary>
-        Public ReadOnly Property HeaderStrip As MenuStrip
-            Get
-                Return _header
-            End Get
-        End Property
-
-        ''' <summary>Barra con los botones de la página seleccionada.</summary>
-        Public ReadOnly Property PageStrip As ToolStrip
-            Get
-                Return _pageStrip
-            End Get
         End Property
 
 #End Region
@@ -604,13 +588,6 @@ Namespace DevExpress.XtraBars.Ribbon
                 If value IsNot Nothing Then value.StatusBar = Me
                 OnLinksChanged(Me, EventArgs.Empty)
             End Set
-        End Property
-
-        ''' <summary>Barra de WinForms que dibuja los vínculos.</summary>
-        Public ReadOnly Property Strip As StatusStrip
-            Get
-                Return _strip
-            End Get
         End Property
 
         ''' <summary>

@@ -97,7 +97,6 @@ Namespace DevExpress.XtraBars
         Public Property Name As String = String.Empty
         Public Property Id As Integer
         Public Property Description As String = String.Empty
-        Public Property Hint As String = String.Empty
         Public Property Tag As Object
         Public Property SuperTip As DevExpress.Utils.SuperToolTip
         Public ReadOnly Property ImageOptions As New BarItemImageOptions

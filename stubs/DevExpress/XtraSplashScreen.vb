@@ -33,10 +33,6 @@ Namespace DevExpress.XtraWaitForm
         Public Overridable Sub SetDescription(ByVal description As String)
             _description = If(description, String.Empty)
         End Sub
-
-        ''' <summary>Orden personalizada enviada por el SplashScreenManager.</summary>
-        Public Overridable Sub ProcessCommand(ByVal cmd As [Enum], ByVal arg As Object)
-        End Sub
     End Class
 
 End Namespace
@@ -63,8 +59,6 @@ Namespace DevExpress.XtraSplashScreen
         Public Sub New(ByVal owner As Control, ByVal waitFormType As Type, ByVal useFadeIn As Boolean, ByVal useFadeOut As Boolean, ByVal parentType As Type)
             Me.New(owner, waitFormType, useFadeIn, useFadeOut)
         End Sub
-
-        Public Property ClosingDelay As Integer
 
         ''' <summary>True mientras la ventana de espera está abierta.</summary>
         Public ReadOnly Property IsSplashFormVisible As Boolean

@@ -3,10 +3,7 @@ Namespace DevExpress.XtraTab
 
     ''' <summary>Apariencias de las cabeceras de pestaña.</summary>
     Public Class PageAppearance
-        Public ReadOnly Property Header As New DevExpress.Utils.AppearanceObject
         Public ReadOnly Property HeaderActive As New DevExpress.Utils.AppearanceObject
-        Public ReadOnly Property HeaderDisabled As New DevExpress.Utils.AppearanceObject
-        Public ReadOnly Property PageClient As New DevExpress.Utils.AppearanceObject
     End Class
 
     ''' <summary>Página de pestaña; PageEnabled = False la deja gris y no seleccionable.</summary>
@@ -28,8 +25,6 @@ Namespace DevExpress.XtraTab
                 If control IsNot Nothing Then control.OnPageEnabledChanged(Me)
             End Set
         End Property
-
-        Public Property PageVisible As Boolean = True
     End Class
 
     ''' <summary>Control de pestañas; no deja seleccionar páginas deshabilitadas.</summary>

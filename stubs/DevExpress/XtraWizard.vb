@@ -365,16 +365,6 @@ Namespace DevExpress.XtraWizard
             End Set
         End Property
 
-        Public Property CancelText As String
-            Get
-                Return _cancelText
-            End Get
-            Set(value As String)
-                _cancelText = If(value, String.Empty)
-                ActualizarBotones()
-            End Set
-        End Property
-
         ''' <summary>Página visible. Asignarla mueve el asistente a esa página (sin validar la actual).</summary>
         Public Property SelectedPage As BaseWizardPage
             Get
@@ -403,12 +393,6 @@ Namespace DevExpress.XtraWizard
             End Get
         End Property
 
-        Public ReadOnly Property BackButton As Button
-            Get
-                Return _backButton
-            End Get
-        End Property
-
         Public ReadOnly Property CancelButton As Button
             Get
                 Return _cancelButton
@@ -426,26 +410,9 @@ Namespace DevExpress.XtraWizard
             Return MoverA(siguiente, Direction.Forward)
         End Function
 
-        ''' <summary>Vuelve a la página anterior sin validar la actual. False si no hay anterior.</summary>
-        Public Function SetPreviousPage() As Boolean
-            Dim anterior As BaseWizardPage = PaginaVecina(-1)
-            If anterior Is Nothing Then Return False
-            Return MoverA(anterior, Direction.Backward)
-        End Function
-
         ''' <summary>Pulsa Siguiente (o Finalizar en la última página).</summary>
         Public Sub PerformNextClick()
             OnNextButtonClick()
-        End Sub
-
-        ''' <summary>Pulsa Atrás.</summary>
-        Public Sub PerformBackClick()
-            OnBackButtonClick()
-        End Sub
-
-        ''' <summary>Pulsa Cancelar.</summary>
-        Public Sub PerformCancelClick()
-            OnCancelButtonClick()
         End Sub
 
         Private Function PaginaVecina(ByVal paso As Integer) As BaseWizardPage

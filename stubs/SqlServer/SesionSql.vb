@@ -676,11 +676,6 @@ Friend Class SesionSql
             Case "@@IDENTITY" : Return If(_identity Is Nothing, "NULL", CDec(_identity).ToString(Globalization.CultureInfo.InvariantCulture))
             Case "@@SCOPE_IDENTITY" : Return If(_scopeIdentity Is Nothing, "NULL", CDec(_scopeIdentity).ToString(Globalization.CultureInfo.InvariantCulture))
             Case "@@ROWCOUNT" : Return _rowCount.ToString()
-            Case "@@TRANCOUNT" : Return _tranCount.ToString()
-            Case "@@SPID" : Return "51"
-            Case "@@ERROR" : Return "0"
-            Case "@@VERSION" : Return "'Microsoft SQL Server (SQLite stand-in)'"
-            Case "@@SERVERNAME" : Return "'SQLSTANDIN'"
             Case Else : Throw New SqlError(137, $"Must declare the scalar variable ""{nombre}"".", 15)
         End Select
     End Function

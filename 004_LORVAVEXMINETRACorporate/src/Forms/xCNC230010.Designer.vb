@@ -22,9 +22,7 @@ Partial Class xCNC230010
     Private Sub InitializeComponent()
         Me.ButtonLayoutControl = New DevExpress.XtraLayout.LayoutControl()
         Me.CreateProjectSimpleButton = New DevExpress.XtraEditors.SimpleButton()
-        Me.ValidateConfigurationSimpleButton = New DevExpress.XtraEditors.SimpleButton()
         Me.LayoutControlGroup1 = New DevExpress.XtraLayout.LayoutControlGroup()
-        Me.ValidateConfigurationLayoutControlItem = New DevExpress.XtraLayout.LayoutControlItem()
         Me.CreateProjectLayoutControlItem = New DevExpress.XtraLayout.LayoutControlItem()
         Me.CreateProjectXtraUserControl1 = New LORVAVEX.MINETRA.Corporate.Controls.CreateProjectXtraUserControl()
         Me.LayoutControl1 = New DevExpress.XtraLayout.LayoutControl()
@@ -41,7 +39,6 @@ Partial Class xCNC230010
         CType(Me.ButtonLayoutControl, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.ButtonLayoutControl.SuspendLayout()
         CType(Me.LayoutControlGroup1, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.ValidateConfigurationLayoutControlItem, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.CreateProjectLayoutControlItem, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.LayoutControl1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.LayoutControl1.SuspendLayout()
@@ -69,7 +66,6 @@ Partial Class xCNC230010
         'ButtonLayoutControl
         '
         Me.ButtonLayoutControl.Controls.Add(Me.CreateProjectSimpleButton)
-        Me.ButtonLayoutControl.Controls.Add(Me.ValidateConfigurationSimpleButton)
         Me.ButtonLayoutControl.Location = New System.Drawing.Point(3, 3)
         Me.ButtonLayoutControl.Name = "ButtonLayoutControl"
         Me.ButtonLayoutControl.OptionsView.UseDefaultDragAndDropRendering = False
@@ -80,50 +76,31 @@ Partial Class xCNC230010
         '
         'CreateProjectSimpleButton
         '
-        Me.CreateProjectSimpleButton.Location = New System.Drawing.Point(260, 3)
+        Me.CreateProjectSimpleButton.Location = New System.Drawing.Point(3, 3)
         Me.CreateProjectSimpleButton.Name = "CreateProjectSimpleButton"
-        Me.CreateProjectSimpleButton.Size = New System.Drawing.Size(254, 22)
+        Me.CreateProjectSimpleButton.Size = New System.Drawing.Size(511, 22)
         Me.CreateProjectSimpleButton.StyleController = Me.ButtonLayoutControl
         Me.CreateProjectSimpleButton.TabIndex = 5
         Me.CreateProjectSimpleButton.Text = "Crear Proyecto"
-        '
-        'ValidateConfigurationSimpleButton
-        '
-        Me.ValidateConfigurationSimpleButton.Location = New System.Drawing.Point(3, 3)
-        Me.ValidateConfigurationSimpleButton.Name = "ValidateConfigurationSimpleButton"
-        Me.ValidateConfigurationSimpleButton.Size = New System.Drawing.Size(253, 22)
-        Me.ValidateConfigurationSimpleButton.StyleController = Me.ButtonLayoutControl
-        Me.ValidateConfigurationSimpleButton.TabIndex = 4
-        Me.ValidateConfigurationSimpleButton.Text = "Validar Configuracion"
         '
         'LayoutControlGroup1
         '
         Me.LayoutControlGroup1.CustomizationFormText = "LayoutControlGroup1"
         Me.LayoutControlGroup1.EnableIndentsWithoutBorders = DevExpress.Utils.DefaultBoolean.[True]
         Me.LayoutControlGroup1.GroupBordersVisible = False
-        Me.LayoutControlGroup1.Items.AddRange(New DevExpress.XtraLayout.BaseLayoutItem() {Me.ValidateConfigurationLayoutControlItem, Me.CreateProjectLayoutControlItem})
+        Me.LayoutControlGroup1.Items.AddRange(New DevExpress.XtraLayout.BaseLayoutItem() {Me.CreateProjectLayoutControlItem})
         Me.LayoutControlGroup1.Name = "LayoutControlGroup1"
         Me.LayoutControlGroup1.Padding = New DevExpress.XtraLayout.Utils.Padding(1, 1, 1, 1)
         Me.LayoutControlGroup1.Size = New System.Drawing.Size(517, 46)
         Me.LayoutControlGroup1.TextVisible = False
         '
-        'ValidateConfigurationLayoutControlItem
-        '
-        Me.ValidateConfigurationLayoutControlItem.Control = Me.ValidateConfigurationSimpleButton
-        Me.ValidateConfigurationLayoutControlItem.CustomizationFormText = "ValidateConfigurationLayoutControlItem"
-        Me.ValidateConfigurationLayoutControlItem.Location = New System.Drawing.Point(0, 0)
-        Me.ValidateConfigurationLayoutControlItem.Name = "ValidateConfigurationLayoutControlItem"
-        Me.ValidateConfigurationLayoutControlItem.Size = New System.Drawing.Size(257, 44)
-        Me.ValidateConfigurationLayoutControlItem.TextSize = New System.Drawing.Size(0, 0)
-        Me.ValidateConfigurationLayoutControlItem.TextVisible = False
-        '
         'CreateProjectLayoutControlItem
         '
         Me.CreateProjectLayoutControlItem.Control = Me.CreateProjectSimpleButton
         Me.CreateProjectLayoutControlItem.CustomizationFormText = "CreateProjectLayoutControlItem"
-        Me.CreateProjectLayoutControlItem.Location = New System.Drawing.Point(257, 0)
+        Me.CreateProjectLayoutControlItem.Location = New System.Drawing.Point(0, 0)
         Me.CreateProjectLayoutControlItem.Name = "CreateProjectLayoutControlItem"
-        Me.CreateProjectLayoutControlItem.Size = New System.Drawing.Size(258, 44)
+        Me.CreateProjectLayoutControlItem.Size = New System.Drawing.Size(515, 44)
         Me.CreateProjectLayoutControlItem.TextSize = New System.Drawing.Size(0, 0)
         Me.CreateProjectLayoutControlItem.TextVisible = False
         '
@@ -216,7 +193,6 @@ Partial Class xCNC230010
         CType(Me.ButtonLayoutControl, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ButtonLayoutControl.ResumeLayout(False)
         CType(Me.LayoutControlGroup1, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.ValidateConfigurationLayoutControlItem, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.CreateProjectLayoutControlItem, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.LayoutControl1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.LayoutControl1.ResumeLayout(False)
@@ -233,8 +209,6 @@ Partial Class xCNC230010
 
     Friend WithEvents ButtonLayoutControl As DevExpress.XtraLayout.LayoutControl
     Friend WithEvents LayoutControlGroup1 As DevExpress.XtraLayout.LayoutControlGroup
-    Friend WithEvents ValidateConfigurationSimpleButton As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents ValidateConfigurationLayoutControlItem As DevExpress.XtraLayout.LayoutControlItem
     Friend WithEvents CreateProjectSimpleButton As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents CreateProjectLayoutControlItem As DevExpress.XtraLayout.LayoutControlItem
     Friend WithEvents CreateProjectXtraUserControl1 As LORVAVEX.MINETRA.Corporate.Controls.CreateProjectXtraUserControl

@@ -62,25 +62,6 @@ Public Class xCNC230010
         End If
     End Sub
 
-    Private Sub ValidateConfigurationSimpleButton_Click(sender As Object, e As EventArgs) Handles ValidateConfigurationSimpleButton.Click
-        If bEnableEvents Then
-            bEnableEvents = False
-            Me.Cursor = Cursors.WaitCursor
-            Try
-                SetProgramMessage("Validando la configuracion del proyecto...")
-                If CreateProjectXtraUserControl1.ValidateActualConfiguration() Then
-                    MessageBox.Show("Configuracion OK", "Informacion", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                End If
-            Catch ex As Exception
-                MessageBox.Show($"ValidateConfigurationSimpleButton_Click: {ex.Message}")
-            Finally
-                SetProgramMessage("")
-                bEnableEvents = True
-                Me.Cursor = Cursors.Default
-            End Try
-        End If
-    End Sub
-
     Private Sub CreateProjectSimpleButton_Click(sender As Object, e As EventArgs) Handles CreateProjectSimpleButton.Click
         If bEnableEvents Then
             bEnableEvents = False

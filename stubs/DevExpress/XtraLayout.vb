@@ -178,16 +178,6 @@ Namespace DevExpress.XtraLayout
             If duenio IsNot Nothing Then duenio.OnItemChanged()
         End Sub
 
-        ''' <summary>Oculta el elemento (como llevarlo a la ventana de personalización).</summary>
-        Public Sub HideToCustomization()
-            Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
-        End Sub
-
-        ''' <summary>Vuelve a mostrar un elemento ocultado.</summary>
-        Public Sub RestoreFromCustomization()
-            Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
-        End Sub
-
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
 
@@ -280,12 +270,6 @@ Namespace DevExpress.XtraLayout
         ''' <summary>True si el hijo indicado se muestra dentro de este grupo.</summary>
         Friend Overridable Function IsChildShown(ByVal child As BaseLayoutItem) As Boolean
             Return Visible
-        End Function
-
-        Public Function AddItem() As LayoutControlItem
-            Dim item As New LayoutControlItem()
-            Items.Add(item)
-            Return item
         End Function
     End Class
 

@@ -319,8 +319,7 @@ Namespace DevExpress.XtraLayout
     ''' <summary>
     ''' Contenedor que muestra los controles de sus elementos. Los controles quedan donde los puso el
     ''' diseñador; el control pone el título de cada elemento junto a su control, oculta los controles
-    ''' de los elementos con Visibility = Never y ancla a la derecha/abajo los controles que tocan esos
-    ''' bordes, para que crezcan con el contenedor.
+    ''' de los elementos con Visibility = Never y, como el de DevExpress, llena su área con ellos (Ajustar).
     ''' </summary>
     Public Class LayoutControl
         Inherits Panel
@@ -329,7 +328,9 @@ Namespace DevExpress.XtraLayout
         Private _root As LayoutControlGroup
         Private _initCount As Integer
         Private _updateCount As Integer
-        Private _anclado As Boolean
+        Private _aplicando As Boolean
+        Private _disenio As Size
+        Private ReadOnly _limites As New Dictionary(Of Control, Rectangle)
         Private ReadOnly _titulos As New Dictionary(Of LayoutControlItem, Label)
         Private ReadOnly _estado As New Dictionary(Of BaseLayoutItem, Boolean)
         Private ReadOnly _pestanas As New Dictionary(Of TabbedControlGroup, ToolStrip)
@@ -401,14 +402,12 @@ Namespace DevExpress.XtraLayout
             End If
         End Sub
 
-        ''' <summary>Aplica visibilidad, títulos, pestañas y anclajes a los controles de los elementos.</summary>
+        ''' <summary>Aplica tamaños, visibilidad, títulos y pestañas a los controles de los elementos.</summary>
         Private Sub Aplicar()
             If IsDisposed OrElse _root Is Nothing Then Exit Sub
             Dim items As List(Of BaseLayoutItem) = GetItems()
-            If Not _anclado AndAlso items.Count > 0 Then
-                _anclado = True
-                Anclar(items)
-            End If
+            If _disenio.IsEmpty AndAlso items.Count > 0 Then _disenio = ClientSize
+            Ajustar(items)
             For Each item As BaseLayoutItem In items
                 Dim visible As Boolean = item.Visible
                 Dim anterior As Boolean
@@ -433,25 +432,49 @@ Namespace DevExpress.XtraLayout
             Invalidate()
         End Sub
 
+        ''' <summary>Con cada cambio de tamaño se vuelve a repartir el área y a colocar los títulos.</summary>
+        Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
+            MyBase.OnLayout(levent)
+            If _aplicando OrElse _initCount > 0 OrElse _updateCount > 0 Then Exit Sub
+            _aplicando = True
+            Aplicar()
+            _aplicando = False
+        End Sub
+
         ''' <summary>
-        ''' Ancla a la derecha los controles que llegan al borde derecho del diseño y, si son altos
-        ''' (rejillas, memos, paneles), también abajo los que llegan al borde inferior.
+        ''' Reparte el área del contenedor, medida contra el diseño (tamaño y límites de los controles al terminar
+        ''' la inicialización): los controles anchos que llegan al borde derecho se estiran hasta él; los que crecen
+        ''' (todo lo que no es editor de una línea, botón o etiqueta) y sólo tienen debajo controles de alto fijo
+        ''' hasta el borde inferior toman el alto sobrante, y esos controles bajan con ellos.
         ''' </summary>
-        Private Sub Anclar(ByVal items As List(Of BaseLayoutItem))
-            Dim ancho As Integer = ClientSize.Width
-            Dim alto As Integer = ClientSize.Height
-            If ancho <= 0 OrElse alto <= 0 Then Exit Sub
+        Private Sub Ajustar(ByVal items As List(Of BaseLayoutItem))
+            If _disenio.IsEmpty Then Exit Sub
             Const Tolerancia As Integer = 30
+            Dim lista As New List(Of Control)
             For Each item As BaseLayoutItem In items
                 Dim lci As LayoutControlItem = TryCast(item, LayoutControlItem)
-                If lci Is Nothing OrElse lci.Control Is Nothing OrElse lci.Control.Parent IsNot Me Then Continue For
-                Dim c As Control = lci.Control
-                Dim ancla As AnchorStyles = AnchorStyles.Top Or AnchorStyles.Left
-                If ancho - c.Right <= Tolerancia AndAlso c.Width > ancho \ 3 Then ancla = ancla Or AnchorStyles.Right
-                If alto - c.Bottom <= Tolerancia AndAlso c.Height >= 40 Then ancla = ancla Or AnchorStyles.Bottom
-                c.Anchor = ancla
+                If lci Is Nothing OrElse lci.Control Is Nothing OrElse lci.Control.Parent IsNot Me OrElse Not lci.Visible Then Continue For
+                If Not _limites.ContainsKey(lci.Control) Then _limites(lci.Control) = lci.Control.Bounds
+                lista.Add(lci.Control)
+            Next
+            For Each c As Control In lista
+                Dim d As Rectangle = _limites(c)
+                If _disenio.Width - d.Right <= Tolerancia AndAlso d.Width > _disenio.Width \ 3 Then c.Width = Math.Max(0, ClientSize.Width - (_disenio.Width - d.Right) - c.Left)
+            Next
+            For Each c As Control In lista
+                Dim d As Rectangle = _limites(c)
+                Dim debajo As List(Of Control) = lista.FindAll(Function(o) _limites(o).Top >= d.Bottom AndAlso _limites(o).Left < d.Right AndAlso _limites(o).Right > d.Left)
+                If Not Crece(c) OrElse debajo.Exists(AddressOf Crece) OrElse _disenio.Height - debajo.Select(Function(o) _limites(o).Bottom).Concat({d.Bottom}).Max() > Tolerancia Then Continue For
+                c.Height = Math.Max(0, ClientSize.Height - (_disenio.Height - d.Bottom) - c.Top)
+                For Each o As Control In debajo
+                    o.Top = c.Bottom + _limites(o).Top - d.Bottom
+                Next
             Next
         End Sub
+
+        Private Shared Function Crece(ByVal c As Control) As Boolean
+            Return Not (TypeOf c Is ButtonBase OrElse TypeOf c Is Label OrElse (TypeOf c Is DevExpress.XtraEditors.BaseEdit AndAlso Not TypeOf c Is DevExpress.XtraEditors.MemoEdit))
+        End Function
 
         ''' <summary>Crea o actualiza la etiqueta del título de un elemento junto a su control.</summary>
         Private Sub ColocarTitulo(ByVal item As LayoutControlItem, ByVal visible As Boolean)

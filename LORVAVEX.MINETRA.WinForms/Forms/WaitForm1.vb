@@ -18,7 +18,6 @@ Public Class WaitForm1
     ''' Cambia el título de la ventana de espera.
     ''' </summary>
     Public Overrides Sub SetCaption(Caption As String)
-        MyBase.SetCaption(Caption)
         Me.CaptionLabel.Text = Caption
     End Sub
 
@@ -26,7 +25,6 @@ Public Class WaitForm1
     ''' Cambia la descripción de la ventana de espera.
     ''' </summary>
     Public Overrides Sub SetDescription(Description As String)
-        MyBase.SetDescription(Description)
         Me.DescriptionLabel.Text = Description
     End Sub
 

@@ -5,18 +5,13 @@ Namespace DevExpress.Utils.VisualEffects
     Public Enum BadgePaintStyle
         [Default] = 0
         Critical = 1
-        Information = 2
         Question = 3
-        Success = 4
-        Warning = 5
     End Enum
 
     ''' <summary>Zona del elemento destino sobre la que se coloca una insignia.</summary>
     Public Enum TargetElementRegion
         [Default] = 0
-        Control = 1
         Text = 2
-        Glyph = 3
     End Enum
 
     ''' <summary>Propiedades de una insignia (texto, imagen, posición).</summary>
@@ -40,7 +35,6 @@ Namespace DevExpress.Utils.VisualEffects
 
         Public Property TargetElement As Object
         Public Property TargetElementRegion As TargetElementRegion = TargetElementRegion.Default
-        Public Property Visible As Boolean = True
     End Class
 
     ''' <summary>Insignia (contador o aviso) sobre un elemento de destino.</summary>
@@ -49,18 +43,6 @@ Namespace DevExpress.Utils.VisualEffects
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property Properties As New BadgeProperties
-    End Class
-
-    ''' <summary>Elementos decorativos registrados en un AdornerUIManager.</summary>
-    Public Class AdornerElementCollection
-        Inherits System.Collections.ObjectModel.Collection(Of AdornerElement)
-
-        Public Sub AddRange(ByVal elements As AdornerElement())
-            If elements Is Nothing Then Exit Sub
-            For Each element As AdornerElement In elements
-                Add(element)
-            Next
-        End Sub
     End Class
 
     ''' <summary>Gestor de elementos decorativos de un formulario.</summary>
@@ -77,7 +59,6 @@ Namespace DevExpress.Utils.VisualEffects
 
         Public Property Owner As Control
         Public ReadOnly Property BadgeProperties As New BadgeDefaultProperties
-        Public ReadOnly Property Elements As New AdornerElementCollection
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub

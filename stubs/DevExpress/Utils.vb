@@ -18,25 +18,15 @@ Namespace DevExpress.Utils
         Far = 3
     End Enum
 
-    ''' <summary>Alineación vertical de textos e imágenes.</summary>
-    Public Enum VertAlignment
-        [Default] = 0
-        Top = 1
-        Center = 2
-        Bottom = 3
-    End Enum
-
     ''' <summary>Ajuste de línea de un texto.</summary>
     Public Enum WordWrap
         [Default] = 0
         Wrap = 1
-        NoWrap = 2
     End Enum
 
     ''' <summary>Posición de un elemento respecto a otro (p. ej. el título de un elemento de diseño).</summary>
     Public Enum Locations
         [Default] = 0
-        Left = 1
         Top = 2
         Right = 3
         Bottom = 4
@@ -45,8 +35,6 @@ Namespace DevExpress.Utils
     ''' <summary>Punto de anclaje de una sugerencia.</summary>
     Public Enum ToolTipAnchor
         [Default] = 0
-        [Object] = 1
-        Cursor = 2
     End Enum
 
 #End Region
@@ -65,7 +53,6 @@ Namespace DevExpress.Utils
     ''' <summary>Opciones de texto de una apariencia.</summary>
     Public Class TextOptions
         Public Property HAlignment As HorzAlignment = HorzAlignment.Default
-        Public Property VAlignment As VertAlignment = VertAlignment.Default
         Public Property WordWrap As WordWrap = WordWrap.Default
     End Class
 
@@ -128,21 +115,13 @@ Namespace DevExpress.Utils
     <Serializable>
     Public Class ImageCollectionStreamer
         Public ReadOnly Property Images As New List(Of Image)
-        Public ReadOnly Property Keys As New List(Of String)
     End Class
 
-    ''' <summary>Lista de imágenes de un <see cref="ImageCollection"/>, accesible por índice o por nombre.</summary>
+    ''' <summary>Lista de imágenes de un <see cref="ImageCollection"/>, accesible por índice.</summary>
     Public Class ImageCollectionImages
         Implements IEnumerable
 
         Private ReadOnly _imagenes As New List(Of Image)
-        Private ReadOnly _claves As New List(Of String)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _imagenes.Count
-            End Get
-        End Property
 
         ''' <summary>Imagen en la posición indicada; Nothing fuera de rango.</summary>
         Default Public ReadOnly Property Item(ByVal index As Integer) As Image
@@ -152,54 +131,23 @@ Namespace DevExpress.Utils
             End Get
         End Property
 
-        ''' <summary>Imagen con el nombre indicado; Nothing si no existe.</summary>
-        Default Public ReadOnly Property Item(ByVal key As String) As Image
-            Get
-                Return Item(IndexOf(key))
-            End Get
-        End Property
-
-        Public ReadOnly Property Keys As List(Of String)
-            Get
-                Return New List(Of String)(_claves)
-            End Get
-        End Property
-
-        Public Function IndexOf(ByVal key As String) As Integer
-            If key Is Nothing Then Return -1
-            For i As Integer = 0 To _claves.Count - 1
-                If String.Equals(_claves(i), key, StringComparison.OrdinalIgnoreCase) Then Return i
-            Next
-            Return -1
-        End Function
-
-        Public Function Add(ByVal img As Image) As Integer
-            Return Add(img, String.Empty)
-        End Function
-
-        Public Function Add(ByVal img As Image, ByVal key As String) As Integer
+        Public Sub Add(ByVal img As Image)
             _imagenes.Add(img)
-            _claves.Add(If(key, String.Empty))
-            Return _imagenes.Count - 1
-        End Function
+        End Sub
 
         ''' <summary>Inserta una imagen; un índice fuera de rango se ajusta al final de la lista.</summary>
-        Public Sub Insert(ByVal index As Integer, ByVal img As Image, ByVal key As String)
+        Public Sub Insert(ByVal index As Integer, ByVal img As Image)
             If index < 0 Then index = 0
             If index > _imagenes.Count Then index = _imagenes.Count
             _imagenes.Insert(index, img)
-            _claves.Insert(index, If(key, String.Empty))
         End Sub
 
-        ''' <summary>Da nombre a la imagen del índice indicado; si la imagen no existe (recursos vacíos) no hace nada.</summary>
+        ''' <summary>Nombre que el diseñador da a una imagen (nada busca imágenes por nombre).</summary>
         Public Sub SetKeyName(ByVal index As Integer, ByVal key As String)
-            If index < 0 OrElse index >= _claves.Count Then Exit Sub
-            _claves(index) = If(key, String.Empty)
         End Sub
 
         Public Sub Clear()
             _imagenes.Clear()
-            _claves.Clear()
         End Sub
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
@@ -236,26 +184,18 @@ Namespace DevExpress.Utils
                 If value Is Nothing Then Exit Property
                 Images.Clear()
                 For i As Integer = 0 To value.Images.Count - 1
-                    Images.Add(value.Images(i), If(i < value.Keys.Count, value.Keys(i), String.Empty))
+                    Images.Add(value.Images(i))
                 Next
             End Set
         End Property
 
         ''' <summary>Inserta una imagen de los recursos del proyecto; el índice se ajusta al tamaño actual.</summary>
         Public Sub InsertImage(ByVal img As Image, ByVal name As String, ByVal resourceType As Type, ByVal index As Integer)
-            Images.Insert(index, img, name)
+            Images.Insert(index, img)
         End Sub
 
         Public Sub InsertImage(ByVal img As Image, ByVal name As String, ByVal resourceType As Type, ByVal index As Integer, ByVal resourceName As String)
-            Images.Insert(index, img, name)
-        End Sub
-
-        Public Sub AddImage(ByVal img As Image)
-            Images.Add(img)
-        End Sub
-
-        Public Sub AddImage(ByVal img As Image, ByVal name As String)
-            Images.Add(img, name)
+            Images.Insert(index, img)
         End Sub
 
         ''' <summary>Devuelve la imagen de un índice de una colección dada como Object (ImageCollection o ImageList).</summary>
@@ -360,15 +300,8 @@ Namespace DevExpress.Utils
 
     ''' <summary>Atajo de teclado de un botón.</summary>
     Public Class KeyShortcut
-        Public Sub New()
-            Me.New(Keys.None)
-        End Sub
-
         Public Sub New(ByVal key As Keys)
-            Me.Key = key
         End Sub
-
-        Public ReadOnly Property Key As Keys
     End Class
 
     ''' <summary>Argumentos de ratón que permiten marcar el evento como atendido (Handled).</summary>

@@ -89,13 +89,6 @@ Namespace DevExpress.XtraBars.Navigation
         Public Property AllowCollapse As DevExpress.Utils.DefaultBoolean = DevExpress.Utils.DefaultBoolean.Default
         Public Property RegularSize As Size
 
-        ''' <summary>Fila de pestañas.</summary>
-        Public ReadOnly Property TabStrip As ToolStrip
-            Get
-                Return _tabs
-            End Get
-        End Property
-
         ''' <summary>Página visible.</summary>
         Public Property SelectedPage As NavigationPageBase
             Get

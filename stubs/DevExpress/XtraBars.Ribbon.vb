@@ -52,7 +52,6 @@ Namespace DevExpress.XtraBars.Ribbon
 
         Protected Overrides Sub InsertItem(index As Integer, item As RibbonPage)
             MyBase.InsertItem(index, item)
-            item.Ribbon = _ribbon
             AddHandler item.Changed, AddressOf OnPageChanged
             _ribbon.OnPagesChanged()
         End Sub
@@ -60,7 +59,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Protected Overrides Sub RemoveItem(index As Integer)
             Dim page As RibbonPage = Me(index)
             RemoveHandler page.Changed, AddressOf OnPageChanged
-            page.Ribbon = Nothing
             MyBase.RemoveItem(index)
             _ribbon.OnPagesChanged()
         End Sub
@@ -127,9 +125,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Event Changed As EventHandler
 
         Public Property Name As String = String.Empty
-        Public Property Tag As Object
         Public ReadOnly Property Groups As RibbonPageGroupCollection
-        Public Property Ribbon As RibbonControl
 
         Public Property Text As String
             Get
@@ -175,7 +171,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Event Changed As EventHandler
 
         Public Property Name As String = String.Empty
-        Public Property Tag As Object
         Public ReadOnly Property ItemLinks As New BarItemLinkCollection
 
         Public Property Text As String
@@ -242,7 +237,6 @@ Namespace DevExpress.XtraBars.Ribbon
     ''' <summary>Barra de acceso rápido de la cinta.</summary>
     Public Class RibbonQuickAccessToolbar
         Public Property ShowCustomizeItem As Boolean = True
-        Public ReadOnly Property ItemLinks As New BarItemLinkCollection
     End Class
 
     ''' <summary>Cuadro de búsqueda de la cinta (sólo valores del diseñador).</summary>
@@ -274,7 +268,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Private _appMenu As Object
         Private _statusBar As RibbonStatusBar
         Private _initCount As Integer
-        Private _pending As Boolean
         Private _queued As Boolean
 
         Public Sub New()
@@ -376,7 +369,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Sub EndInit() Implements ISupportInitialize.EndInit
             If _initCount > 0 Then _initCount -= 1
             If _initCount = 0 Then
-                _pending = False
                 Rebuild()
             End If
         End Sub
@@ -400,10 +392,7 @@ Namespace DevExpress.XtraBars.Ribbon
 
         ''' <summary>Pide reconstruir la cinta; se hace una sola vez, después del evento en curso.</summary>
         Friend Sub RequestRebuild()
-            If _initCount > 0 OrElse Not IsHandleCreated OrElse IsDisposed Then
-                _pending = True
-                Exit Sub
-            End If
+            If _initCount > 0 OrElse Not IsHandleCreated OrElse IsDisposed Then Exit Sub
             If _queued Then Exit Sub
             _queued = True
             BeginInvoke(New MethodInvoker(Sub()
@@ -414,7 +403,6 @@ Namespace DevExpress.XtraBars.Ribbon
 
         Protected Overrides Sub OnHandleCreated(e As EventArgs)
             MyBase.OnHandleCreated(e)
-            _pending = False
             Rebuild()
         End Sub
 

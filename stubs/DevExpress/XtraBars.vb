@@ -7,7 +7,6 @@ Namespace DevExpress.XtraBars
     Public Enum BarItemVisibility
         Always = 0
         Never = 1
-        OnlyInCustomizing = 2
         OnlyInRuntime = 3
     End Enum
 
@@ -21,38 +20,22 @@ Namespace DevExpress.XtraBars
     ''' <summary>Forma de pintar un elemento (texto, imagen o ambos).</summary>
     Public Enum BarItemPaintStyle
         Standard = 0
-        Caption = 1
-        CaptionInMenu = 2
-        CaptionGlyph = 3
     End Enum
 
     ''' <summary>Valores de un vínculo que el usuario redefinió respecto a su elemento.</summary>
     <Flags>
     Public Enum BarLinkUserDefines
         None = 0
-        PaintStyle = 1
-        Caption = 2
-        Glyph = 4
-        Width = 8
         KeyTip = 16
-        Visible = 32
     End Enum
 
 #End Region
 
 #Region "Eventos"
 
-    ''' <summary>Argumentos de ItemClick: el elemento pulsado y el vínculo por el que se pulsó.</summary>
+    ''' <summary>Argumentos de ItemClick.</summary>
     Public Class ItemClickEventArgs
         Inherits EventArgs
-
-        Public Sub New(ByVal item As BarItem, ByVal link As BarItemLink)
-            Me.Item = item
-            Me.Link = link
-        End Sub
-
-        Public ReadOnly Property Item As BarItem
-        Public ReadOnly Property Link As BarItemLink
     End Class
 
     Public Delegate Sub ItemClickEventHandler(ByVal sender As Object, ByVal e As ItemClickEventArgs)
@@ -97,7 +80,6 @@ Namespace DevExpress.XtraBars
         Public Property Name As String = String.Empty
         Public Property Id As Integer
         Public Property Description As String = String.Empty
-        Public Property Tag As Object
         Public Property SuperTip As DevExpress.Utils.SuperToolTip
         Public ReadOnly Property ImageOptions As New BarItemImageOptions
 
@@ -162,13 +144,8 @@ Namespace DevExpress.XtraBars
 
         ''' <summary>Simula un clic: lanza ItemClick si el elemento está habilitado.</summary>
         Public Sub PerformClick()
-            PerformClick(Nothing)
-        End Sub
-
-        ''' <summary>Simula un clic desde el vínculo indicado.</summary>
-        Public Sub PerformClick(ByVal link As BarItemLink)
             If Not _enabled Then Exit Sub
-            OnItemClick(New ItemClickEventArgs(Me, link))
+            OnItemClick(New ItemClickEventArgs())
         End Sub
 
         Protected Overridable Sub OnItemClick(ByVal e As ItemClickEventArgs)
@@ -285,8 +262,6 @@ Namespace DevExpress.XtraBars
         Public Property KeyTip As String = String.Empty
         Public Property BeginGroup As Boolean
         Public Property Visible As Boolean = True
-        Public Property Width As Integer
-        Public Property PaintStyle As BarItemPaintStyle = BarItemPaintStyle.Standard
         Public ReadOnly Property ImageOptions As New BarItemImageOptions
 
         ''' <summary>Imagen grande del vínculo: la propia si tiene índice, si no la del elemento.</summary>
@@ -301,7 +276,7 @@ Namespace DevExpress.XtraBars
 
         ''' <summary>Simula un clic sobre el vínculo.</summary>
         Public Sub PerformClick()
-            _item.PerformClick(Me)
+            _item.PerformClick()
         End Sub
 
         ''' <summary>True cuando el vínculo y su elemento se muestran.</summary>
@@ -352,12 +327,6 @@ Namespace DevExpress.XtraBars
             Return Insert(_links.Count, item)
         End Function
 
-        Public Function Add(ByVal item As BarItem, ByVal beginGroup As Boolean) As BarItemLink
-            Dim link As BarItemLink = Add(item)
-            link.BeginGroup = beginGroup
-            Return link
-        End Function
-
         ''' <summary>Inserta un vínculo al elemento delante del vínculo <paramref name="beforeLink"/> (al final si no está).</summary>
         Public Function Insert(ByVal beforeLink As BarItemLink, ByVal item As BarItem) As BarItemLink
             Dim index As Integer = _links.IndexOf(beforeLink)
@@ -374,25 +343,6 @@ Namespace DevExpress.XtraBars
             AddHandler item.Changed, AddressOf OnItemChanged
             OnChanged()
             Return link
-        End Function
-
-        Public Sub Remove(ByVal link As BarItemLink)
-            If _links.Remove(link) Then
-                RemoveHandler link.Item.Changed, AddressOf OnItemChanged
-                OnChanged()
-            End If
-        End Sub
-
-        Public Sub Clear()
-            For Each link As BarItemLink In _links
-                RemoveHandler link.Item.Changed, AddressOf OnItemChanged
-            Next
-            _links.Clear()
-            OnChanged()
-        End Sub
-
-        Public Function IndexOf(ByVal link As BarItemLink) As Integer
-            Return _links.IndexOf(link)
         End Function
 
         Private Sub OnItemChanged(sender As Object, e As EventArgs)
@@ -430,36 +380,24 @@ Namespace DevExpress.XtraBars
                        ByVal width As Integer, ByVal userGlyph As Image, ByVal paintStyle As BarItemPaintStyle,
                        ByVal userCaption As String, ByVal userDescription As String)
             Me.New(item, beginGroup)
-            Me.UserDefine = userDefine
             Me.KeyTip = keyTip
-            Me.MostRecentlyUsed = mostRecentlyUsed
             Me.Visible = visible
-            Me.Width = width
             Me.UserGlyph = userGlyph
-            Me.PaintStyle = paintStyle
             Me.UserCaption = userCaption
-            Me.UserDescription = userDescription
         End Sub
 
         Public Property Item As BarItem
-        Public Property UserDefine As BarLinkUserDefines
         Public Property KeyTip As String = String.Empty
         Public Property BeginGroup As Boolean
-        Public Property MostRecentlyUsed As Boolean
         Public Property Visible As Boolean
-        Public Property Width As Integer
         Public Property UserGlyph As Image
-        Public Property PaintStyle As BarItemPaintStyle
         Public Property UserCaption As String = String.Empty
-        Public Property UserDescription As String = String.Empty
 
         ''' <summary>Crea el vínculo en <paramref name="links"/> con los valores guardados.</summary>
         Public Function CreateLink(ByVal links As BarItemLinkCollection) As BarItemLink
             Dim link As BarItemLink = links.Add(Item)
             link.BeginGroup = BeginGroup
             link.Visible = Visible
-            link.Width = Width
-            link.PaintStyle = PaintStyle
             If Not String.IsNullOrEmpty(KeyTip) Then link.KeyTip = KeyTip
             If Not String.IsNullOrEmpty(UserCaption) Then link.Caption = UserCaption
             If UserGlyph IsNot Nothing Then link.ImageOptions.Image = UserGlyph

@@ -47,7 +47,6 @@ Namespace DevExpress.XtraEditors
         [Default] = 0
         None
         Horizontal
-        Vertical
     End Enum
 
     ''' <summary>Label whose Appearance (font, colour, word wrap) is applied when it is created.</summary>

@@ -7,18 +7,7 @@ Namespace DevExpress.XtraEditors
     ''' <summary>Position of a button image against its text (stored only).</summary>
     Public Enum ImageAlignToText
         None = 0
-        LeftTop
         LeftCenter
-        LeftBottom
-        RightTop
-        RightCenter
-        RightBottom
-        TopLeft
-        TopCenter
-        TopRight
-        BottomLeft
-        BottomCenter
-        BottomRight
     End Enum
 
 End Namespace
@@ -28,13 +17,7 @@ Namespace DevExpress.XtraEditors.Mask
     ''' <summary>Kind of input mask (stored only).</summary>
     Public Enum MaskType
         None = 0
-        DateTime
-        DateTimeAdvancingCaret
-        Numeric
-        RegEx
-        Regular
         Simple
-        Custom
     End Enum
 
     ''' <summary>Mask settings of a text editor.</summary>
@@ -50,64 +33,20 @@ Namespace DevExpress.XtraEditors.Controls
 #Region "Enums"
     Public Enum ButtonPredefines
         Glyph = 0
-        Close
-        Right
-        Left
-        Up
-        Down
         Ellipsis
         Combo
-        Undo
-        Redo
-        Plus
-        Minus
-        OK
-        Delete
-        DropDown
-        Search
-        Clear
-        Separator
-        SpinUp
-        SpinDown
-        SpinRight
-        SpinLeft
     End Enum
 
     Public Enum BorderStyles
         [Default] = 0
-        NoBorder
         Simple
-        Flat
-        HotFlat
-        UltraFlat
-        Style3D
-        Office2003
-        Popup
     End Enum
 
     Public Enum CheckStyles
         Standard = 0
-        Radio
-        UserDefined
-        Style1
-        Style2
-        Style3
-        Style4
-        Style5
-        Style6
-        Style7
-        Style8
-        Style9
-        Style10
-        Style11
-        Style12
-        Style13
-        Style14
-        Style15
-        Style16
-        Style17
-        Style18
-        Style19
+        UserDefined = 2
+        Style14 = 16
+        Style16 = 18
     End Enum
 
     Public Enum ProgressViewStyle
@@ -118,7 +57,6 @@ Namespace DevExpress.XtraEditors.Controls
     Public Enum TextEditStyles
         Standard = 0
         DisableTextEditor
-        HideTextEditor
     End Enum
 #End Region
 
@@ -303,21 +241,9 @@ Namespace DevExpress.XtraEditors.Controls
         End Sub
     End Class
 
-    ''' <summary>Column of a lookup editor's drop-down (field name and caption).</summary>
+    ''' <summary>Column of a lookup editor's drop-down (the designer's field name and caption; the drop-down here shows the display member only).</summary>
     Public Class LookUpColumnInfo
-        Public Property FieldName As String
-        Public Property Caption As String
-
-        Public Sub New()
-        End Sub
-
         Public Sub New(fieldName As String, caption As String)
-            Me.FieldName = fieldName
-            Me.Caption = caption
-        End Sub
-
-        Public Sub New(fieldName As String)
-            Me.New(fieldName, fieldName)
         End Sub
     End Class
 

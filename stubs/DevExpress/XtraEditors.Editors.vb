@@ -106,12 +106,6 @@ Namespace DevExpress.XtraEditors
             Return MyBase.Focus()
         End Function
 
-        Public Shadows ReadOnly Property Focused As Boolean
-            Get
-                Return ContainsFocus
-            End Get
-        End Property
-
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
             _initCount += 1
         End Sub
@@ -288,11 +282,7 @@ Namespace DevExpress.XtraEditors
         Private Shared Function ButtonCaption(eb As EditorButton) As String
             If Not String.IsNullOrEmpty(eb.Caption) Then Return eb.Caption
             Select Case eb.Kind
-                Case ButtonPredefines.Combo, ButtonPredefines.DropDown, ButtonPredefines.Down : Return "v"
-                Case ButtonPredefines.Delete, ButtonPredefines.Close, ButtonPredefines.Clear : Return "x"
-                Case ButtonPredefines.Plus : Return "+"
-                Case ButtonPredefines.Minus : Return "-"
-                Case ButtonPredefines.OK : Return "ok"
+                Case ButtonPredefines.Combo : Return "v"
                 Case ButtonPredefines.Glyph : Return "*"
                 Case Else : Return "..."
             End Select
@@ -567,15 +557,6 @@ Namespace DevExpress.XtraEditors
             Set(value As Integer)
                 If value >= Combo.Items.Count Then value = -1
                 Combo.SelectedIndex = value
-            End Set
-        End Property
-
-        Public Property SelectedItem As Object
-            Get
-                Return Combo.SelectedItem
-            End Get
-            Set(value As Object)
-                SelectedIndex = IndexOfItem(value)
             End Set
         End Property
 

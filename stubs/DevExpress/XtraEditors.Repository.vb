@@ -48,14 +48,6 @@ Namespace DevExpress.XtraEditors.Repository
             If _initCount = 0 Then OnPropertiesChanged()
         End Sub
 
-        Public Sub BeginUpdate()
-            BeginInit()
-        End Sub
-
-        Public Sub EndUpdate()
-            EndInit()
-        End Sub
-
         ''' <summary>Tells the owner to re-apply the settings (skipped while inside BeginInit/EndInit).</summary>
         Protected Sub OnPropertiesChanged()
             If _initCount = 0 Then RaiseEvent PropertiesChanged(Me, EventArgs.Empty)

@@ -10,44 +10,24 @@ Namespace DevExpress.XtraGrid
     Public Enum ColumnSortMode
         [Default] = 0
         Value
-        DisplayText
-        Custom
     End Enum
 
 #Region "Summaries"
-    ''' <summary>Footer/group summary definition (stored only).</summary>
+    ''' <summary>Footer/group summary definition (the designer's values; not shown here).</summary>
     Public MustInherit Class GridSummaryItem
-        Public Property SummaryType As SummaryItemType
-        Public Property FieldName As String
-        Public Property DisplayFormat As String
     End Class
 
     Public Class GridColumnSummaryItem
         Inherits GridSummaryItem
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(summaryType As SummaryItemType, fieldName As String, displayFormat As String)
-            Me.SummaryType = summaryType
-            Me.FieldName = fieldName
-            Me.DisplayFormat = displayFormat
         End Sub
     End Class
 
     Public Class GridGroupSummaryItem
         Inherits GridSummaryItem
 
-        Public Property ShowInGroupColumnFooter As Columns.GridColumn
-
-        Public Sub New()
-        End Sub
-
         Public Sub New(summaryType As SummaryItemType, fieldName As String, showInGroupColumnFooter As Columns.GridColumn, displayFormat As String)
-            Me.SummaryType = summaryType
-            Me.FieldName = fieldName
-            Me.ShowInGroupColumnFooter = showInGroupColumnFooter
-            Me.DisplayFormat = displayFormat
         End Sub
     End Class
 
@@ -210,20 +190,6 @@ Namespace DevExpress.XtraGrid.Columns
                 Add(c)
             Next
         End Sub
-
-        ''' <summary>Column by field name (case-insensitive), or Nothing.</summary>
-        Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
-            Get
-                Return ColumnByFieldName(fieldName)
-            End Get
-        End Property
-
-        Public Function ColumnByFieldName(fieldName As String) As GridColumn
-            For Each c As GridColumn In Me
-                If String.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
-            Next
-            Return Nothing
-        End Function
 
         Protected Overrides Sub InsertItem(index As Integer, item As GridColumn)
             MyBase.InsertItem(index, item)

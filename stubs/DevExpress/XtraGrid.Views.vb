@@ -83,9 +83,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Get
         End Property
 
-        ''' <summary>Re-reads the data source: filter, sort and the shown rows.</summary>
-        Public MustOverride Sub RefreshData()
-
         Friend MustOverride Sub OnDataSourceChanged()
 
         Friend Overridable Sub OnColumnsChanged()
@@ -212,7 +209,8 @@ Namespace DevExpress.XtraGrid.Views.Base
             Next
         End Sub
 
-        Public Overrides Sub RefreshData()
+        ''' <summary>Re-reads the data source: filter, sort and the shown rows.</summary>
+        Public Sub RefreshData()
             If _list Is Nothing AndAlso DataSource IsNot Nothing Then
                 OnDataSourceChanged()
                 Return
@@ -511,7 +509,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             Else
                 _selected.Remove(listIndex)
             End If
-            RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs(If(selected, CollectionChangeAction.Add, CollectionChangeAction.Remove), rowHandle))
+            RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs())
             If IsShown Then GridControl.OnViewDataChanged(False)
         End Sub
 
@@ -633,7 +631,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
 #Region "Enums and options"
     Public Enum GridMultiSelectMode
         RowSelect = 0
-        CellSelect
         CheckBoxRowSelect
     End Enum
 
@@ -753,12 +750,9 @@ Namespace DevExpress.XtraGrid.Views.Grid
     Public Class RowClickEventArgs
         Inherits DXMouseEventArgs
 
-        Public Sub New(e As MouseEventArgs, rowHandle As Integer)
+        Public Sub New(e As MouseEventArgs)
             MyBase.New(e.Button, e.Clicks, e.X, e.Y, e.Delta)
-            Me.RowHandle = rowHandle
         End Sub
-
-        Public ReadOnly Property RowHandle As Integer
     End Class
 
     Public Delegate Sub RowClickEventHandler(sender As Object, e As RowClickEventArgs)
@@ -883,8 +877,6 @@ Namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         Public Property Column As GridColumn
         Public Property InRow As Boolean
         Public Property InRowCell As Boolean
-        Public Property InColumn As Boolean
-        Public Property HitPoint As Point
         ''' <summary>The point is on the row-selection check box.</summary>
         Friend Property InSelector As Boolean
 

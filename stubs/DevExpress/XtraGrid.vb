@@ -16,7 +16,6 @@ Namespace DevExpress.XtraGrid
     Public Class GridLevelNode
         Public Property LevelTemplate As BaseView
         Public Property RelationName As String = ""
-        Public ReadOnly Property Nodes As New GridLevelNodeCollection
     End Class
 
     Public Class GridLevelNodeCollection
@@ -57,7 +56,6 @@ Namespace DevExpress.XtraGrid
         Inherits Control
         Implements ISupportInitialize
 
-        Public Const InvalidRowHandle As Integer = ColumnView.InvalidRowHandle
         Private Const SelectorColumnName As String = "__selector"
 
         Private _dataSource As Object
@@ -280,7 +278,7 @@ Namespace DevExpress.XtraGrid
 #Region "Hit test and mouse"
         ''' <summary>Hit test for a point in this control's client coordinates.</summary>
         Friend Function CalcHitInfo(pt As Point) As GridHitInfo
-            Dim info As New GridHitInfo With {.HitPoint = pt}
+            Dim info As New GridHitInfo
             Dim local As New Point(pt.X - _grid.Left, pt.Y - _grid.Top)
             Dim hit As DataGridView.HitTestInfo = _grid.HitTest(local.X, local.Y)
             Dim col As DataGridViewColumn = If(hit.ColumnIndex >= 0 AndAlso hit.ColumnIndex < _grid.Columns.Count, _grid.Columns(hit.ColumnIndex), Nothing)
@@ -296,8 +294,6 @@ Namespace DevExpress.XtraGrid
                 Case DataGridViewHitTestType.RowHeader
                     info.InRow = True
                     info.RowHandle = hit.RowIndex
-                Case DataGridViewHitTestType.ColumnHeader
-                    info.InColumn = True
             End Select
             Return info
         End Function
@@ -342,7 +338,7 @@ Namespace DevExpress.XtraGrid
             Dim pt As New Point(e.X + _grid.Left, e.Y + _grid.Top)
             Dim info As GridHitInfo = v.CalcHitInfo(pt)
             If info.InRow AndAlso info.RowHandle >= 0 Then
-                v.RaiseRowClick(New RowClickEventArgs(New MouseEventArgs(e.Button, e.Clicks, pt.X, pt.Y, e.Delta), info.RowHandle))
+                v.RaiseRowClick(New RowClickEventArgs(New MouseEventArgs(e.Button, e.Clicks, pt.X, pt.Y, e.Delta)))
             End If
         End Sub
 

@@ -1,12 +1,9 @@
 ' Stand-in for DevExpress.XtraSplashScreen and DevExpress.XtraWaitForm (wait form shown by a splash-screen manager): plain System.Windows.Forms underneath.
 Namespace DevExpress.XtraWaitForm
 
-    ''' <summary>Ventana de espera: formulario sin bordes con título y descripción.</summary>
+    ''' <summary>Ventana de espera: formulario sin bordes; la derivada muestra título y descripción.</summary>
     Public Class WaitForm
         Inherits DevExpress.XtraEditors.XtraForm
-
-        Private _caption As String = String.Empty
-        Private _description As String = String.Empty
 
         Public Sub New()
             FormBorderStyle = FormBorderStyle.None
@@ -14,24 +11,10 @@ Namespace DevExpress.XtraWaitForm
             StartPosition = FormStartPosition.CenterScreen
         End Sub
 
-        Public ReadOnly Property Caption As String
-            Get
-                Return _caption
-            End Get
-        End Property
-
-        Public ReadOnly Property Description As String
-            Get
-                Return _description
-            End Get
-        End Property
-
         Public Overridable Sub SetCaption(ByVal caption As String)
-            _caption = If(caption, String.Empty)
         End Sub
 
         Public Overridable Sub SetDescription(ByVal description As String)
-            _description = If(description, String.Empty)
         End Sub
     End Class
 
@@ -64,13 +47,6 @@ Namespace DevExpress.XtraSplashScreen
         Public ReadOnly Property IsSplashFormVisible As Boolean
             Get
                 Return _form IsNot Nothing AndAlso Not _form.IsDisposed AndAlso _form.Visible
-            End Get
-        End Property
-
-        ''' <summary>Ventana de espera abierta (Nothing si no hay).</summary>
-        Public ReadOnly Property WaitForm As Form
-            Get
-                Return _form
             End Get
         End Property
 

@@ -32,16 +32,6 @@ Namespace DevExpress.XtraTreeList.Columns
             Next
         End Sub
 
-        ''' <summary>Column by field name (case-insensitive), or Nothing.</summary>
-        Default Public Overloads ReadOnly Property Item(fieldName As String) As TreeListColumn
-            Get
-                For Each c As TreeListColumn In Me
-                    If String.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase) Then Return c
-                Next
-                Return Nothing
-            End Get
-        End Property
-
         Protected Overrides Sub InsertItem(index As Integer, item As TreeListColumn)
             MyBase.InsertItem(index, item)
             _owner.RefreshDataSource()
@@ -60,7 +50,7 @@ Namespace DevExpress.XtraTreeList.Nodes
             Me.TreeList = treeList
             Me.Record = record
             ParentNode = parent
-            Nodes = New TreeListNodes(treeList, Me)
+            Nodes = New TreeListNodes()
             ViewNode = New TreeNode With {.Tag = Me}
         End Sub
 
@@ -101,14 +91,6 @@ Namespace DevExpress.XtraTreeList.Nodes
 
     Public Class TreeListNodes
         Inherits Collection(Of TreeListNode)
-
-        Friend Sub New(treeList As TreeList, parent As TreeListNode)
-            Me.TreeList = treeList
-            ParentNode = parent
-        End Sub
-
-        Public ReadOnly Property TreeList As TreeList
-        Public ReadOnly Property ParentNode As TreeListNode
     End Class
 
 End Namespace
@@ -138,7 +120,7 @@ Namespace DevExpress.XtraTreeList
 
         Public Sub New()
             Columns = New TreeListColumnCollection(Me)
-            Nodes = New TreeListNodes(Me, Nothing)
+            Nodes = New TreeListNodes()
             _view = New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False, .FullRowSelect = True}
             AddHandler _view.MouseDoubleClick, Sub(s, e) OnMouseDoubleClick(e)
             AddHandler _view.MouseDown, AddressOf View_MouseDown
@@ -312,10 +294,6 @@ Namespace DevExpress.XtraTreeList
             If hit IsNot Nothing Then _view.SelectedNode = hit
             OnMouseDown(e)
         End Sub
-
-        Public Shadows Function Focus() As Boolean
-            Return _view.Focus()
-        End Function
     End Class
 
 End Namespace

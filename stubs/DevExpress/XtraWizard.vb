@@ -26,42 +26,25 @@ Namespace DevExpress.XtraWizard
     Public Class WizardPageChangingEventArgs
         Inherits EventArgs
 
-        Public Sub New(ByVal prevPage As BaseWizardPage, ByVal page As BaseWizardPage, ByVal direction As Direction)
+        Public Sub New(ByVal prevPage As BaseWizardPage, ByVal page As BaseWizardPage)
             Me.PrevPage = prevPage
             Me.Page = page
-            Me.Direction = direction
         End Sub
 
         Public ReadOnly Property PrevPage As BaseWizardPage
         Public Property Page As BaseWizardPage
-        Public ReadOnly Property Direction As Direction
         Public Property Cancel As Boolean
     End Class
 
     ''' <summary>Argumentos de SelectedPageChanged.</summary>
     Public Class WizardPageChangedEventArgs
         Inherits EventArgs
-
-        Public Sub New(ByVal prevPage As BaseWizardPage, ByVal page As BaseWizardPage, ByVal direction As Direction)
-            Me.PrevPage = prevPage
-            Me.Page = page
-            Me.Direction = direction
-        End Sub
-
-        Public ReadOnly Property PrevPage As BaseWizardPage
-        Public ReadOnly Property Page As BaseWizardPage
-        Public ReadOnly Property Direction As Direction
     End Class
 
     ''' <summary>Argumentos de NextClick/PrevClick: Handled = True anula la navegación del botón.</summary>
     Public Class WizardCommandButtonClickEventArgs
         Inherits EventArgs
 
-        Public Sub New(ByVal page As BaseWizardPage)
-            Me.Page = page
-        End Sub
-
-        Public ReadOnly Property Page As BaseWizardPage
         Public Property Handled As Boolean
     End Class
 
@@ -117,13 +100,6 @@ Namespace DevExpress.XtraWizard
                 _allowCancel = value
                 OnPageChanged()
             End Set
-        End Property
-
-        ''' <summary>Asistente que contiene la página.</summary>
-        Public ReadOnly Property Owner As WizardControl
-            Get
-                Return TryCast(Parent, WizardControl)
-            End Get
         End Property
 
         Protected Overrides Sub OnTextChanged(e As EventArgs)
@@ -377,15 +353,6 @@ Namespace DevExpress.XtraWizard
             End Set
         End Property
 
-        Public Property SelectedPageIndex As Integer
-            Get
-                Return _pages.IndexOf(_selectedPage)
-            End Get
-            Set(value As Integer)
-                If value >= 0 AndAlso value < _pages.Count Then SelectedPage = _pages(value)
-            End Set
-        End Property
-
         ''' <summary>Botones de navegación (para pruebas y accesibilidad).</summary>
         Public ReadOnly Property NextButton As Button
             Get
@@ -435,7 +402,7 @@ Namespace DevExpress.XtraWizard
             Dim miGeneracion As Integer = _generacion
             Dim anterior As BaseWizardPage = _selectedPage
 
-            Dim cambiando As New WizardPageChangingEventArgs(anterior, destino, sentido)
+            Dim cambiando As New WizardPageChangingEventArgs(anterior, destino)
             RaiseEvent SelectedPageChanging(Me, cambiando)
             If miGeneracion <> _generacion Then Return False
             If cambiando.Cancel OrElse cambiando.Page Is Nothing OrElse Not _pages.Contains(cambiando.Page) Then Return False
@@ -455,7 +422,7 @@ Namespace DevExpress.XtraWizard
 
             _selectedPage = destino
             ActualizarVista()
-            RaiseEvent SelectedPageChanged(Me, New WizardPageChangedEventArgs(anterior, destino, sentido))
+            RaiseEvent SelectedPageChanged(Me, New WizardPageChangedEventArgs())
             If miGeneracion <> _generacion Then Return True
             destino.RaisePageInit()
             Return True
@@ -478,7 +445,7 @@ Namespace DevExpress.XtraWizard
                 Finalizar()
                 Exit Sub
             End If
-            Dim clic As New WizardCommandButtonClickEventArgs(_selectedPage)
+            Dim clic As New WizardCommandButtonClickEventArgs()
             RaiseEvent NextClick(Me, clic)
             If clic.Handled Then Exit Sub
             Dim generacion As Integer = _generacion
@@ -493,7 +460,7 @@ Namespace DevExpress.XtraWizard
             If _selectedPage Is Nothing OrElse Not _selectedPage.AllowBack Then Exit Sub
             Dim anterior As BaseWizardPage = PaginaVecina(-1)
             If anterior Is Nothing Then Exit Sub
-            Dim clic As New WizardCommandButtonClickEventArgs(_selectedPage)
+            Dim clic As New WizardCommandButtonClickEventArgs()
             RaiseEvent PrevClick(Me, clic)
             If clic.Handled Then Exit Sub
             Dim generacion As Integer = _generacion

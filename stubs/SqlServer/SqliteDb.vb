@@ -173,7 +173,6 @@ Friend Class SqliteDb
     Private Shared ReadOnly _collation As New CollationCallback(AddressOf CompareCiAs)
     Private Shared ReadOnly _plus As New ScalarCallback(AddressOf Plus)
     Private Shared ReadOnly _compare As Globalization.CompareInfo = Globalization.CultureInfo.InvariantCulture.CompareInfo
-    Public ReadOnly Property FilePath As String
     ''' <summary>Con la variable de entorno SQLSTANDIN_LOG=1 se escribe en stderr cada sentencia enviada a SQLite.</summary>
     Private Shared ReadOnly _log As Boolean = Environment.GetEnvironmentVariable("SQLSTANDIN_LOG") = "1"
 #End Region
@@ -181,7 +180,6 @@ Friend Class SqliteDb
 #Region "Constructor"
     ''' <summary>Abre (o crea) el archivo de base de datos.</summary>
     Public Sub New(path As String)
-        FilePath = path
         Dim nombre = Encoding.UTF8.GetBytes(path & ChrW(0))
         Dim rc = sqlite3_open_v2(nombre, _db, &H2 Or &H4, IntPtr.Zero)
         If rc <> SQLITE_OK Then Throw New Exception($"SqliteDb: cannot open {path} ({rc})")

@@ -23,7 +23,6 @@ Friend Class SesionSql
     Private _scopeIdentity As Object
     Private _rowCount As Long
     Private _tranCount As Integer
-    Private _noCount As Boolean
     Public ReadOnly Property Database As String
     Private Shared ReadOnly _fechaIso As New Text.RegularExpressions.Regex("^\d{4}-\d{2}-\d{2} \d{2}:\d{2}:\d{2}\.\d{3}$")
 #End Region
@@ -49,29 +48,6 @@ Friend Class SesionSql
         _scopeIdentity = Nothing
         _rowCount = 0
         _tranCount = 0
-        _noCount = False
-    End Sub
-
-    ''' <summary>Descriptor de la transacción del cliente (SqlTransaction).</summary>
-    Public Property TransactionId As Long
-
-    ''' <summary>TM_BEGIN_XACT: abre una transacción de SQLite.</summary>
-    Public Sub BeginClientTransaction()
-        If _tranCount = 0 Then _db.Execute("BEGIN IMMEDIATE")
-        _tranCount += 1
-        TransactionId += 1
-    End Sub
-
-    ''' <summary>TM_COMMIT_XACT / TM_ROLLBACK_XACT.</summary>
-    Public Sub EndClientTransaction(confirmar As Boolean)
-        If _tranCount = 0 Then Throw New SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.")
-        If confirmar Then
-            _tranCount -= 1
-            If _tranCount = 0 Then _db.Execute("COMMIT")
-        Else
-            _db.Execute("ROLLBACK")
-            _tranCount = 0
-        End If
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -214,17 +190,6 @@ Friend Class SesionSql
                 _db.Execute($"DROP TABLE {If(dt.IsIfExists, "IF EXISTS ", "")}{Traductor.Quote(o.BaseIdentifier.Value)}")
             Next
             w.Done(0, 0, False)
-        ElseIf TypeOf st Is TruncateTableStatement Then
-            Dim nombre = DirectCast(st, TruncateTableStatement).TableName.BaseIdentifier.Value
-            _db.Execute($"DELETE FROM {Traductor.Quote(nombre)}")
-            If Not nombre.StartsWith("#") AndAlso TieneIdentidad(nombre) Then
-                _db.Query("DELETE FROM main.sqlite_sequence WHERE name = @t COLLATE NOCASE", New Dictionary(Of String, Object) From {{"@t", nombre}})
-            End If
-            w.Done(0, 0, False)
-        ElseIf TypeOf st Is CreateIndexStatement Then
-            Dim ci = DirectCast(st, CreateIndexStatement)
-            Dim cols = String.Join(",", ci.Columns.Select(Function(c) Traductor.Quote(c.Column.MultiPartIdentifier.Identifiers.Last().Value)))
-            _db.Execute($"CREATE {If(ci.Unique, "UNIQUE ", "")}INDEX IF NOT EXISTS {Traductor.Quote(ci.Name.Value)} ON {Traductor.Quote(ci.OnName.BaseIdentifier.Value)} ({cols})")
         ElseIf TypeOf st Is CreateDatabaseStatement Then
             _server.Catalog.CreateDatabase(DirectCast(st, CreateDatabaseStatement).DatabaseName.Value)
             w.Done(0, 0, False)
@@ -262,22 +227,8 @@ Friend Class SesionSql
                 destino.CopyFrom(archivo)
             End Using
             w.Done(0, 0, False)
-        ElseIf TypeOf st Is AlterDatabaseStatement Then
-            ' ALTER DATABASE ... SET SINGLE_USER WITH ROLLBACK IMMEDIATE and the like: nothing to do on SQLite
-        ElseIf TypeOf st Is UseStatement Then
-            Dim nombre = DirectCast(st, UseStatement).DatabaseName.Value
-            Dim real = _server.Catalog.FindDatabase(nombre)
-            If real Is Nothing Then Throw New SqlError(911, $"Database '{nombre}' does not exist. Make sure that the name is entered correctly.")
-            Dim anterior = Database
-            _db.Dispose()
-            _Database = real
-            _db = New SqliteDb(_server.Catalog.FilePath(real))
-            w.EnvChange(1, real, anterior)
-        ElseIf TypeOf st Is PredicateSetStatement Then
-            Dim ps = DirectCast(st, PredicateSetStatement)
-            If (ps.Options And SetOptions.NoCount) <> 0 Then _noCount = ps.IsOn
-        ElseIf TypeOf st Is SetIdentityInsertStatement OrElse TypeOf st Is PrintStatement OrElse st.GetType().Name.StartsWith("Set") Then
-            ' SQLite accepts explicit values in an INTEGER PRIMARY KEY column; the other SET options change nothing here
+        ElseIf TypeOf st Is SetIdentityInsertStatement Then
+            ' SQLite accepts explicit values in an INTEGER PRIMARY KEY column
         Else
             Throw New SqlError(50000, $"The SQL Server stand-in does not support the statement {st.GetType().Name}.")
         End If
@@ -304,7 +255,7 @@ Friend Class SesionSql
                 Next
             End If
             _rowCount = raw.Rows.Count
-            w.Done(TdsWriter.CMD_SELECT, _rowCount, Not _noCount)
+            w.Done(TdsWriter.CMD_SELECT, _rowCount, True)
             Return
         End If
         If st.Into IsNot Nothing Then
@@ -312,13 +263,13 @@ Friend Class SesionSql
             Dim rs = RunQuery(tr.Part(st), st.QueryExpression, tr)
             CreateTableFrom(st.Into.BaseIdentifier.Value, rs)
             _rowCount = rs.Rows.Count
-            w.Done(TdsWriter.CMD_SELECT, _rowCount, Not _noCount)
+            w.Done(TdsWriter.CMD_SELECT, _rowCount, True)
             Return
         End If
         Dim res = RunQuery(tr.Part(st), st.QueryExpression, tr)
         w.ResultSet(res)
         _rowCount = res.Rows.Count
-        w.Done(TdsWriter.CMD_SELECT, _rowCount, Not _noCount)
+        w.Done(TdsWriter.CMD_SELECT, _rowCount, True)
     End Sub
 
     ''' <summary>INSERT/UPDATE/DELETE: DONE con las filas afectadas; @@IDENTITY tras un INSERT en una tabla con identidad.</summary>
@@ -339,7 +290,7 @@ Friend Class SesionSql
             cmd = TdsWriter.CMD_DELETE
         End If
         _rowCount = raw.Changes
-        w.Done(cmd, raw.Changes, Not _noCount)
+        w.Done(cmd, raw.Changes, True)
     End Sub
 
     ''' <summary>Ejecuta una consulta y arma el resultado con los tipos de SQL Server.</summary>
@@ -422,17 +373,15 @@ Friend Class SesionSql
         If TypeOf e Is GlobalVariableExpression Then
             Dim n = DirectCast(e, GlobalVariableExpression).Name.ToUpperInvariant()
             If n = "@@IDENTITY" Then Return New TipoSql(SqlTipo.Decimal, -1, 38, 0)
-            If n = "@@ROWCOUNT" OrElse n = "@@TRANCOUNT" OrElse n = "@@SPID" OrElse n = "@@ERROR" Then Return New TipoSql(SqlTipo.Int)
+            If n = "@@ROWCOUNT" Then Return New TipoSql(SqlTipo.Int)
         End If
         If TypeOf e Is FunctionCall Then
             Dim f = DirectCast(e, FunctionCall)
             Select Case f.FunctionName.Value.ToUpperInvariant()
-                Case "COUNT", "LEN", "OBJECT_ID", "COL_LENGTH", "DB_ID" : Return New TipoSql(SqlTipo.Int)
-                Case "COUNT_BIG" : Return New TipoSql(SqlTipo.BigInt)
-                Case "GETDATE", "SYSDATETIME", "CURRENT_TIMESTAMP", "GETUTCDATE" : Return New TipoSql(SqlTipo.DateTime)
+                Case "COUNT", "LEN", "OBJECT_ID", "COL_LENGTH" : Return New TipoSql(SqlTipo.Int)
+                Case "GETDATE" : Return New TipoSql(SqlTipo.DateTime)
                 Case "SCOPE_IDENTITY" : Return New TipoSql(SqlTipo.Decimal, -1, 38, 0)
-                Case "DB_NAME" : Return New TipoSql(SqlTipo.NVarChar, 128)
-                Case "ISNULL", "COALESCE"
+                Case "ISNULL"
                     For Each p In f.Parameters
                         Dim t = TipoDeExpresion(p)
                         If t IsNot Nothing Then Return t
@@ -556,15 +505,12 @@ Friend Class SesionSql
 #End Region
 
 #Region "Catalog views"
-    ''' <summary>Llena las tablas temporales que hacen de sys.databases, sys.tables, sys.objects, sys.database_files, INFORMATION_SCHEMA.TABLES y COLUMNS.</summary>
+    ''' <summary>Llena las tablas temporales que hacen de sys.databases, sys.database_files e INFORMATION_SCHEMA.TABLES.</summary>
     Private Sub RefreshSys()
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_databases"" (name NVARCHAR(128) COLLATE CI_AS, database_id INT, collation_name NVARCHAR(128), state INT, state_desc NVARCHAR(60))")
-        _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_tables"" (name NVARCHAR(128) COLLATE CI_AS, object_id INT, type NVARCHAR(2), type_desc NVARCHAR(60), schema_id INT)")
-        _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_objects"" (name NVARCHAR(128) COLLATE CI_AS, object_id INT, type NVARCHAR(2), type_desc NVARCHAR(60), schema_id INT)")
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""information_schema_tables"" (TABLE_CATALOG NVARCHAR(128) COLLATE CI_AS, TABLE_SCHEMA NVARCHAR(128) COLLATE CI_AS, TABLE_NAME NVARCHAR(128) COLLATE CI_AS, TABLE_TYPE NVARCHAR(20))")
-        _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""information_schema_columns"" (TABLE_CATALOG NVARCHAR(128) COLLATE CI_AS, TABLE_SCHEMA NVARCHAR(128) COLLATE CI_AS, TABLE_NAME NVARCHAR(128) COLLATE CI_AS, COLUMN_NAME NVARCHAR(128) COLLATE CI_AS, ORDINAL_POSITION INT, DATA_TYPE NVARCHAR(128), CHARACTER_MAXIMUM_LENGTH INT, IS_NULLABLE NVARCHAR(3))")
         _db.Execute("CREATE TEMP TABLE IF NOT EXISTS ""sys_database_files"" (file_id INT, type INT, name NVARCHAR(128) COLLATE CI_AS, physical_name NVARCHAR(260), size INT)")
-        For Each t In {"sys_databases", "sys_tables", "sys_objects", "information_schema_tables", "information_schema_columns", "sys_database_files"}
+        For Each t In {"sys_databases", "information_schema_tables", "sys_database_files"}
             _db.Execute($"DELETE FROM ""{t}""")
         Next
         ' sys.database_files: el archivo SQLite de la base de datos actual; size en páginas de 8 KB.
@@ -575,21 +521,10 @@ Friend Class SesionSql
             _db.Query("INSERT INTO ""sys_databases"" VALUES (@n, @id, 'SQL_Latin1_General_CP1_CI_AS', 0, 'ONLINE')",
                       New Dictionary(Of String, Object) From {{"@n", nombre}, {"@id", DatabaseId(nombre)}})
         Next
-        Dim tablas = _db.Query("SELECT name, rowid FROM sqlite_master WHERE type='table' AND name NOT LIKE 'sqlite_%'", Nothing)
+        Dim tablas = _db.Query("SELECT name FROM sqlite_master WHERE type='table' AND name NOT LIKE 'sqlite_%'", Nothing)
         For Each f In tablas.Rows
-            Dim p As New Dictionary(Of String, Object) From {{"@n", f(0)}, {"@id", f(1)}, {"@db", Database}}
-            _db.Query("INSERT INTO ""sys_tables"" VALUES (@n, @id, 'U', 'USER_TABLE', 1)", p)
-            _db.Query("INSERT INTO ""sys_objects"" VALUES (@n, @id, 'U', 'USER_TABLE', 1)", p)
-            _db.Query("INSERT INTO ""information_schema_tables"" VALUES (@db, 'dbo', @n, 'BASE TABLE')", p)
-            Dim cols = _db.Query("SELECT cid, name, type, ""notnull"" FROM pragma_table_info(@n, 'main')", p)
-            For Each c In cols.Rows
-                Dim tipo = TipoSql.FromName(CStr(c(2)))
-                Dim pc As New Dictionary(Of String, Object) From {{"@db", Database}, {"@t", f(0)}, {"@c", c(1)}, {"@o", CLng(c(0)) + 1},
-                    {"@dt", If(tipo Is Nothing, CStr(c(2)).ToLowerInvariant(), tipo.Tipo.ToString().ToLowerInvariant())},
-                    {"@len", If(tipo IsNot Nothing AndAlso tipo.Tipo = SqlTipo.NVarChar, CObj(tipo.Length), Nothing)},
-                    {"@nul", If(CLng(c(3)) = 0, "YES", "NO")}}
-                _db.Query("INSERT INTO ""information_schema_columns"" VALUES (@db, 'dbo', @t, @c, @o, @dt, @len, @nul)", pc)
-            Next
+            _db.Query("INSERT INTO ""information_schema_tables"" VALUES (@db, 'dbo', @n, 'BASE TABLE')",
+                      New Dictionary(Of String, Object) From {{"@n", f(0)}, {"@db", Database}})
         Next
     End Sub
 
@@ -599,12 +534,6 @@ Friend Class SesionSql
         Dim i = lista.FindIndex(Function(x) x.Equals(nombre, StringComparison.OrdinalIgnoreCase))
         If i < 0 Then Return -1
         Return If(i = 0, 1, i + 4)
-    End Function
-
-    ''' <summary>DB_ID('x') como literal SQL.</summary>
-    Public Function DbId(nombre As String) As String
-        Dim id = DatabaseId(If(nombre, Database))
-        Return If(id < 0, "NULL", id.ToString())
     End Function
 
     ''' <summary>OBJECT_ID('dbo.T' | 'tempdb..#t') como literal SQL (NULL si no existe).</summary>

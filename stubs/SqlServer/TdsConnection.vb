@@ -45,12 +45,6 @@ Friend Class TdsConnection
                         Dim w As New TdsWriter()
                         w.DoneAttention()
                         Send(&H4, w.ToArray())
-                    Case &HE
-                        If _session Is Nothing Then Exit Do
-                        If (status And &H18) <> 0 Then _session.Reset()
-                        Dim w As New TdsWriter()
-                        HandleTransaction(datos, w)
-                        Send(&H4, w.ToArray())
                     Case Else
                         Exit Do
                 End Select
@@ -241,32 +235,6 @@ Friend Class TdsConnection
         w.EndProc(Not ok)
     End Sub
 
-    ''' <summary>Transaction Manager (SqlConnection.BeginTransaction, Commit, Rollback): ENVCHANGE 8/9/10 con el descriptor.</summary>
-    Private Sub HandleTransaction(d As Byte(), w As TdsWriter)
-        Dim r As New TdsReader(d, SkipHeaders(d))
-        Dim tipo = r.U16()
-        Try
-            Select Case tipo
-                Case 5
-                    _session.BeginClientTransaction()
-                    w.EnvChangeBytes(8, BitConverter.GetBytes(_session.TransactionId), New Byte() {})
-                Case 7
-                    Dim id = _session.TransactionId
-                    _session.EndClientTransaction(True)
-                    w.EnvChangeBytes(9, New Byte() {}, BitConverter.GetBytes(id))
-                Case 8
-                    Dim id = _session.TransactionId
-                    _session.EndClientTransaction(False)
-                    w.EnvChangeBytes(10, New Byte() {}, BitConverter.GetBytes(id))
-                Case Else
-                    Throw New SqlError(3997, "Transaction request not supported by the SQL Server stand-in.")
-            End Select
-            w.Done(0, 0, False)
-        Catch ex As SqlError
-            w.Error(ex.Number, ex.Clase, ex.Message)
-            w.Done(0, 0, False, True)
-        End Try
-    End Sub
 #End Region
 
 End Class
@@ -352,31 +320,7 @@ Friend Class TdsReader
                 End If
                 Dim dd = Int(), ticks = CUInt(Int())
                 Return New DateTime(1900, 1, 1).AddDays(dd).AddMilliseconds(Math.Round(ticks / 0.3))
-            Case &H28, &H2A ' DATEN, DATETIME2N
-                tipo = New TipoSql(SqlTipo.DateTime)
-                Dim escala = If(t = &H2A, [Byte](), 0)
-                Dim n = [Byte]()
-                If n = 0 Then Return Nothing
-                Dim b = Bytes(n)
-                Dim tiempo As Long = 0
-                Dim largoTiempo = n - 3
-                For i = largoTiempo - 1 To 0 Step -1
-                    tiempo = (tiempo << 8) Or b(i)
-                Next
-                Dim dias = b(largoTiempo) Or (CInt(b(largoTiempo + 1)) << 8) Or (CInt(b(largoTiempo + 2)) << 16)
-                Dim fecha = New DateTime(1, 1, 1).AddDays(dias)
-                If t = &H2A Then fecha = fecha.AddTicks(CLng(tiempo * Math.Pow(10, 7 - escala)))
-                Return fecha
-            Case &H6A, &H6C, &H6E, &H3C, &H7A ' DECIMALN, NUMERICN, MONEYN, MONEY, MONEY4
-                If t = &H6E OrElse t = &H3C OrElse t = &H7A Then
-                    tipo = New TipoSql(SqlTipo.Decimal, -1, 19, 4)
-                    If t = &H6E Then [Byte]()
-                    Dim n = If(t = &H6E, [Byte](), If(t = &H3C, 8, 4))
-                    If n = 0 Then Return Nothing
-                    If n = 4 Then Return CDec(Int()) / 10000D
-                    Dim hi = Int(), lo = CUInt(Int())
-                    Return CDec((CLng(hi) << 32) Or lo) / 10000D
-                End If
+            Case &H6A, &H6C ' DECIMALN, NUMERICN
                 [Byte]()
                 Dim prec = [Byte](), esc = [Byte]()
                 tipo = New TipoSql(SqlTipo.Decimal, -1, prec, esc)

@@ -61,12 +61,6 @@ Friend Class TdsWriter
         WriteByte(tipo) : WriteByte(nuevo.Length) : WriteBytes(n) : WriteByte(viejo.Length) : WriteBytes(v)
     End Sub
 
-    ''' <summary>ENVCHANGE con valores binarios (8 inicio, 9 confirmación, 10 reversión de transacción).</summary>
-    Public Sub EnvChangeBytes(tipo As Integer, nuevo As Byte(), viejo As Byte())
-        WriteByte(&HE3) : WriteUShort(3 + nuevo.Length + viejo.Length)
-        WriteByte(tipo) : WriteByte(nuevo.Length) : WriteBytes(nuevo) : WriteByte(viejo.Length) : WriteBytes(viejo)
-    End Sub
-
     ''' <summary>ENVCHANGE 7: intercalación SQL.</summary>
     Public Sub EnvChangeCollation()
         WriteByte(&HE3) : WriteUShort(3 + Collation.Length)

@@ -20,7 +20,7 @@ Friend Class Traductor
     ''' <summary>Tokens que son nombres de función (no se ponen entre comillas).</summary>
     Private ReadOnly _funciones As New HashSet(Of Integer)
     Public Const Ahora As String = "strftime('%Y-%m-%d %H:%M:%f','now','localtime')"
-    ''' <summary>True si el fragmento consulta sys.databases / sys.tables / INFORMATION_SCHEMA.</summary>
+    ''' <summary>True si el fragmento consulta sys.databases / sys.database_files / INFORMATION_SCHEMA.</summary>
     Public UsaSys As Boolean
 #End Region
 
@@ -195,8 +195,8 @@ Friend Class Traductor
         _funciones.Add(node.FunctionName.FirstTokenIndex)
         Dim nombre = node.FunctionName.Value.ToUpperInvariant()
         Select Case nombre
-            Case "GETDATE", "SYSDATETIME", "CURRENT_TIMESTAMP", "GETUTCDATE"
-                Replace(node, Function(n) If(nombre = "GETUTCDATE", "strftime('%Y-%m-%d %H:%M:%f','now')", Ahora))
+            Case "GETDATE"
+                Replace(node, Function(n) Ahora)
             Case "SCOPE_IDENTITY"
                 Replace(node, Function(n) _sesion.GlobalVariable("@@SCOPE_IDENTITY"))
             Case "ISNULL"
@@ -207,10 +207,6 @@ Friend Class Traductor
                 Replace(node, Function(n) _sesion.ObjectId(LiteralDe(node.Parameters(0))))
             Case "COL_LENGTH"
                 Replace(node, Function(n) _sesion.ColLength(LiteralDe(node.Parameters(0)), LiteralDe(node.Parameters(1))))
-            Case "DB_NAME"
-                Replace(node, Function(n) "'" & _sesion.Database.Replace("'", "''") & "'")
-            Case "DB_ID"
-                Replace(node, Function(n) _sesion.DbId(If(node.Parameters.Count > 0, LiteralDe(node.Parameters(0)), Nothing)))
         End Select
     End Sub
 

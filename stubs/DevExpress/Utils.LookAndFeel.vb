@@ -10,13 +10,6 @@ Namespace DevExpress.LookAndFeel
     Public Class DefaultLookAndFeel
         Inherits Component
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal container As IContainer)
-            If container IsNot Nothing Then container.Add(Me)
-        End Sub
-
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
     End Class
 

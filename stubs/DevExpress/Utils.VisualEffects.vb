@@ -50,13 +50,6 @@ Namespace DevExpress.Utils.VisualEffects
         Inherits Component
         Implements ISupportInitialize
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal container As IContainer)
-            If container IsNot Nothing Then container.Add(Me)
-        End Sub
-
         Public Property Owner As Control
         Public ReadOnly Property BadgeProperties As New BadgeDefaultProperties
 

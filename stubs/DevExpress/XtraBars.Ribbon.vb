@@ -117,11 +117,6 @@ Namespace DevExpress.XtraBars.Ribbon
             Groups = New RibbonPageGroupCollection(Me)
         End Sub
 
-        Public Sub New(ByVal text As String)
-            Me.New()
-            _text = If(text, String.Empty)
-        End Sub
-
         Public Event Changed As EventHandler
 
         Public Property Name As String = String.Empty
@@ -161,11 +156,6 @@ Namespace DevExpress.XtraBars.Ribbon
 
         Public Sub New()
             AddHandler ItemLinks.Changed, Sub(s, e) OnChanged()
-        End Sub
-
-        Public Sub New(ByVal text As String)
-            Me.New()
-            _text = If(text, String.Empty)
         End Sub
 
         Public Event Changed As EventHandler

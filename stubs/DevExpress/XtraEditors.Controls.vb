@@ -186,18 +186,19 @@ Namespace DevExpress.XtraEditors.Controls
         End Sub
     End Class
 
-    Public Class RadioGroupItemCollection
-        Inherits Collection(Of RadioGroupItem)
+    ''' <summary>Items of a list editor; each change is told to the editor (CollectionChanged).</summary>
+    Public Class EditorItemCollection(Of T)
+        Inherits Collection(Of T)
         Friend Event CollectionChanged As EventHandler
 
-        Public Sub AddRange(items As RadioGroupItem())
+        Public Sub AddRange(items As T())
             If items Is Nothing Then Return
-            For Each i As RadioGroupItem In items
+            For Each i As T In items
                 MyBase.Add(i)
             Next
         End Sub
 
-        Protected Overrides Sub InsertItem(index As Integer, item As RadioGroupItem)
+        Protected Overrides Sub InsertItem(index As Integer, item As T)
             MyBase.InsertItem(index, item)
             RaiseEvent CollectionChanged(Me, EventArgs.Empty)
         End Sub
@@ -213,32 +214,13 @@ Namespace DevExpress.XtraEditors.Controls
         End Sub
     End Class
 
+    Public Class RadioGroupItemCollection
+        Inherits EditorItemCollection(Of RadioGroupItem)
+    End Class
+
     ''' <summary>Items of a combo box editor.</summary>
     Public Class ComboBoxItemCollection
-        Inherits Collection(Of Object)
-        Friend Event CollectionChanged As EventHandler
-
-        Public Sub AddRange(items As Object())
-            If items Is Nothing Then Return
-            For Each i As Object In items
-                MyBase.Add(i)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, item As Object)
-            MyBase.InsertItem(index, item)
-            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            MyBase.RemoveItem(index)
-            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
-            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
-        End Sub
+        Inherits EditorItemCollection(Of Object)
     End Class
 
     ''' <summary>Column of a lookup editor's drop-down (the designer's field name and caption; the drop-down here shows the display member only).</summary>

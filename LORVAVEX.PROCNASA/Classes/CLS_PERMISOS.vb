@@ -9,17 +9,14 @@ Namespace Classes
     Public Class CLS_PERMISOS
 
 #Region "   PROPERTIES"
-        Public Property ID As Integer
         Public Property SistemaId As Integer
-        Public Property UsuarioId As Integer
-        Public Property PuestoId As Integer
         Public Property Permisos As String = String.Empty
 #End Region
 
 #Region "   SHARED"
         ''' <summary>
         ''' Permisos del usuario en el sistema indicado. Si no tiene, devuelve un objeto vacío con
-        ''' el sistema y el usuario asignados.
+        ''' el sistema asignado.
         ''' </summary>
         Public Shared Function GetPermisosByUserAndSystem_(ByVal systemId As Object, ByVal userId As Integer) As CLS_PERMISOS
             Try
@@ -28,7 +25,7 @@ Namespace Classes
                                                                  CLS_ELEMENTO.DbPassConnectionString,
                                                                  New SqlParameter("@SISTEMA_ID", sistema), New SqlParameter("@USUARIO_ID", userId))
                 If dt.Rows.Count > 0 Then Return GetEntityObject(dt.Rows(0))
-                Return New CLS_PERMISOS With {.SistemaId = sistema, .UsuarioId = userId}
+                Return New CLS_PERMISOS With {.SistemaId = sistema}
             Catch ex As Exception
                 Throw New Exception($"GetPermisosByUserAndSystem_: {ex.Message}")
             End Try
@@ -37,10 +34,7 @@ Namespace Classes
         ''' <summary>Permisos a partir de un renglón de dbPERMISOS.</summary>
         Friend Shared Function GetEntityObject(ByVal row As DataRow) As CLS_PERMISOS
             Return New CLS_PERMISOS With {
-                .ID = CLS_ELEMENTO.GetInt(row, "ID", 0),
                 .SistemaId = CLS_ELEMENTO.GetInt(row, "SISTEMA_ID", 0),
-                .UsuarioId = CLS_ELEMENTO.GetInt(row, "USUARIO_ID", 0),
-                .PuestoId = CLS_ELEMENTO.GetInt(row, "PUESTO_ID", 0),
                 .Permisos = CLS_ELEMENTO.GetString(row, "PERMISOS")}
         End Function
 #End Region

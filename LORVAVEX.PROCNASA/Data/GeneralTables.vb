@@ -1,33 +1,9 @@
 Namespace Data
     ''' <summary>
-    ''' DataSet tipado con las tablas de avance de los procesos largos: ProgressTable (un renglón con
-    ''' mínimo, máximo, valor y mensaje) y StepProgressTable (un renglón por paso).
+    ''' Tablas tipadas de avance de los procesos largos: ProgressTable (un renglón con mínimo,
+    ''' máximo, valor y mensaje) y StepProgressTable (un renglón por paso).
     ''' </summary>
-    <Serializable>
     Public Class GeneralTables
-        Inherits DataSet
-
-#Region "   CONSTRUCTORS"
-        Public Sub New()
-            MyBase.New("GeneralTables")
-            Me.Tables.Add(New ProgressTableDataTable())
-            Me.Tables.Add(New StepProgressTableDataTable())
-        End Sub
-#End Region
-
-#Region "   PROPERTIES"
-        Public ReadOnly Property ProgressTable As ProgressTableDataTable
-            Get
-                Return CType(Me.Tables("ProgressTable"), ProgressTableDataTable)
-            End Get
-        End Property
-
-        Public ReadOnly Property StepProgressTable As StepProgressTableDataTable
-            Get
-                Return CType(Me.Tables("StepProgressTable"), StepProgressTableDataTable)
-            End Get
-        End Property
-#End Region
 
 #Region "   ProgressTable"
         ''' <summary>Avance de una operación: Minimum, Maximum, Value y Message.</summary>

@@ -23,63 +23,51 @@ Namespace DataAccess
         ''' <param name="connectionString">Cadena de conexión.</param>
         ''' <param name="parameters">Parámetros de la consulta (opcional).</param>
         Public Shared Function ExecuteDatatable(ByVal sql As String, ByVal connectionString As String, ByVal ParamArray parameters As SqlParameter()) As DataTable
-            Try
-                Dim dt As New DataTable
-                Using cn As New SqlConnection(connectionString)
-                    Using cmd As SqlCommand = CreateCommand(cn, sql, parameters)
-                        Using da As New SqlDataAdapter(cmd)
-                            da.Fill(dt)
-                        End Using
-                    End Using
-                End Using
-                Return dt
-            Catch ex As Exception
-                Throw New Exception($"ExecuteDatatable: {ex.Message}")
-            End Try
+            Return Execute(NameOf(ExecuteDatatable), sql, connectionString, parameters,
+                           Function(cmd)
+                               Dim dt As New DataTable
+                               Using da As New SqlDataAdapter(cmd)
+                                   da.Fill(dt)
+                               End Using
+                               Return dt
+                           End Function)
         End Function
 
         ''' <summary>
         ''' Ejecuta la sentencia y devuelve el número de renglones afectados.
         ''' </summary>
         Public Shared Function ExecuteNonQuery(ByVal sql As String, ByVal connectionString As String, ByVal ParamArray parameters As SqlParameter()) As Integer
-            Try
-                Using cn As New SqlConnection(connectionString)
-                    cn.Open()
-                    Using cmd As SqlCommand = CreateCommand(cn, sql, parameters)
-                        Return cmd.ExecuteNonQuery()
-                    End Using
-                End Using
-            Catch ex As Exception
-                Throw New Exception($"ExecuteNonQuery: {ex.Message}")
-            End Try
+            Return Execute(NameOf(ExecuteNonQuery), sql, connectionString, parameters, Function(cmd) cmd.ExecuteNonQuery())
         End Function
 
         ''' <summary>
         ''' Ejecuta la sentencia y devuelve la primera columna del primer renglón (Nothing si no hay).
         ''' </summary>
         Public Shared Function ExecuteScalar(ByVal sql As String, ByVal connectionString As String, ByVal ParamArray parameters As SqlParameter()) As Object
+            Return Execute(NameOf(ExecuteScalar), sql, connectionString, parameters, Function(cmd) cmd.ExecuteScalar())
+        End Function
+
+        ''' <summary>
+        ''' Abre la conexión, arma el comando con sus parámetros (Nothing viaja como DBNull) y lo
+        ''' entrega a run; un error se informa con el nombre del método que llamó.
+        ''' </summary>
+        Private Shared Function Execute(Of T)(ByVal caller As String, ByVal sql As String, ByVal connectionString As String, ByVal parameters As SqlParameter(), ByVal run As Func(Of SqlCommand, T)) As T
             Try
                 Using cn As New SqlConnection(connectionString)
                     cn.Open()
-                    Using cmd As SqlCommand = CreateCommand(cn, sql, parameters)
-                        Return cmd.ExecuteScalar()
+                    Using cmd As New SqlCommand(sql, cn)
+                        If parameters IsNot Nothing Then
+                            For Each p As SqlParameter In parameters
+                                If p.Value Is Nothing Then p.Value = DBNull.Value
+                                cmd.Parameters.Add(p)
+                            Next
+                        End If
+                        Return run(cmd)
                     End Using
                 End Using
             Catch ex As Exception
-                Throw New Exception($"ExecuteScalar: {ex.Message}")
+                Throw New Exception($"{caller}: {ex.Message}")
             End Try
-        End Function
-
-        Private Shared Function CreateCommand(ByVal cn As SqlConnection, ByVal sql As String, ByVal parameters As SqlParameter()) As SqlCommand
-            Dim cmd As New SqlCommand(sql, cn)
-            cmd.CommandType = CommandType.Text
-            If parameters IsNot Nothing Then
-                For Each p As SqlParameter In parameters
-                    If p.Value Is Nothing Then p.Value = DBNull.Value
-                    cmd.Parameters.Add(p)
-                Next
-            End If
-            Return cmd
         End Function
 #End Region
 

@@ -196,11 +196,7 @@ Namespace CHK_NET.BusinessLayer
         ''' CLS_Config99 or CLS_ProjectInfo.
         ''' </summary>
         Public Function VerifyPasswordsDatabaseSchema(ByVal Target As Object) As Boolean
-            Try
-                Return CLS_ProjectScripts.RunScripts(Me.GetConfig(Target).PassConnectionString, CLS_ProjectScripts.GetPasswordScripts())
-            Catch ex As Exception
-                Throw New Exception($"VerifyPasswordsDatabaseSchema: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(VerifyPasswordsDatabaseSchema), Function() Me.GetConfig(Target).PassConnectionString, CLS_ProjectScripts.GetPasswordScripts())
         End Function
 
         ''' <summary>
@@ -208,11 +204,7 @@ Namespace CHK_NET.BusinessLayer
         ''' CLS_Config99 or CLS_ProjectInfo.
         ''' </summary>
         Public Function VerifyEstuderDatabaseSchema(ByVal Target As Object) As Boolean
-            Try
-                Return CLS_ProjectScripts.RunScripts(Me.GetConfig(Target).EstuderConnectionString, CLS_ProjectScripts.ESTUDER_SCRIPT)
-            Catch ex As Exception
-                Throw New Exception($"VerifyEstuderDatabaseSchema: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(VerifyEstuderDatabaseSchema), Function() Me.GetConfig(Target).EstuderConnectionString, CLS_ProjectScripts.ESTUDER_SCRIPT)
         End Function
 
         ''' <summary>
@@ -220,44 +212,28 @@ Namespace CHK_NET.BusinessLayer
         ''' or CLS_ProjectInfo.
         ''' </summary>
         Public Function VerifyEbookDatabaseSchema(ByVal Target As Object) As Boolean
-            Try
-                Return CLS_ProjectScripts.RunScripts(Me.GetConfig(Target).SystemConnectionString, CLS_ProjectScripts.EBOOK_SCRIPT)
-            Catch ex As Exception
-                Throw New Exception($"VerifyEbookDatabaseSchema: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(VerifyEbookDatabaseSchema), Function() Me.GetConfig(Target).SystemConnectionString, CLS_ProjectScripts.EBOOK_SCRIPT)
         End Function
 
         ''' <summary>
         ''' Runs the Passwords structure scripts on the given connection.
         ''' </summary>
         Public Function PassDatabaseVerification(ByVal ConnectionString As String) As Boolean
-            Try
-                Return CLS_ProjectScripts.RunScripts(ConnectionString, CLS_ProjectScripts.GetPasswordScripts())
-            Catch ex As Exception
-                Throw New Exception($"PassDatabaseVerification: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(PassDatabaseVerification), Function() ConnectionString, CLS_ProjectScripts.GetPasswordScripts())
         End Function
 
         ''' <summary>
         ''' Runs the Estuder structure script on the given connection.
         ''' </summary>
         Public Function EstuderDatabaseVerification(ByVal ConnectionString As String) As Boolean
-            Try
-                Return CLS_ProjectScripts.RunScripts(ConnectionString, CLS_ProjectScripts.ESTUDER_SCRIPT)
-            Catch ex As Exception
-                Throw New Exception($"EstuderDatabaseVerification: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(EstuderDatabaseVerification), Function() ConnectionString, CLS_ProjectScripts.ESTUDER_SCRIPT)
         End Function
 
         ''' <summary>
         ''' Runs the eBook structure script on the given connection.
         ''' </summary>
         Public Function EbookDatabaseVerification(ByVal ConnectionString As String) As Boolean
-            Try
-                Return CLS_ProjectScripts.RunScripts(ConnectionString, CLS_ProjectScripts.EBOOK_SCRIPT)
-            Catch ex As Exception
-                Throw New Exception($"EbookDatabaseVerification: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(EbookDatabaseVerification), Function() ConnectionString, CLS_ProjectScripts.EBOOK_SCRIPT)
         End Function
 
         ''' <summary>
@@ -265,10 +241,18 @@ Namespace CHK_NET.BusinessLayer
         ''' script runs once more, so every table those steps rely on is in place.
         ''' </summary>
         Public Function FinaleBookVerificationStruct(ByVal ConnectionString As String) As Boolean
+            Return RunScripts(NameOf(FinaleBookVerificationStruct), Function() ConnectionString, CLS_ProjectScripts.EBOOK_SCRIPT)
+        End Function
+
+        ''' <summary>
+        ''' Runs the scripts on the connection that Connection gives; an error is reported under
+        ''' the caller's name.
+        ''' </summary>
+        Private Shared Function RunScripts(ByVal Caller As String, ByVal Connection As Func(Of String), ByVal ParamArray FileNames As String()) As Boolean
             Try
-                Return CLS_ProjectScripts.RunScripts(ConnectionString, CLS_ProjectScripts.EBOOK_SCRIPT)
+                Return CLS_ProjectScripts.RunScripts(Connection(), FileNames)
             Catch ex As Exception
-                Throw New Exception($"FinaleBookVerificationStruct: {ex.Message}")
+                Throw New Exception($"{Caller}: {ex.Message}")
             End Try
         End Function
 

@@ -50,17 +50,7 @@ Namespace CHK_NET.BusinessLayer
         ''' <returns>Id del registro en DBSATELLITES.</returns>
         Public Function RegisterSatellite(ByVal ProgramCode As String, ByVal Version As String) As Integer
             Try
-                Dim ConnectionString As String = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString
-                Dim Id As Integer = GetSatelliteId(ProgramCode, ConnectionString)
-
-                If Id > 0 Then
-                    CLS_SqlCommandHelper.ExecuteNonQuery("UPDATE [DBSATELLITES] SET [VERSION] = @Version WHERE [ID] = @Id", ConnectionString,
-                                                         CLS_SqlCommandHelper.Param("@Version", Version),
-                                                         CLS_SqlCommandHelper.Param("@Id", Id))
-                    Return Id
-                End If
-
-                Return InsertSatellite(ProgramCode, Version, "", ConnectionString)
+                Return Register(ProgramCode, "VERSION", Version, Version, "")
             Catch ex As Exception
                 Throw New Exception($"RegisterSatellite: {ex.Message}")
             End Try
@@ -73,36 +63,35 @@ Namespace CHK_NET.BusinessLayer
         ''' <returns>Id del registro en DBSATELLITES.</returns>
         Public Function RegisterSatelliteSerialKey(ByVal ProgramCode As String, ByVal SerialKey As String) As Integer
             Try
-                Dim ConnectionString As String = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString
-                Dim Id As Integer = GetSatelliteId(ProgramCode, ConnectionString)
-
-                If Id > 0 Then
-                    CLS_SqlCommandHelper.ExecuteNonQuery("UPDATE [DBSATELLITES] SET [SERIALKEY] = @SerialKey WHERE [ID] = @Id", ConnectionString,
-                                                         CLS_SqlCommandHelper.Param("@SerialKey", SerialKey),
-                                                         CLS_SqlCommandHelper.Param("@Id", Id))
-                    Return Id
-                End If
-
-                Return InsertSatellite(ProgramCode, "", SerialKey, ConnectionString)
+                Return Register(ProgramCode, "SERIALKEY", SerialKey, "", SerialKey)
             Catch ex As Exception
                 Throw New Exception($"RegisterSatelliteSerialKey: {ex.Message}")
             End Try
         End Function
 
-        Private Shared Function GetSatelliteId(ByVal ProgramCode As String, ByVal ConnectionString As String) As Integer
-            Dim Value As Object = CLS_SqlCommandHelper.ExecuteScalar("SELECT TOP 1 [ID] FROM [DBSATELLITES] WHERE [PROGRAMCODE] = @ProgramCode", ConnectionString,
-                                                                     CLS_SqlCommandHelper.Param("@ProgramCode", ProgramCode))
-            Return If(Value Is Nothing, 0, CInt(Value))
-        End Function
+        ''' <summary>
+        ''' Sets Column to Value in the program's row of the current project, or adds the row (with
+        ''' Version and SerialKey) when the program is not registered yet.
+        ''' </summary>
+        Private Shared Function Register(ByVal ProgramCode As String, ByVal Column As String, ByVal Value As String, ByVal Version As String, ByVal SerialKey As String) As Integer
+            Dim ConnectionString As String = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString
+            Dim Id As Object = CLS_SqlCommandHelper.ExecuteScalar("SELECT TOP 1 [ID] FROM [DBSATELLITES] WHERE [PROGRAMCODE] = @ProgramCode", ConnectionString,
+                                                                  CLS_SqlCommandHelper.Param("@ProgramCode", ProgramCode))
 
-        Private Shared Function InsertSatellite(ByVal ProgramCode As String, ByVal Version As String, ByVal SerialKey As String, ByVal ConnectionString As String) As Integer
-            Dim Value As Object = CLS_SqlCommandHelper.ExecuteScalar(
+            If Id IsNot Nothing AndAlso CInt(Id) > 0 Then
+                CLS_SqlCommandHelper.ExecuteNonQuery($"UPDATE [DBSATELLITES] SET [{Column}] = @Value WHERE [ID] = @Id", ConnectionString,
+                                                     CLS_SqlCommandHelper.Param("@Value", Value),
+                                                     CLS_SqlCommandHelper.Param("@Id", CInt(Id)))
+                Return CInt(Id)
+            End If
+
+            Id = CLS_SqlCommandHelper.ExecuteScalar(
                 "INSERT INTO [DBSATELLITES] ([PROGRAMCODE], [VERSION], [SERIALKEY], [CREATIONDATE]) VALUES (@ProgramCode, @Version, @SerialKey, GETDATE()); " &
                 "SELECT SCOPE_IDENTITY()", ConnectionString,
                 CLS_SqlCommandHelper.Param("@ProgramCode", ProgramCode),
                 CLS_SqlCommandHelper.Param("@Version", Version),
                 CLS_SqlCommandHelper.Param("@SerialKey", SerialKey))
-            Return If(Value Is Nothing, 0, CInt(Value))
+            Return If(Id Is Nothing, 0, CInt(Id))
         End Function
 
 #End Region

@@ -59,11 +59,7 @@ Namespace TorsaVexWebService
         Public Function SaveLicence(LicenseInfo As CLS_LicenseInfo) As Integer
             Try
                 If LicenseInfo Is Nothing OrElse String.IsNullOrWhiteSpace(LicenseInfo.SerialKey) Then Throw New Exception("No ha especificado la licencia.")
-                Dim root As XElement = LoadStore()
-                Dim existing As XElement = FindElement(root, LicenseElement, Function(x) SameText(x, "SerialKey", LicenseInfo.SerialKey))
-                Dim id As Integer = SaveElement(root, LicenseElement, existing, LicenseInfo, Nothing)
-                SaveStore(root)
-                Return id
+                Return SaveElement(LicenseElement, "SerialKey", LicenseInfo.SerialKey, LicenseInfo, Nothing)
             Catch ex As Exception
                 Throw New Exception($"SaveLicence: {ex.Message}")
             End Try
@@ -77,12 +73,8 @@ Namespace TorsaVexWebService
             Try
                 If String.IsNullOrWhiteSpace(License) Then Throw New Exception("No ha especificado la licencia.")
                 If ConnectionInfo Is Nothing Then Throw New Exception("No ha especificado la conexión.")
-                Dim root As XElement = LoadStore()
-                Dim existing As XElement = FindElement(root, ConnectionElement, Function(x) SameText(x, "License", License))
-                Dim id As Integer = SaveElement(root, ConnectionElement, existing, ConnectionInfo,
-                                                New Dictionary(Of String, Object) From {{"License", License}, {"LicenseId", LicenseId}})
-                SaveStore(root)
-                Return id
+                Return SaveElement(ConnectionElement, "License", License, ConnectionInfo,
+                                   New Dictionary(Of String, Object) From {{"License", License}, {"LicenseId", LicenseId}})
             Catch ex As Exception
                 Throw New Exception($"SaveDbMinetraConnection: {ex.Message}")
             End Try
@@ -94,8 +86,7 @@ Namespace TorsaVexWebService
         ''' <returns>La conexión, o Nothing si la licencia no tiene una.</returns>
         Public Function GetDbMinetraConnection(License As String) As CLS_SQLConnectionInfo
             Try
-                Dim element As XElement = FindElement(LoadStore(), ConnectionElement, Function(x) SameText(x, "License", License))
-                Return If(element Is Nothing, Nothing, ReadElement(Of CLS_SQLConnectionInfo)(element))
+                Return ReadElement(Of CLS_SQLConnectionInfo)(FindElement(LoadStore(), ConnectionElement, Function(x) SameText(x, "License", License)))
             Catch ex As Exception
                 Throw New Exception($"GetDbMinetraConnection: {ex.Message}")
             End Try
@@ -109,12 +100,7 @@ Namespace TorsaVexWebService
             Try
                 If String.IsNullOrWhiteSpace(License) Then Throw New Exception("No ha especificado la licencia.")
                 If SuperUserInfo Is Nothing Then Throw New Exception("No ha especificado el usuario.")
-                Dim root As XElement = LoadStore()
-                Dim existing As XElement = FindElement(root, RootUserElement, Function(x) SameText(x, "License", License))
-                Dim id As Integer = SaveElement(root, RootUserElement, existing, SuperUserInfo,
-                                                New Dictionary(Of String, Object) From {{"License", License}})
-                SaveStore(root)
-                Return id
+                Return SaveElement(RootUserElement, "License", License, SuperUserInfo, New Dictionary(Of String, Object) From {{"License", License}})
             Catch ex As Exception
                 Throw New Exception($"SaveRootUser: {ex.Message}")
             End Try
@@ -126,8 +112,7 @@ Namespace TorsaVexWebService
         ''' <returns>El usuario, o Nothing si la licencia no tiene uno.</returns>
         Public Function GetRootUser(License As String) As CLS_SuperUserInfo
             Try
-                Dim element As XElement = FindElement(LoadStore(), RootUserElement, Function(x) SameText(x, "License", License))
-                Return If(element Is Nothing, Nothing, ReadElement(Of CLS_SuperUserInfo)(element))
+                Return ReadElement(Of CLS_SuperUserInfo)(FindElement(LoadStore(), RootUserElement, Function(x) SameText(x, "License", License)))
             Catch ex As Exception
                 Throw New Exception($"GetRootUser: {ex.Message}")
             End Try
@@ -164,8 +149,7 @@ Namespace TorsaVexWebService
         ''' <returns>El proyecto, o Nothing si no existe.</returns>
         Public Function GetProject(License As String, ProjectId As Integer) As CLS_ProjectInfo
             Try
-                Dim element As XElement = FindElement(LoadStore(), ProjectElement, Function(x) SameText(x, "LicenseSerial", License) AndAlso GetId(x) = ProjectId)
-                Return If(element Is Nothing, Nothing, ReadElement(Of CLS_ProjectInfo)(element))
+                Return ReadElement(Of CLS_ProjectInfo)(FindElement(LoadStore(), ProjectElement, Function(x) SameText(x, "LicenseSerial", License) AndAlso GetId(x) = ProjectId))
             Catch ex As Exception
                 Throw New Exception($"GetProject: {ex.Message}")
             End Try
@@ -218,8 +202,7 @@ Namespace TorsaVexWebService
         ''' <returns>El producto, o Nothing si no existe.</returns>
         Public Function GetProduct(License As String, ProjectId As Integer, ProductName As String) As CLS_ProductoSatelliteInfo
             Try
-                Dim element As XElement = FindProduct(LoadStore(), License, ProjectId, ProductName)
-                Return If(element Is Nothing, Nothing, ReadElement(Of CLS_ProductoSatelliteInfo)(element))
+                Return ReadElement(Of CLS_ProductoSatelliteInfo)(FindProduct(LoadStore(), License, ProjectId, ProductName))
             Catch ex As Exception
                 Throw New Exception($"GetProduct: {ex.Message}")
             End Try
@@ -308,11 +291,14 @@ Namespace TorsaVexWebService
         End Function
 
         ''' <summary>
-        ''' Reemplaza (o agrega) el registro de un objeto; el registro conserva su Id o recibe el siguiente.
+        ''' Reemplaza (o agrega) en el almacén el registro de un objeto cuyo atributo KeyName es KeyValue;
+        ''' el registro conserva su Id o recibe el siguiente.
         ''' </summary>
-        Private Shared Function SaveElement(Root As XElement, ElementName As String, Existing As XElement, Value As Object, Keys As Dictionary(Of String, Object)) As Integer
-            Dim id As Integer = If(Existing Is Nothing, NextId(Root, ElementName), GetId(Existing))
-            If Existing IsNot Nothing Then Existing.Remove()
+        Private Shared Function SaveElement(ElementName As String, KeyName As String, KeyValue As String, Value As Object, Keys As Dictionary(Of String, Object)) As Integer
+            Dim root As XElement = LoadStore()
+            Dim existing As XElement = FindElement(root, ElementName, Function(x) SameText(x, KeyName, KeyValue))
+            Dim id As Integer = If(existing Is Nothing, NextId(root, ElementName), GetId(existing))
+            If existing IsNot Nothing Then existing.Remove()
             Dim element As XElement = WriteElement(ElementName, Value)
             element.SetAttributeValue("Id", id)
             If Keys IsNot Nothing Then
@@ -320,7 +306,8 @@ Namespace TorsaVexWebService
                     element.SetAttributeValue(key.Key, key.Value)
                 Next
             End If
-            Root.Add(element)
+            root.Add(element)
+            SaveStore(root)
             Return id
         End Function
 
@@ -337,9 +324,10 @@ Namespace TorsaVexWebService
         End Function
 
         ''' <summary>
-        ''' Crea un objeto a partir de los atributos de un elemento.
+        ''' Crea un objeto a partir de los atributos de un elemento (Nothing si no hay elemento).
         ''' </summary>
         Private Shared Function ReadElement(Of T As New)(Element As XElement) As T
+            If Element Is Nothing Then Return Nothing
             Dim result As New T
             For Each prop As PropertyInfo In GetType(T).GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                 Dim attr As XAttribute = Element.Attribute(prop.Name)

@@ -101,11 +101,7 @@ Namespace BusinessLayer
 #Region "   METHODS"
         ''' <summary>Prepara el DataSet (tabla SETTINGS con una columna por valor) con que se lee y escribe el archivo.</summary>
         Public Sub LoadXMLSchema()
-            m_Schema = New DataSet(DATASET_NAME)
-            Dim table As DataTable = m_Schema.Tables.Add(TABLE_NAME)
-            For Each field As String In FIELDS
-                table.Columns.Add(field, GetType(String))
-            Next
+            m_Schema = NewSchema(DATASET_NAME, FIELDS)
         End Sub
 
         ''' <summary>Carga los valores del archivo; si no existe, quedan vacíos.</summary>
@@ -113,19 +109,7 @@ Namespace BusinessLayer
             Try
                 If String.IsNullOrEmpty(Me.ConfigFileName) Then Throw New Exception("No se indicó el archivo de configuración.")
                 LoadXMLSchema()
-                Dim values As New Dictionary(Of String, String)
-                For Each field As String In FIELDS
-                    values(field) = String.Empty
-                Next
-                If IO.File.Exists(Me.ConfigFileName) Then
-                    m_Schema.ReadXml(Me.ConfigFileName, XmlReadMode.IgnoreSchema)
-                    If m_Schema.Tables(TABLE_NAME).Rows.Count > 0 Then
-                        Dim row As DataRow = m_Schema.Tables(TABLE_NAME).Rows(0)
-                        For Each field As String In FIELDS
-                            If Not IsDBNull(row(field)) Then values(field) = CStr(row(field))
-                        Next
-                    End If
-                End If
+                Dim values As Dictionary(Of String, String) = ReadValues(m_Schema, Me.ConfigFileName, FIELDS)
                 For Each field As String In SECRET_FIELDS
                     values(field) = CLS_AES.Decrypt(values(field))
                 Next
@@ -163,15 +147,7 @@ Namespace BusinessLayer
                 For Each field As String In SECRET_FIELDS
                     values(field) = CLS_AES.Encrypt(values(field))
                 Next
-
-                Dim table As DataTable = m_Schema.Tables(TABLE_NAME)
-                table.Rows.Clear()
-                Dim row As DataRow = table.NewRow()
-                For Each field As String In FIELDS
-                    row(field) = If(values(field), String.Empty)
-                Next
-                table.Rows.Add(row)
-                m_Schema.WriteXml(Me.ConfigFileName, XmlWriteMode.IgnoreSchema)
+                WriteValues(m_Schema, Me.ConfigFileName, values)
             Catch ex As Exception
                 Throw New Exception($"Save: {ex.Message}")
             End Try
@@ -183,6 +159,48 @@ Namespace BusinessLayer
                    SqlHelper.VerifyDatabaseConnection(Me.EstuderConnectionString) AndAlso
                    SqlHelper.VerifyDatabaseConnection(Me.SystemConnectionString)
         End Function
+#End Region
+
+#Region "   FILE"
+        ''' <summary>DataSet de un archivo .sys: la tabla SETTINGS con una columna de texto por campo.</summary>
+        Friend Shared Function NewSchema(ByVal datasetName As String, ByVal fields As String()) As DataSet
+            Dim schema As New DataSet(datasetName)
+            Dim table As DataTable = schema.Tables.Add(TABLE_NAME)
+            For Each field As String In fields
+                table.Columns.Add(field, GetType(String))
+            Next
+            Return schema
+        End Function
+
+        ''' <summary>Valores de los campos leídos del archivo con schema; vacíos si el archivo o el valor no existen.</summary>
+        Friend Shared Function ReadValues(ByVal schema As DataSet, ByVal fileName As String, ByVal fields As String()) As Dictionary(Of String, String)
+            Dim values As New Dictionary(Of String, String)
+            For Each field As String In fields
+                values(field) = String.Empty
+            Next
+            If IO.File.Exists(fileName) Then
+                schema.ReadXml(fileName, XmlReadMode.IgnoreSchema)
+                If schema.Tables(TABLE_NAME).Rows.Count > 0 Then
+                    Dim row As DataRow = schema.Tables(TABLE_NAME).Rows(0)
+                    For Each field As String In fields
+                        If Not IsDBNull(row(field)) Then values(field) = CStr(row(field))
+                    Next
+                End If
+            End If
+            Return values
+        End Function
+
+        ''' <summary>Escribe los valores (Nothing como vacío) como único renglón del archivo (lo crea o lo reemplaza).</summary>
+        Friend Shared Sub WriteValues(ByVal schema As DataSet, ByVal fileName As String, ByVal values As Dictionary(Of String, String))
+            Dim table As DataTable = schema.Tables(TABLE_NAME)
+            table.Rows.Clear()
+            Dim row As DataRow = table.NewRow()
+            For Each value In values
+                row(value.Key) = If(value.Value, String.Empty)
+            Next
+            table.Rows.Add(row)
+            schema.WriteXml(fileName, XmlWriteMode.IgnoreSchema)
+        End Sub
 #End Region
 
     End Class

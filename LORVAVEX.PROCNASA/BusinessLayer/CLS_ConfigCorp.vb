@@ -11,7 +11,6 @@ Namespace BusinessLayer
 
 #Region "   CONSTANTS"
         Private Const DATASET_NAME As String = "CONFIG_CORP"
-        Private Const TABLE_NAME As String = "SETTINGS"
         Private Shared ReadOnly FIELDS As String() = {"DbMinetraServer", "DbMinetraDataBase", "DbMinetraUser", "DbMinetraPassword", "LicenseSerial", "CLAVE_SISTEMA"}
 #End Region
 
@@ -48,30 +47,14 @@ Namespace BusinessLayer
 #Region "   METHODS"
         ''' <summary>Prepara el DataSet (tabla SETTINGS con una columna por valor) con que se lee y escribe el archivo.</summary>
         Public Sub LoadXMLSchema()
-            m_Schema = New DataSet(DATASET_NAME)
-            Dim table As DataTable = m_Schema.Tables.Add(TABLE_NAME)
-            For Each field As String In FIELDS
-                table.Columns.Add(field, GetType(String))
-            Next
+            m_Schema = CLS_Config99.NewSchema(DATASET_NAME, FIELDS)
         End Sub
 
         ''' <summary>Carga los valores del archivo; si no existe, quedan vacíos.</summary>
         Public Sub Read()
             Try
                 LoadXMLSchema()
-                Dim values As New Dictionary(Of String, String)
-                For Each field As String In FIELDS
-                    values(field) = String.Empty
-                Next
-                If IO.File.Exists(Me.ConfigFileName) Then
-                    m_Schema.ReadXml(Me.ConfigFileName, XmlReadMode.IgnoreSchema)
-                    If m_Schema.Tables(TABLE_NAME).Rows.Count > 0 Then
-                        Dim row As DataRow = m_Schema.Tables(TABLE_NAME).Rows(0)
-                        For Each field As String In FIELDS
-                            If Not IsDBNull(row(field)) Then values(field) = CStr(row(field))
-                        Next
-                    End If
-                End If
+                Dim values As Dictionary(Of String, String) = CLS_Config99.ReadValues(m_Schema, Me.ConfigFileName, FIELDS)
                 Me.DbMinetraServer = values("DbMinetraServer")
                 Me.DbMinetraDataBase = values("DbMinetraDataBase")
                 Me.DbMinetraUser = values("DbMinetraUser")
@@ -87,17 +70,9 @@ Namespace BusinessLayer
         Public Sub Save()
             Try
                 If m_Schema Is Nothing Then LoadXMLSchema()
-                Dim table As DataTable = m_Schema.Tables(TABLE_NAME)
-                table.Rows.Clear()
-                Dim row As DataRow = table.NewRow()
-                row("DbMinetraServer") = If(Me.DbMinetraServer, String.Empty)
-                row("DbMinetraDataBase") = If(Me.DbMinetraDataBase, String.Empty)
-                row("DbMinetraUser") = If(Me.DbMinetraUser, String.Empty)
-                row("DbMinetraPassword") = CLS_AES.Encrypt(Me.DbMinetraPassword)
-                row("LicenseSerial") = If(Me.LicenseSerial, String.Empty)
-                row("CLAVE_SISTEMA") = If(Me.CLAVE_SISTEMA, String.Empty)
-                table.Rows.Add(row)
-                m_Schema.WriteXml(Me.ConfigFileName, XmlWriteMode.IgnoreSchema)
+                CLS_Config99.WriteValues(m_Schema, Me.ConfigFileName, New Dictionary(Of String, String) From {
+                    {"DbMinetraServer", Me.DbMinetraServer}, {"DbMinetraDataBase", Me.DbMinetraDataBase}, {"DbMinetraUser", Me.DbMinetraUser},
+                    {"DbMinetraPassword", CLS_AES.Encrypt(Me.DbMinetraPassword)}, {"LicenseSerial", Me.LicenseSerial}, {"CLAVE_SISTEMA", Me.CLAVE_SISTEMA}})
             Catch ex As Exception
                 Throw New Exception($"Save: {ex.Message}")
             End Try

@@ -133,12 +133,7 @@ Namespace CHK_NET.BusinessLayer
         ''' structure scripts.
         ''' </summary>
         Public Function CreatePassDatabase(ByVal Project As CLS_ProjectInfo) As Boolean
-            Try
-                CreateDatabase(Project.PasswordServer, Project.PasswordUser, Project.PasswordPassword, Project.PasswordDatabase)
-                Return CLS_ProjectScripts.RunScripts(PassConnectionString(Project), CLS_ProjectScripts.GetPasswordScripts())
-            Catch ex As Exception
-                Throw New Exception($"CreatePassDatabase: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(CreatePassDatabase), Function() CreateDatabase(Project.PasswordServer, Project.PasswordUser, Project.PasswordPassword, Project.PasswordDatabase), CLS_ProjectScripts.GetPasswordScripts())
         End Function
 
         ''' <summary>
@@ -146,12 +141,7 @@ Namespace CHK_NET.BusinessLayer
         ''' structure script.
         ''' </summary>
         Public Function CreateEstuderDatabase(ByVal Project As CLS_ProjectInfo) As Boolean
-            Try
-                CreateDatabase(Project.EstuderServer, Project.EstuderUser, Project.EstuderPassword, Project.EstuderDatabase)
-                Return CLS_ProjectScripts.RunScripts(EstuderConnectionString(Project), CLS_ProjectScripts.ESTUDER_SCRIPT)
-            Catch ex As Exception
-                Throw New Exception($"CreateEstuderDatabase: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(CreateEstuderDatabase), Function() CreateDatabase(Project.EstuderServer, Project.EstuderUser, Project.EstuderPassword, Project.EstuderDatabase), CLS_ProjectScripts.ESTUDER_SCRIPT)
         End Function
 
         ''' <summary>
@@ -159,19 +149,14 @@ Namespace CHK_NET.BusinessLayer
         ''' structure script.
         ''' </summary>
         Public Function CreateEbookDatabase(ByVal Project As CLS_ProjectInfo) As Boolean
-            Try
-                CreateDatabase(Project.EbookServer, Project.EbookUser, Project.EbookPassword, Project.EbookDatabase)
-                Return CLS_ProjectScripts.RunScripts(EbookConnectionString(Project), CLS_ProjectScripts.EBOOK_SCRIPT)
-            Catch ex As Exception
-                Throw New Exception($"CreateEbookDatabase: {ex.Message}")
-            End Try
+            Return RunScripts(NameOf(CreateEbookDatabase), Function() CreateDatabase(Project.EbookServer, Project.EbookUser, Project.EbookPassword, Project.EbookDatabase), CLS_ProjectScripts.EBOOK_SCRIPT)
         End Function
 
         ''' <summary>
         ''' CREATE DATABASE on the server's master database, unless sys.databases already lists
-        ''' the name.
+        ''' the name. Returns the connection string of the database.
         ''' </summary>
-        Private Shared Sub CreateDatabase(ByVal Server As String, ByVal User As String, ByVal Password As String, ByVal Database As String)
+        Private Shared Function CreateDatabase(ByVal Server As String, ByVal User As String, ByVal Password As String, ByVal Database As String) As String
             If String.IsNullOrWhiteSpace(Database) Then Throw New Exception("No ha especificado el nombre de la base de datos.")
 
             Dim MasterConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, "master")
@@ -185,7 +170,9 @@ Namespace CHK_NET.BusinessLayer
                 ' identifier with any closing bracket doubled.
                 CLS_SqlCommandHelper.ExecuteNonQuery($"CREATE DATABASE [{Database.Replace("]", "]]")}]", MasterConnectionString)
             End If
-        End Sub
+
+            Return SqlHelper.BuildSQLConnectionString(Server, User, Password, Database)
+        End Function
 
 #End Region
 

@@ -135,29 +135,17 @@ Namespace Classes
 
         ''' <summary>Usuario por iniciales en la base de datos de passwords del proyecto, o Nothing.</summary>
         Public Shared Function GetUsuaurioByInicialesDbPass(ByVal iniciales As String) As CLS_USUARIO
-            Try
-                Return GetUser(DbPassConnectionString, False, "INICPW", iniciales)
-            Catch ex As Exception
-                Throw New Exception($"GetUsuaurioByInicialesDbPass: {ex.Message}")
-            End Try
+            Return FindUser(NameOf(GetUsuaurioByInicialesDbPass), False, "INICPW", iniciales)
         End Function
 
         ''' <summary>Usuario por iniciales en la base de datos actual (la bandera LoadFromDbMinetra de GLOBAL), o Nothing.</summary>
         Public Shared Function GetUsuaurioByIniciales_(ByVal iniciales As String) As CLS_USUARIO
-            Try
-                Return GetUser(CurrentConnectionString, [GLOBAL].LoadFromDbMinetra, "INICPW", iniciales)
-            Catch ex As Exception
-                Throw New Exception($"GetUsuaurioByIniciales_: {ex.Message}")
-            End Try
+            Return FindUser(NameOf(GetUsuaurioByIniciales_), [GLOBAL].LoadFromDbMinetra, "INICPW", iniciales)
         End Function
 
         ''' <summary>Usuario por login en la base de datos actual (la bandera LoadFromDbMinetra de GLOBAL), o Nothing.</summary>
         Public Shared Function GetUsuaurioByLogin_(ByVal login As String) As CLS_USUARIO
-            Try
-                Return GetUser(CurrentConnectionString, [GLOBAL].LoadFromDbMinetra, "LOGIN", login)
-            Catch ex As Exception
-                Throw New Exception($"GetUsuaurioByLogin_: {ex.Message}")
-            End Try
+            Return FindUser(NameOf(GetUsuaurioByLogin_), [GLOBAL].LoadFromDbMinetra, "LOGIN", login)
         End Function
 #End Region
 
@@ -228,20 +216,12 @@ Namespace Classes
 
         ''' <summary>Usuario por iniciales en la base de datos central, o Nothing.</summary>
         Public Shared Function GetUsuarioByInicialesDbMinetra(ByVal iniciales As String) As CLS_USUARIO
-            Try
-                Return GetUser(DbMinetraConnectionString, True, "INICPW", iniciales)
-            Catch ex As Exception
-                Throw New Exception($"GetUsuarioByInicialesDbMinetra: {ex.Message}")
-            End Try
+            Return FindUser(NameOf(GetUsuarioByInicialesDbMinetra), True, "INICPW", iniciales)
         End Function
 
         ''' <summary>Usuario por login en la base de datos central (GLOBAL.CONFIG_CORP), o Nothing.</summary>
         Public Shared Function GetUsuarioByLoginDbMinetra(ByVal login As String) As CLS_USUARIO
-            Try
-                Return GetUser(DbMinetraConnectionString, True, "LOGIN", login)
-            Catch ex As Exception
-                Throw New Exception($"GetUsuarioByLoginDbMinetra: {ex.Message}")
-            End Try
+            Return FindUser(NameOf(GetUsuarioByLoginDbMinetra), True, "LOGIN", login)
         End Function
 #End Region
 
@@ -296,6 +276,15 @@ Namespace Classes
             Next
             If user.GroupsIds.Count > 0 Then user.GroupId = user.GroupsIds(0)
             Return user
+        End Function
+
+        ''' <summary>GetUser en la base de datos central (central) o en la de passwords; un error se informa con el nombre del llamador.</summary>
+        Private Shared Function FindUser(ByVal caller As String, ByVal central As Boolean, ByVal column As String, ByVal value As String) As CLS_USUARIO
+            Try
+                Return GetUser(If(central, DbMinetraConnectionString, DbPassConnectionString), central, column, value)
+            Catch ex As Exception
+                Throw New Exception($"{caller}: {ex.Message}")
+            End Try
         End Function
 
         ''' <summary>Parámetros comunes de dbTABPASS (sin la llave ni el puesto).</summary>

@@ -3,7 +3,6 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
 Imports System.Xml
-Imports System.Xml.Linq
 
 Namespace TorsaVexWebService
 

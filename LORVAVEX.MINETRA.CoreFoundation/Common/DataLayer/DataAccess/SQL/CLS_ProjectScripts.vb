@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 Namespace Common.DataLayer.DataAccess.SQL

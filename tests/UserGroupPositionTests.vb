@@ -12,8 +12,8 @@ Imports LORVAVEX.PROCNASA.DataAccess
 ''' Users (J5, J6), groups (J8) and positions (J10): each screen opened from the main window's menu, driven through
 ''' its own ribbon items, editors and grid focus, and the central database read back.
 ''' Behind the licence check: the copy is installed (InstalledCopy) and its licence's user quota is in dbLICENSEINFO,
-''' stored with CoreFoundation's CLS_LocalLicense as the activation of a licensed copy does; the position SIST, the
-''' group "Grupo Default" and the administrator are there as the installation wizard leaves them.
+''' stored with CoreFoundation's CLS_LocalLicense as the activation of a licensed copy does; the group "Grupo Default"
+''' and the administrator are there as the installation wizard leaves them, beside the creation script's position SIST.
 ''' </summary>
 <Collection("Program")>
 Public Class UserGroupPositionTests
@@ -30,8 +30,7 @@ Public Class UserGroupPositionTests
         [GLOBAL].gUsuario = Nothing
 
         Call New CLS_LocalLicense().SaveDbMinetraLocal(New CLS_LicenseInfo With {.MaximumUsers = 50})
-        If CLS_Puesto_BAL.GetPuestoByClave("SIST") Is Nothing Then
-            AddPuesto("SIST", "SISTEMAS")
+        If Count("SELECT COUNT(*) FROM dbTABPASS WHERE INICPW = 'ADM4'") = 0 Then
             AddGroup("Grupo Default")
             AddUser("ADM4", AdminLogin, "Grupo Default", "SIST")
         End If
@@ -272,7 +271,9 @@ Public Class UserGroupPositionTests
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Forms.xCCP130010 = OpenFromMenu(Of Forms.xCCP130010)(Main, "PuestosBarButtonItem")
             Dim View As GridView = Member(Screen, "DataGridView")
-            Assert.True(RowOf(View, "CVEPUESS", "SIST") >= 0)
+            Assert.Empty(Boxes.Texts)
+            Dim Sist As DataRow = CType(Member(Screen, "DataGridControl").DataSource, DataTable).Select("CVEPUESS = 'SIST'").Single()
+            Assert.Subset(Sist.GetChildRows("Usuarios").Select(Function(Row) CStr(Row("INICPW"))).ToHashSet(), {"LORVAVEX", "ADM4"}.ToHashSet())
 
             Using New Dialog(Of ABCP.Forms.xPWC120011)(
                 Sub(Form)

@@ -49,7 +49,7 @@ Namespace DevExpress.XtraEditors
         Horizontal
     End Enum
 
-    ''' <summary>Label whose Appearance (font, colour, word wrap) is applied when it is created.</summary>
+    ''' <summary>Label whose Appearance (font, colour) is applied when it is created.</summary>
     Public Class LabelControl
         Inherits Label
 
@@ -75,7 +75,6 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Sub OnCreateControl()
             Appearance.ApplyTo(Me)
-            If Appearance.Options.UseTextOptions AndAlso Appearance.TextOptions.WordWrap = WordWrap.Wrap Then AutoSize = False
             MyBase.OnCreateControl()
         End Sub
     End Class

@@ -5,7 +5,8 @@ Imports LORVAVEX.MINETRA.Corporate.BusinessLayer
 Namespace ABCP.Forms
 ''' <summary>
 ''' Alta y edición de un puesto (dbTABPUESS de la base corporativa). Sin PositionCodeParm el
-''' formulario da de alta un puesto nuevo; con él edita el puesto indicado.
+''' formulario da de alta un puesto nuevo; con él edita el puesto indicado. xPWC170011 es la misma
+''' ventana para los grupos: cambia sus textos y los métodos Protected Overridable de lectura y guardado.
 ''' </summary>
 Public Class xPWC120011
 
@@ -15,9 +16,18 @@ Public Class xPWC120011
     ''' </summary>
     Public Property PositionCodeParm As String
 
-    Private Puesto As CLS_PUESTO
+    ''' <summary>El puesto (CLS_PUESTO, o CLS_GROUP en xPWC170011) que se edita; Nothing en un alta.</summary>
+    Private Element As Object
     Private OriginalNivel As Integer = 99
     Private Schedule As ScheduleFields
+
+    ''' <summary>
+    ''' El elemento en los mensajes ("puesto") y en los de error ("Puesto"), y la columna de su clave en
+    ''' GetAllInTable.
+    ''' </summary>
+    Protected Noun As String = "puesto"
+    Protected ErrorName As String = "Puesto"
+    Protected KeyColumn As String = "CVEPUESS"
 
 #Region "Form events"
     Private Sub xPWC120011_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -33,9 +43,9 @@ Public Class xPWC120011
                                                   {chkDia0, chkDia1, chkDia2, chkDia3, chkDia4, chkDia5, chkDia6})
                     Schedule.SetDefault()
 
-                    LoadPuesto()
+                    LoadElement()
                 Catch ex As Exception
-                    MessageBox.Show($"xPWC120011_Load: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show($"{Name}_Load: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Finally
                     SetProgramMessage("")
                     Cursor = Cursors.Default
@@ -60,7 +70,7 @@ Public Class xPWC120011
                     Exit Sub
                 End If
 
-                If SavePuesto() Then
+                If SaveElement() Then
                     MessageBox.Show("La información ha sido actualizada.", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     ' bEnableEvents stays False, so closing raises no other handler.
                     Me.Close()
@@ -83,36 +93,35 @@ Public Class xPWC120011
     ''' Busca el puesto indicado en PositionCodeParm y muestra sus datos. Un puesto que no existe
     ''' deja el formulario en alta de puesto nuevo.
     ''' </summary>
-    Private Sub LoadPuesto()
+    Private Sub LoadElement()
         Try
-            Puesto = Nothing
+            Element = Nothing
             ClaveTextEdit.Properties.ReadOnly = False
 
             If String.IsNullOrWhiteSpace(PositionCodeParm) Then Exit Sub
 
-            Dim Row As DataRow = FindPuestoRow(PositionCodeParm.Trim)
+            Dim Row As DataRow = FindRow(PositionCodeParm.Trim)
             If Row Is Nothing Then
-                MessageBox.Show($"No existe el puesto [{PositionCodeParm.Trim}], puede darlo de alta.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show($"No existe el {Noun} [{PositionCodeParm.Trim}], puede darlo de alta.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
 
-            ' The corporate position is read with all its schedule fields (ID is its CVE_ENC).
-            Puesto = CLS_Puesto_BAL.GetPuestoByClave(CStr(Row("CVEPUESS")))
-            If Puesto Is Nothing Then
-                Throw New Exception($"No fue posible leer el puesto [{Row("CVEPUESS")}].")
+            Element = ReadElement(Row)
+            If Element Is Nothing Then
+                Throw New Exception($"No fue posible leer el {Noun} [{Row(KeyColumn)}].")
             End If
 
-            ' CVEPUESS links the users to the position and is the key CLS_Puesto_BAL.Update
-            ' matches, so it can't be changed once saved.
-            ClaveTextEdit.Text = Puesto.Clave
+            ' The key links the users to the position (or group) and is the one Update matches, so
+            ' it can't be changed once saved.
+            ClaveTextEdit.Text = Element.Clave
             ClaveTextEdit.Properties.ReadOnly = True
-            DescripcionTextEdit.Text = Puesto.Descripcion
-            OriginalNivel = Puesto.Nivel
-            AdministradorCheckEdit.Checked = (Puesto.Nivel = 1)
+            DescripcionTextEdit.Text = Element.Descripcion
+            OriginalNivel = Element.Nivel
+            AdministradorCheckEdit.Checked = (Element.Nivel = 1)
 
-            Schedule.Show(Puesto)
+            Schedule.Show(Element)
         Catch ex As Exception
-            Throw New Exception($"LoadPuesto: {ex.Message}")
+            Throw New Exception($"Load{ErrorName}: {ex.Message}")
         End Try
     End Sub
 
@@ -120,11 +129,11 @@ Public Class xPWC120011
     ''' Inserta o actualiza el puesto en la base corporativa y lo replica en los proyectos donde
     ''' hay usuarios con este puesto. Regresa True cuando el puesto quedó guardado.
     ''' </summary>
-    Private Function SavePuesto() As Boolean
-        Dim IsNew As Boolean = (Puesto Is Nothing)
+    Private Function SaveElement() As Boolean
+        Dim IsNew As Boolean = (Element Is Nothing)
         Dim Result As Integer
         Try
-            Dim Data As CLS_PUESTO = If(IsNew, New CLS_PUESTO, Puesto)
+            Dim Data As Object = If(IsNew, NewElement(), Element)
 
             With Data
                 If IsNew Then .Clave = ClaveTextEdit.Text.Trim
@@ -135,27 +144,24 @@ Public Class xPWC120011
             Schedule.Read(Data)
 
             If IsNew Then
-                Data.ID = CLS_Puesto_BAL.Insert(Data)
+                Data.ID = InsertElement(Data)
                 Result = Data.ID
             Else
-                ' Update matches CVEPUESS and returns the ID of the object it was given.
-                Result = CLS_Puesto_BAL.Update(Data)
+                Result = UpdateElement(Data)
             End If
 
             If Result <= 0 Then Return False
 
-            Puesto = Data
+            Element = Data
             OriginalNivel = Data.Nivel
 
-            ' The projects whose users hold this position get the new data in their password
-            ' databases.
-            If Not CLS_ProjectPermit_BAL.ReplicatePuesto(Data.Clave) Then
-                MessageBox.Show("El puesto fue guardado, pero no fue posible actualizarlo en todos los proyectos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If Not ReplicateElement(Data.Clave) Then
+                MessageBox.Show($"El {Noun} fue guardado, pero no fue posible actualizarlo en todos los proyectos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
 
             Return True
         Catch ex As Exception
-            Throw New Exception($"SavePuesto: {ex.Message}")
+            Throw New Exception($"Save{ErrorName}: {ex.Message}")
         End Try
     End Function
 
@@ -163,46 +169,75 @@ Public Class xPWC120011
     ''' Renglón del puesto en dbTABPUESS (columnas ID, CVEPUESS, DESPUESS): primero por ID cuando el
     ''' código es numérico, después por clave sin distinguir mayúsculas.
     ''' </summary>
-    Private Function FindPuestoRow(Code As String) As DataRow
+    Private Function FindRow(Code As String) As DataRow
         Try
-            Dim dtPuestos As DataTable = CLS_Puesto_BAL.GetAllInTable()
-            If dtPuestos Is Nothing Then Return Nothing
+            Dim Table As DataTable = GetAllInTable()
+            If Table Is Nothing Then Return Nothing
 
             Dim Id As Integer
             If Integer.TryParse(Code, Id) Then
-                For Each Row As DataRow In dtPuestos.Rows
+                For Each Row As DataRow In Table.Rows
                     If Not IsDBNull(Row("ID")) AndAlso CInt(Row("ID")) = Id Then Return Row
                 Next
             End If
 
-            For Each Row As DataRow In dtPuestos.Rows
-                If String.Equals(Row("CVEPUESS").ToString.Trim, Code, StringComparison.OrdinalIgnoreCase) Then Return Row
+            For Each Row As DataRow In Table.Rows
+                If String.Equals(Row(KeyColumn).ToString.Trim, Code, StringComparison.OrdinalIgnoreCase) Then Return Row
             Next
 
             Return Nothing
         Catch ex As Exception
-            Throw New Exception($"FindPuestoRow: {ex.Message}")
+            Throw New Exception($"Find{ErrorName}Row: {ex.Message}")
         End Try
+    End Function
+
+    ''' <summary>Los puestos de la base corporativa (columnas ID, CVEPUESS, DESPUESS).</summary>
+    Protected Overridable Function GetAllInTable() As DataTable
+        Return CLS_Puesto_BAL.GetAllInTable()
+    End Function
+
+    ''' <summary>El puesto del renglón, leído con todos sus campos de horario (ID es su CVE_ENC).</summary>
+    Protected Overridable Function ReadElement(Row As DataRow) As Object
+        Return CLS_Puesto_BAL.GetPuestoByClave(CStr(Row("CVEPUESS")))
+    End Function
+
+    Protected Overridable Function NewElement() As Object
+        Return New CLS_PUESTO
+    End Function
+
+    ''' <summary>Da de alta el elemento y regresa su ID.</summary>
+    Protected Overridable Function InsertElement(Data As Object) As Integer
+        Return CLS_Puesto_BAL.Insert(Data)
+    End Function
+
+    ''' <summary>Update matches CVEPUESS and returns the ID of the object it was given.</summary>
+    Protected Overridable Function UpdateElement(Data As Object) As Integer
+        Return CLS_Puesto_BAL.Update(Data)
+    End Function
+
+    ''' <summary>The projects whose users hold this position get the new data in their password databases.</summary>
+    Protected Overridable Function ReplicateElement(Clave As String) As Boolean
+        Return CLS_ProjectPermit_BAL.ReplicatePuesto(Clave)
     End Function
 #End Region
 
 #Region "Procedures"
     Private Function ValidaCampos_() As Boolean
         If ClaveTextEdit.Text.Trim = "" Then
-            MessageBox.Show("Especifique la clave del puesto", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show($"Especifique la clave del {Noun}", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ClaveTextEdit.Focus()
             Return False
         ElseIf DescripcionTextEdit.Text.Trim = "" Then
-            MessageBox.Show("Especifique la descripción del puesto", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show($"Especifique la descripción del {Noun}", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             DescripcionTextEdit.Focus()
             Return False
         ElseIf cmbDiaIni.SelectedIndex > cmbDiaFin.SelectedIndex Then
             MessageBox.Show("El día inicial no puede ser mayor que el día final", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             cmbDiaIni.Focus()
             Return False
-        ElseIf Puesto Is Nothing AndAlso FindPuestoRow(ClaveTextEdit.Text.Trim) IsNot Nothing Then
-            ' Position keys must be unique: the users are linked to the position by its key.
-            MessageBox.Show($"Ya existe un puesto con la clave [{ClaveTextEdit.Text.Trim}]", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        ElseIf Element Is Nothing AndAlso FindRow(ClaveTextEdit.Text.Trim) IsNot Nothing Then
+            ' Keys must be unique: the users are linked to the position (or group) by its key.
+            MessageBox.Show($"Ya existe un {Noun} con la clave [{ClaveTextEdit.Text.Trim}]", "Presione el botón para continuar", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ClaveTextEdit.Focus()
             Return False
         End If

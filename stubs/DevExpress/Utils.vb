@@ -275,6 +275,31 @@ Namespace DevExpress.Utils
         Inherits BaseToolTipItem
     End Class
 
+    ''' <summary>Colección que el diseñador llena con AddRange, elemento por elemento.</summary>
+    Public Class ItemCollection(Of T)
+        Inherits System.Collections.ObjectModel.Collection(Of T)
+
+        Public Sub AddRange(ByVal items As T())
+            If items Is Nothing Then Exit Sub
+            For Each item As T In items
+                If Accepts(item) Then Add(item)
+            Next
+        End Sub
+
+        Protected Overridable Function Accepts(ByVal item As T) As Boolean
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>Colección cuyo AddRange pasa por alto Nothing y los elementos que ya tiene.</summary>
+    Public Class UniqueItemCollection(Of T)
+        Inherits ItemCollection(Of T)
+
+        Protected Overrides Function Accepts(ByVal item As T) As Boolean
+            Return item IsNot Nothing AndAlso Not Contains(item)
+        End Function
+    End Class
+
     ''' <summary>Elementos de una sugerencia.</summary>
     Public Class ToolTipItemCollection
         Inherits System.Collections.ObjectModel.Collection(Of BaseToolTipItem)

@@ -33,19 +33,12 @@ Namespace DevExpress.XtraBars.Navigation
 
     ''' <summary>Páginas de un TabPane, en el orden de sus pestañas.</summary>
     Public Class NavigationPageCollection
-        Inherits System.Collections.ObjectModel.Collection(Of NavigationPageBase)
+        Inherits DevExpress.Utils.UniqueItemCollection(Of NavigationPageBase)
 
         Private ReadOnly _owner As TabPane
 
         Public Sub New(ByVal owner As TabPane)
             _owner = owner
-        End Sub
-
-        Public Sub AddRange(ByVal pages As NavigationPageBase())
-            If pages Is Nothing Then Exit Sub
-            For Each page As NavigationPageBase In pages
-                If page IsNot Nothing AndAlso Not Contains(page) Then Add(page)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As NavigationPageBase)

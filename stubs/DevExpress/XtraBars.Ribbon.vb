@@ -23,31 +23,17 @@ Namespace DevExpress.XtraBars.Ribbon
 
     ''' <summary>Elementos registrados en la cinta.</summary>
     Public Class RibbonBarItems
-        Inherits System.Collections.ObjectModel.Collection(Of BarItem)
-
-        Public Sub AddRange(ByVal items As BarItem())
-            If items Is Nothing Then Exit Sub
-            For Each item As BarItem In items
-                If item IsNot Nothing AndAlso Not Contains(item) Then Add(item)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.UniqueItemCollection(Of BarItem)
     End Class
 
     ''' <summary>Páginas de la cinta; avisa a la cinta de cada cambio.</summary>
     Public Class RibbonPageCollection
-        Inherits System.Collections.ObjectModel.Collection(Of RibbonPage)
+        Inherits DevExpress.Utils.UniqueItemCollection(Of RibbonPage)
 
         Private ReadOnly _ribbon As RibbonControl
 
         Public Sub New(ByVal ribbon As RibbonControl)
             _ribbon = ribbon
-        End Sub
-
-        Public Sub AddRange(ByVal pages As RibbonPage())
-            If pages Is Nothing Then Exit Sub
-            For Each page As RibbonPage In pages
-                If page IsNot Nothing AndAlso Not Contains(page) Then Add(page)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As RibbonPage)
@@ -70,19 +56,12 @@ Namespace DevExpress.XtraBars.Ribbon
 
     ''' <summary>Grupos de una página; avisa a la página de cada cambio.</summary>
     Public Class RibbonPageGroupCollection
-        Inherits System.Collections.ObjectModel.Collection(Of RibbonPageGroup)
+        Inherits DevExpress.Utils.UniqueItemCollection(Of RibbonPageGroup)
 
         Private ReadOnly _page As RibbonPage
 
         Public Sub New(ByVal page As RibbonPage)
             _page = page
-        End Sub
-
-        Public Sub AddRange(ByVal groups As RibbonPageGroup())
-            If groups Is Nothing Then Exit Sub
-            For Each group As RibbonPageGroup In groups
-                If group IsNot Nothing AndAlso Not Contains(group) Then Add(group)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As RibbonPageGroup)

@@ -407,19 +407,12 @@ Namespace DevExpress.XtraBars
 
     ''' <summary>Lista de <see cref="LinkPersistInfo"/> de un contenedor; cada alta crea su vínculo.</summary>
     Public Class LinksInfo
-        Inherits System.Collections.ObjectModel.Collection(Of LinkPersistInfo)
+        Inherits DevExpress.Utils.ItemCollection(Of LinkPersistInfo)
 
         Private ReadOnly _links As BarItemLinkCollection
 
         Public Sub New(ByVal links As BarItemLinkCollection)
             _links = links
-        End Sub
-
-        Public Sub AddRange(ByVal infos As LinkPersistInfo())
-            If infos Is Nothing Then Exit Sub
-            For Each info As LinkPersistInfo In infos
-                Add(info)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As LinkPersistInfo)

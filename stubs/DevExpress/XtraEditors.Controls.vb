@@ -1,5 +1,4 @@
 ' Stand-in for DevExpress WinForms (XtraEditors.Controls helper classes and enums): plain .NET objects.
-Imports System.Collections.ObjectModel
 Imports DevExpress.Utils
 
 Namespace DevExpress.XtraEditors
@@ -99,14 +98,7 @@ Namespace DevExpress.XtraEditors.Controls
     End Class
 
     Public Class EditorButtonCollection
-        Inherits Collection(Of EditorButton)
-
-        Public Sub AddRange(buttons As EditorButton())
-            If buttons Is Nothing Then Return
-            For Each b As EditorButton In buttons
-                Add(b)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.ItemCollection(Of EditorButton)
     End Class
 
     ''' <summary>Arguments of ButtonEdit.ButtonClick: the pressed button.</summary>
@@ -144,14 +136,7 @@ Namespace DevExpress.XtraEditors.Controls
     End Class
 
     Public Class ImageComboBoxItemCollection
-        Inherits Collection(Of ImageComboBoxItem)
-
-        Public Sub AddRange(items As ImageComboBoxItem())
-            If items Is Nothing Then Return
-            For Each i As ImageComboBoxItem In items
-                Add(i)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.ItemCollection(Of ImageComboBoxItem)
 
         ''' <summary>First item whose Value equals the given value (Object.Equals, then text compare), or Nothing.</summary>
         Public Function GetItem(value As Object) As ImageComboBoxItem
@@ -188,15 +173,8 @@ Namespace DevExpress.XtraEditors.Controls
 
     ''' <summary>Items of a list editor; each change is told to the editor (CollectionChanged).</summary>
     Public Class EditorItemCollection(Of T)
-        Inherits Collection(Of T)
+        Inherits DevExpress.Utils.ItemCollection(Of T)
         Friend Event CollectionChanged As EventHandler
-
-        Public Sub AddRange(items As T())
-            If items Is Nothing Then Return
-            For Each i As T In items
-                MyBase.Add(i)
-            Next
-        End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As T)
             MyBase.InsertItem(index, item)
@@ -230,14 +208,7 @@ Namespace DevExpress.XtraEditors.Controls
     End Class
 
     Public Class LookUpColumnInfoCollection
-        Inherits Collection(Of LookUpColumnInfo)
-
-        Public Sub AddRange(columns As LookUpColumnInfo())
-            If columns Is Nothing Then Return
-            For Each c As LookUpColumnInfo In columns
-                Add(c)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.ItemCollection(Of LookUpColumnInfo)
     End Class
 #End Region
 

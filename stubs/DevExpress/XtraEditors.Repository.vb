@@ -334,14 +334,7 @@ Namespace DevExpress.XtraEditors.Repository
 #Region "Collection"
     ''' <summary>The repository items of a grid (designer AddRange).</summary>
     Public Class RepositoryItemCollection
-        Inherits System.Collections.ObjectModel.Collection(Of RepositoryItem)
-
-        Public Sub AddRange(items As RepositoryItem())
-            If items Is Nothing Then Return
-            For Each i As RepositoryItem In items
-                Add(i)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.ItemCollection(Of RepositoryItem)
     End Class
 #End Region
 

@@ -32,14 +32,7 @@ Namespace DevExpress.XtraGrid
     End Class
 
     Public Class GridSummaryItemCollection
-        Inherits Collection(Of GridSummaryItem)
-
-        Public Sub AddRange(items As GridSummaryItem())
-            If items Is Nothing Then Return
-            For Each i As GridSummaryItem In items
-                Add(i)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.ItemCollection(Of GridSummaryItem)
     End Class
 #End Region
 
@@ -176,19 +169,12 @@ Namespace DevExpress.XtraGrid.Columns
 
     ''' <summary>Columns of a view; the designer adds them with AddRange.</summary>
     Public Class GridColumnCollection
-        Inherits Collection(Of GridColumn)
+        Inherits DevExpress.Utils.ItemCollection(Of GridColumn)
 
         Private ReadOnly _view As ColumnView
 
         Public Sub New(view As ColumnView)
             _view = view
-        End Sub
-
-        Public Sub AddRange(columns As GridColumn())
-            If columns Is Nothing Then Return
-            For Each c As GridColumn In columns
-                Add(c)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As GridColumn)

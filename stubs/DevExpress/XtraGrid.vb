@@ -1,5 +1,4 @@
 ' Stand-in for DevExpress WinForms (XtraGrid GridControl): shows its main view's rows in an inner DataGridView.
-Imports System.Collections.ObjectModel
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Controls
@@ -19,14 +18,7 @@ Namespace DevExpress.XtraGrid
     End Class
 
     Public Class GridLevelNodeCollection
-        Inherits Collection(Of GridLevelNode)
-
-        Public Sub AddRange(nodes As GridLevelNode())
-            If nodes Is Nothing Then Return
-            For Each n As GridLevelNode In nodes
-                Add(n)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.ItemCollection(Of GridLevelNode)
     End Class
 
     ''' <summary>Root of the level tree.</summary>
@@ -35,14 +27,7 @@ Namespace DevExpress.XtraGrid
     End Class
 
     Public Class ViewRepositoryCollection
-        Inherits Collection(Of BaseView)
-
-        Public Sub AddRange(views As BaseView())
-            If views Is Nothing Then Return
-            For Each v As BaseView In views
-                Add(v)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.ItemCollection(Of BaseView)
     End Class
 #End Region
 

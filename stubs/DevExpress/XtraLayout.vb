@@ -232,19 +232,12 @@ Namespace DevExpress.XtraLayout
 
     ''' <summary>Elementos de un grupo; cada alta fija el grupo como Parent del elemento.</summary>
     Public Class LayoutGroupItemCollection
-        Inherits System.Collections.ObjectModel.Collection(Of BaseLayoutItem)
+        Inherits DevExpress.Utils.UniqueItemCollection(Of BaseLayoutItem)
 
         Private ReadOnly _group As LayoutControlGroup
 
         Public Sub New(ByVal group As LayoutControlGroup)
             _group = group
-        End Sub
-
-        Public Sub AddRange(ByVal items As BaseLayoutItem())
-            If items Is Nothing Then Exit Sub
-            For Each item As BaseLayoutItem In items
-                If item IsNot Nothing AndAlso Not Contains(item) Then Add(item)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As BaseLayoutItem)

@@ -17,19 +17,12 @@ Namespace DevExpress.XtraTreeList.Columns
     End Class
 
     Public Class TreeListColumnCollection
-        Inherits Collection(Of TreeListColumn)
+        Inherits DevExpress.Utils.ItemCollection(Of TreeListColumn)
 
         Private ReadOnly _owner As TreeList
 
         Public Sub New(owner As TreeList)
             _owner = owner
-        End Sub
-
-        Public Sub AddRange(columns As TreeListColumn())
-            If columns Is Nothing Then Return
-            For Each c As TreeListColumn In columns
-                Add(c)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As TreeListColumn)

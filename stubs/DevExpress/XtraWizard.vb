@@ -159,19 +159,12 @@ Namespace DevExpress.XtraWizard
 
     ''' <summary>Páginas del asistente, en orden de navegación.</summary>
     Public Class WizardPageCollection
-        Inherits System.Collections.ObjectModel.Collection(Of BaseWizardPage)
+        Inherits DevExpress.Utils.UniqueItemCollection(Of BaseWizardPage)
 
         Private ReadOnly _owner As WizardControl
 
         Public Sub New(ByVal owner As WizardControl)
             _owner = owner
-        End Sub
-
-        Public Sub AddRange(ByVal pages As BaseWizardPage())
-            If pages Is Nothing Then Exit Sub
-            For Each page As BaseWizardPage In pages
-                If page IsNot Nothing AndAlso Not Contains(page) Then Add(page)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As BaseWizardPage)

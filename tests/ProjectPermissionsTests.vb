@@ -82,8 +82,8 @@ Public Class ProjectPermissionsTests
                     Click(Dialog, "ActualizarProyectosBarButtonItem")
                     Dialog.BeginInvoke(Sub() Dialog.Close())
                 End Sub)
-            ' The refused list is Nothing, which the load's guard reaches through Projects.Count.
-            Assert.True(Boxes.Shown("ActualizarProyectosBarButtonItem_ItemClick: Object reference not set"), String.Join("|", Boxes.Texts))
+            ' The refused list is Nothing, which the load's guard refuses with its own message.
+            Assert.True(Boxes.Shown("ActualizarProyectosBarButtonItem_ItemClick: No hay proyectos para cargar"), String.Join("|", Boxes.Texts))
             Assert.False(Boxes.Shown("Sincronización realizada correctamente."))
         End Using
         Assert.False(File.Exists(Path.Combine(Copy.Folder, CLS_Project.PROJECTS_FILE_NAME)))

@@ -131,6 +131,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private _editorOriginal As Object
 
         Public Event CustomRowFilter As RowFilterEventHandler
+        Public Event ShowingEditor As System.ComponentModel.CancelEventHandler
         Public Event ShownEditor As EventHandler
         Public Event SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
 
@@ -551,15 +552,18 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Property
 
         ''' <summary>
-        ''' Opens an editor on the focused cell when the view and column allow editing, then raises
-        ''' ShownEditor. The editor is read-only when the view or column is (also when ShownEditor
-        ''' handlers make the column read-only).
+        ''' Raises ShowingEditor, then opens an editor on the focused cell when the view and column
+        ''' allow editing and no handler cancelled, then raises ShownEditor. The editor is read-only
+        ''' when the view or column is at the time it opens.
         ''' </summary>
         Public Sub ShowEditor()
             HideEditor()
             Dim column As GridColumn = _focusedColumn
             If column Is Nothing OrElse Not IsValidRowHandle(_focused) Then Return
             If Not ViewEditable OrElse Not column.OptionsColumn.AllowEdit Then Return
+            Dim showing As New System.ComponentModel.CancelEventArgs()
+            RaiseEvent ShowingEditor(Me, showing)
+            If showing.Cancel Then Return
             Dim value As Object = GetRowCellValue(_focused, column)
             Dim editor As BaseEdit
             If TypeOf column.RealColumnEdit Is RepositoryItemCheckEdit Then
@@ -572,7 +576,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             _editorOriginal = editor.EditValue
             _activeEditor = editor
             RaiseEvent ShownEditor(Me, EventArgs.Empty)
-            If _activeEditor IsNot Nothing AndAlso (ViewReadOnly OrElse column.OptionsColumn.ReadOnly) Then _activeEditor.Properties.ReadOnly = True
         End Sub
 
         ''' <summary>Writes the editor's value into the focused row when it changed and the editor is not read-only.</summary>

@@ -132,9 +132,9 @@ Public Class xPWC300010
                 ' SincronizeAndCreateProjectFile returns True or throws. After it the grid holds
                 ' fresh rows, so the marks are loaded again.
                 If SincronizeAndCreateProjectFile() Then
-                    If UserSelected.IsSuperUser Then
+                    If UserSelected IsNot Nothing AndAlso UserSelected.IsSuperUser Then
                         MarkAllProjects()
-                    Else
+                    ElseIf UserSelected IsNot Nothing Then
                         LoadPermissions(Iniciales)
                     End If
                     MessageBox.Show("Sincronización realizada correctamente.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -173,6 +173,11 @@ Public Class xPWC300010
                 ProjectsGridView.ApplyFindFilter("")
                 ProjectsGridView.ClearColumnsFilter()
                 ProjectsGridControl.Focus()
+
+                If UserSelected Is Nothing Then
+                    MessageBox.Show("No se encontró un usuario para las iniciales.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
 
                 Dim UserPuesto As PROCNASA.Classes.CLS_PUESTO = PROCNASA.Classes.CLS_PUESTO.GetPuestoByClave_(UserSelected.ClavePuesto)
                 Dim UserGroup As PROCNASA.Classes.CLS_GROUP = PROCNASA.Classes.CLS_GROUP.GetGroupByCode_(UserSelected.GroupCode)
@@ -331,7 +336,7 @@ Public Class xPWC300010
     ''' Dispara el evento que bloquea o desboqueas las celdas en el grid de acuerdo al valor del
     ''' grid
     ''' </summary>
-    Private Sub ProjectsGridView_ShownEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShownEditor
+    Private Sub ProjectsGridView_ShowingEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShowingEditor
 
         Try
 
@@ -343,7 +348,7 @@ Public Class xPWC300010
             End If
 
         Catch ex As Exception
-            MessageBox.Show(String.Format("ProjectsGridView_ShownEditor: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(String.Format("ProjectsGridView_ShowingEditor: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
     End Sub
@@ -546,7 +551,7 @@ Public Class xPWC300010
             tbl.Columns.Add("Replicated", GetType(Boolean))
 
 
-            If Projects Is Nothing AndAlso Projects.Count <= 0 Then
+            If Projects Is Nothing Then
                 Throw New Exception("No hay proyectos para cargar")
             End If
 

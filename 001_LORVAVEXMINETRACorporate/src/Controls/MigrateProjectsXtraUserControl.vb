@@ -440,14 +440,13 @@ Public Class MigrateProjectsXtraUserControl
                                     Dim ProjectsPX As DataRow() = dtProjectsToImport.Select(FiltroP)
                                     Dim row As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
                                     If ProjectsPX IsNot Nothing AndAlso ProjectsPX.Length > 0 Then
-                                        Status.Progress += 0.8
+                                        Status.Progress += 0.6
                                         SetProgressStatusDownload(Status)
                                         dtProjectsToImport.ImportRow(dtAllProjects.Rows(index))
                                         Dim rows As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
                                         If rows.Length > 0 Then
                                             rows(0)("Compartido") = "SI"
                                         End If
-                                        total += 1
                                     Else
                                         ' Groups and relations are read before puestos and users.
                                         ' ObtenerUsuarios appends to dtRelationProjectsUsers,
@@ -533,8 +532,9 @@ Public Class MigrateProjectsXtraUserControl
                         End If
                     End If
                 Next
-                ' FINISHED is the only event that hides the download splash, starts the import and
-                ' re-enables the buttons. It is not fired when dtAllProjects is empty or when the
+                ' FINISHED hides the download splash, starts the import and re-enables the
+                ' buttons. ERROR from the outer catch only hides the splash and re-enables the
+                ' buttons. FINISHED is not fired when dtAllProjects is empty or when the
                 ' outer catch runs.
                 CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "FINISHED"})
             End If
@@ -547,6 +547,8 @@ Public Class MigrateProjectsXtraUserControl
                 Status.Progress = Math.Ceiling(Status.Progress)
                 Status.ProjectId = CInt(ProjectId)
                 Status.MessageError = $"GetDataProjects: {ex.Message}"
+                SetProgressStatusDownload(Status)
+                CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "ERROR", .StrValue = Status.MessageError})
             End If
         Finally
             CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "HIDELOADING"})
@@ -557,7 +559,9 @@ Public Class MigrateProjectsXtraUserControl
         Try
             Select Case e.Response.StepCustom
                 Case "ERROR"
+                    SplashDownload.Hide()
                     MessageBox.Show($"Error: {e.Response.StrValue}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    EnableButtons(True)
                 Case "PROGRESS_DOWNLOAD"
                     Dim Response As ProcessStatus = TryCast(e.Response.Obj, ProcessStatus)
                     Dim Projects As DataRow() = dtAllProjects.Select($"PROJECTID = '{Response.ProjectId}'")
@@ -590,7 +594,7 @@ Public Class MigrateProjectsXtraUserControl
                     SplashDownload.SetDescription($"Descargando {e.Response.StrValue}: {e.Response.IntValue + 1}/{TotalProjects}")
                     SplashDownload.Show()
                 ' The download handler ignores HIDELOADING, and the splash closes on FINISHED
-                ' instead.
+                ' or ERROR instead.
                 Case "HIDELOADING"
                 Case "FINISHED"
                     SplashDownload.Hide()
@@ -635,7 +639,7 @@ Public Class MigrateProjectsXtraUserControl
                 row1("PROJECT_ID") = ProjectId
                 ' Groups count as duplicates when both name and description match. The check runs
                 ' first against the central data, then against groups already queued this run.
-                Dim Filter As String = $"GROUP_NAME = '{row1("GROUP_NAME")}' AND GROUP_DESCRIPTION = '{row1("GROUP_DESCRIPTION")}'"
+                Dim Filter As String = $"GROUP_NAME = '{row1("GROUP_NAME").ToString().Replace("'", "''")}' AND GROUP_DESCRIPTION = '{row1("GROUP_DESCRIPTION").ToString().Replace("'", "''")}'"
 
                 Dim RowsMinetra As DataRow() = dtGruposImported.Select(Filter)
                 If RowsMinetra.Length = 0 Then
@@ -957,7 +961,7 @@ Public Class MigrateProjectsXtraUserControl
                                 Dim User As PROCNASA.Classes.CLS_USUARIO = PROCNASA.Classes.CLS_USUARIO.GetEntityObject(Row1)
                                 Dim FilterDbMinetra As String = $"USER_ID = '{Row1("ID")}' AND PROJECT_ID = '{Row1("PROJECT_ID")}'"
                                 Dim RowRUG As DataRow() = dtRelationGroupsUsers.Select(FilterDbMinetra)
-                                Dim FilterMinetra As String = $"GROUP_NAME = '{Row1("GROUP_NAME")}'"
+                                Dim FilterMinetra As String = $"GROUP_NAME = '{Row1("GROUP_NAME").ToString().Replace("'", "''")}'"
                                 Dim RowsMinetraGroups As DataRow() = dtGruposImported.Select(FilterMinetra)
                                 ' The group is resolved in this order. A central group with the
                                 ' same name comes first. Next comes a group queued this run whose
@@ -969,7 +973,7 @@ Public Class MigrateProjectsXtraUserControl
                                 Else
                                     Dim rowsNew As DataRow() = dtGruposToImport.Select(FilterMinetra)
                                     If rowsNew.Length > 0 Then
-                                        If rowsNew(0)("NewId") > 0 Then
+                                        If rowsNew(0)("NewId") IsNot DBNull.Value AndAlso rowsNew(0)("NewId") > 0 Then
                                             User.GroupId = rowsNew(0)("NewId")
                                         End If
                                     Else
@@ -987,7 +991,7 @@ Public Class MigrateProjectsXtraUserControl
                                 Else
                                     Dim rowsNewP As DataRow() = dtPuestosToImport.Select(FilterMinetraP)
                                     If rowsNewP.Length > 0 Then
-                                        If rowsNewP(0)("NewId") > 0 Then
+                                        If rowsNewP(0)("NewId") IsNot DBNull.Value AndAlso rowsNewP(0)("NewId") > 0 Then
                                             User.ClavePuesto = rowsNewP(0)("CVEPUESS").ToString
                                         End If
                                     Else

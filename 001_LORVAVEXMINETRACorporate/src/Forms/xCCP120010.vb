@@ -101,6 +101,7 @@ Public Class xCCP120010
 
     Private Sub AddBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles AddBarButtonItem.ItemClick
         Dim f As ABCP.Forms.xPWC170011
+        If Not bEnableEvents Then Exit Sub
         Try
             ' Guards against opening a second dialog while one is open or data is loading.
             If bEnableEvents Then
@@ -108,6 +109,7 @@ Public Class xCCP120010
 
                 f = New ABCP.Forms.xPWC170011
                 f.ShowDialog()
+                f.Dispose()
 
                 LoadGroups()
             End If
@@ -119,6 +121,7 @@ Public Class xCCP120010
     End Sub
 
     Private Sub EditBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles EditBarButtonItem.ItemClick
+        If Not bEnableEvents Then Exit Sub
         Try
             If bEnableEvents Then
                 bEnableEvents = False
@@ -153,6 +156,7 @@ Public Class xCCP120010
                     LoadGroups()
                 End If
 
+                f.Dispose()
                 f = Nothing
             End If
         Catch ex As Exception

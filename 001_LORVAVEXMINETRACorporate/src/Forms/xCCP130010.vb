@@ -88,11 +88,13 @@ Public Class xCCP130010
 
 #Region "Events"
     Private Sub AddBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles AddBarButtonItem.ItemClick
+        If Not Me.bEnableEvents Then Exit Sub
         Try
             If Me.bEnableEvents Then
                 Me.bEnableEvents = False
                 Dim xNewForm As New ABCP.Forms.xPWC120011
                 xNewForm.ShowDialog()
+                xNewForm.Dispose()
                 LoadPuestos()
             End If
 
@@ -114,6 +116,7 @@ Public Class xCCP130010
     End Sub
 
     Private Sub DataGridControl_DoubleClick(sender As Object, e As EventArgs) Handles DataGridControl.DoubleClick
+        If Not Me.bEnableEvents Then Exit Sub
         Try
             If Me.bEnableEvents Then
                 Me.bEnableEvents = False
@@ -129,6 +132,7 @@ Public Class xCCP130010
                         xNewForm.ShowDialog()
                         LoadPuestos()
                     End If
+                    xNewForm.Dispose()
                     xNewForm = Nothing
                 End If
             End If

@@ -202,7 +202,7 @@ Public Class xCCP190011
                         ' the projects table gets two rows and the conflict table gets one.
                         For Each dr As DataRow In dt.Select("ReadyToImport = 0")
                             dtProjectsInGroupsConflict.ImportRow(dr)
-                            Dim rows() As DataRow = dtGroupsInConflict.Select($"GROUP_NAME = '{dr("GROUP_NAME").ToString}'")
+                            Dim rows() As DataRow = dtGroupsInConflict.Select($"GROUP_NAME = '{EscapeFilterValue(dr("GROUP_NAME").ToString)}'")
                             If rows IsNot Nothing AndAlso rows.Length <= 0 Then
                                 dtGroupsInConflict.ImportRow(dr)
                             End If
@@ -245,7 +245,7 @@ Public Class xCCP190011
                         End If
                         For Each dr As DataRow In dt.Select("ReadyToImport = 0")
                             dtProjectsInPuestosConflict.ImportRow(dr)
-                            Dim rows() As DataRow = dtPuestosInConflict.Select($"CVEPUESS = '{dr("CVEPUESS").ToString}'")
+                            Dim rows() As DataRow = dtPuestosInConflict.Select($"CVEPUESS = '{EscapeFilterValue(dr("CVEPUESS").ToString)}'")
                             If rows IsNot Nothing AndAlso rows.Length <= 0 Then
                                 dtPuestosInConflict.ImportRow(dr)
                             End If
@@ -287,7 +287,7 @@ Public Class xCCP190011
                         End If
                         For Each dr As DataRow In dt.Select("ReadyToImport = 0")
                             dtProjectsInUserConflict.ImportRow(dr)
-                            Dim rows() As DataRow = dtUsersInConflict.Select($"INICPW = '{dr("INICPW").ToString}'")
+                            Dim rows() As DataRow = dtUsersInConflict.Select($"INICPW = '{EscapeFilterValue(dr("INICPW").ToString)}'")
                             If rows IsNot Nothing AndAlso rows.Length <= 0 Then
                                 dtUsersInConflict.ImportRow(dr)
                             End If
@@ -315,7 +315,7 @@ Public Class xCCP190011
             ' Only a click on the Selección column changes the choice. The grids are read-only, so
             ' this code is the only place that sets "Select".
             If GridViewConflict.FocusedColumn.FieldName = "Select" Then
-                For Each dr As DataRow In dtProjectsConflict.Select($"{FieldName} = '{SearchValue}'")
+                For Each dr As DataRow In dtProjectsConflict.Select($"{FieldName} = '{EscapeFilterValue(SearchValue)}'")
                     dr.BeginEdit()
                     ' At most one project per key stays selected. Clicking the project that is
                     ' already selected clears it, and clicking any other project selects it and
@@ -329,7 +329,7 @@ Public Class xCCP190011
                     dr.EndEdit()
                 Next
                 dtProjectsConflict.AcceptChanges()
-                For Each dr As DataRow In dtSourceConflicts.Select($"{FieldName} = '{SearchValue}'")
+                For Each dr As DataRow In dtSourceConflicts.Select($"{FieldName} = '{EscapeFilterValue(SearchValue)}'")
                     dr.BeginEdit()
                     If dr("ProjectKey") = ProjectKey And dr("Select") = True Then
                         dr("Select") = False
@@ -347,8 +347,8 @@ Public Class xCCP190011
     ''' </summary>
     Private Sub MarkResolvedRow(FieldName As String, SearchValue As String, dtSource As DataTable, dtConflicts As DataTable)
         If Not String.IsNullOrWhiteSpace(FieldName) AndAlso Not String.IsNullOrWhiteSpace(SearchValue) AndAlso dtSource IsNot Nothing AndAlso dtConflicts IsNot Nothing Then
-            Dim selectedRow() As DataRow = dtConflicts.Select($"{FieldName} = '{SearchValue}' AND Select = 1")
-            Dim Rows() As DataRow = dtSource.Select($"{FieldName} = '{SearchValue}'")
+            Dim selectedRow() As DataRow = dtConflicts.Select($"{FieldName} = '{EscapeFilterValue(SearchValue)}' AND Select = 1")
+            Dim Rows() As DataRow = dtSource.Select($"{FieldName} = '{EscapeFilterValue(SearchValue)}'")
             If Rows IsNot Nothing AndAlso Rows.Length > 0 Then
                 ' Resolved is true only when exactly one project is selected for the key, so
                 ' clearing the selection marks the key unresolved again.
@@ -368,7 +368,7 @@ Public Class xCCP190011
         ' empty grid with the same columns. Changes made to the bound copy do not reach
         ' dtConflicts.
         Dim dtNewProjectsConflit As DataTable = dtConflicts.Clone
-        Dim dtResults() As DataRow = dtConflicts.Select($"[{FieldName}] = '{SearchValue}'")
+        Dim dtResults() As DataRow = dtConflicts.Select($"[{FieldName}] = '{EscapeFilterValue(SearchValue)}'")
         If dtResults IsNot Nothing AndAlso dtResults.Length > 0 Then
             For Each dr In dtResults
                 dtNewProjectsConflit.ImportRow(dr)
@@ -382,7 +382,7 @@ Public Class xCCP190011
     ''' </summary>
     Private Function ValidateConflicts(FieldName As String, dtConflicts As DataTable, dtProjectsConflicts As DataTable) As Boolean
         For Each dr As DataRow In dtConflicts.Rows
-            Dim projectsSelected() As DataRow = dtProjectsConflicts.Select($"{FieldName} = '{dr(FieldName)}' AND Select = 1")
+            Dim projectsSelected() As DataRow = dtProjectsConflicts.Select($"{FieldName} = '{EscapeFilterValue(dr(FieldName).ToString)}' AND Select = 1")
             If projectsSelected Is Nothing OrElse projectsSelected.Length <= 0 Then
                 Return False
             End If
@@ -397,14 +397,14 @@ Public Class xCCP190011
     Private Overloads Shared Sub UpdateDataSet(FieldName As String, dtConflicts As DataTable, dtProjectsConflict As DataTable, ByRef dsDATA As DataSet)
         If dtConflicts IsNot Nothing AndAlso dtConflicts.Rows.Count > 0 Then
             For Each dr As DataRow In dtConflicts.Rows
-                Dim SelectedSearch As String = $"{FieldName} = '{dr(FieldName)}' AND Select = 1"
+                Dim SelectedSearch As String = $"{FieldName} = '{EscapeFilterValue(dr(FieldName).ToString)}' AND Select = 1"
                 Dim dtProjectsToUpdate() As DataRow = dtProjectsConflict.Select(SelectedSearch)
                 If dtProjectsToUpdate IsNot Nothing AndAlso dtProjectsToUpdate.Length > 0 Then
                     For Each drProject In dtProjectsToUpdate
                         Dim TableName As String = drProject("TableName").ToString
                         Dim CurrentDataTable As DataTable = dsDATA.Tables(TableName)
                         ' Only the first row with the key in that table is marked.
-                        Dim rows() As DataRow = CurrentDataTable.Select($"{FieldName} = '{dr($"{FieldName}")}'")
+                        Dim rows() As DataRow = CurrentDataTable.Select($"{FieldName} = '{EscapeFilterValue(dr($"{FieldName}").ToString)}'")
                         If rows IsNot Nothing AndAlso rows.Length > 0 Then
                             rows(0).BeginEdit()
                             rows(0)("ReadyToImport") = True
@@ -469,5 +469,8 @@ Public Class xCCP190011
             XtraTab.Text = $"{TabName} ({UnresolvedRows})"
         End If
     End Sub
+    Private Shared Function EscapeFilterValue(value As String) As String
+        Return If(value, "").Replace("'", "''")
+    End Function
 End Class
 End Namespace

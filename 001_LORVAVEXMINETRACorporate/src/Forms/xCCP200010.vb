@@ -206,6 +206,7 @@ Public Class xCCP200010
             End If
         Catch ex As Exception
             MessageBox.Show($"DeleteUser: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Throw
         End Try
     End Sub
 

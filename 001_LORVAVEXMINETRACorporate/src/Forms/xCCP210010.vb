@@ -35,6 +35,7 @@ Public Class xCCP210010
             '-----------Dipaly Form Name
             '---------------------------------------------------------
             Me.FormNameBarStaticItem.Caption = Me.Name
+            Me.LoadData()
 
         Catch ex As Exception
             MessageBox.Show(String.Format("xCNC330010_Load: {0}", ex.Message), "Información", _
@@ -56,8 +57,8 @@ Public Class xCCP210010
     End Sub
     Private Sub SaveBarButtonItem_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles SaveBarButtonItem.ItemClick
         Try
-            ' The save runs only while bEnableEvents is True; the flag is set back to True only in
-            ' the Catch.
+            ' The save runs only while bEnableEvents is True; the flag is set back to True after the
+            ' save and in the Catch.
             If Me.bEnableEvents Then
                 Me.bEnableEvents = False
                 ' The row is updated only when dtProjects holds a row with the same PROJECTID;
@@ -70,6 +71,7 @@ Public Class xCCP210010
                     Me.Registro("PASSWORDUSER") = Me.UserTextEdit.Text.Trim
                     Me.Registro("PASSWORDPASSWORD") = Me.PasswordTextEdit.Text.Trim
                 End If
+                Me.bEnableEvents = True
             End If
         Catch ex As Exception
             MessageBox.Show(String.Format("SaveBarButtonItem_ItemClick: {0}", ex.Message), "Información", _

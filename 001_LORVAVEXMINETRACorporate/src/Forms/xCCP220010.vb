@@ -94,7 +94,7 @@ Public Class xCCP220010
             ' message.
             If Registro.RowState = DataRowState.Modified Then
                 ' A duplicate needs both the name and the description to match.
-                Dim rows As DataRow() = dtGruposFinal.Select(String.Format("GROUP_NAME = '{0}' AND GROUP_DESCRIPTION = '{1}'", CType(Registro("GROUP_NAME"), String), CType(Registro("GROUP_DESCRIPTION"), String)))
+                Dim rows As DataRow() = dtGruposFinal.Select(String.Format("GROUP_NAME = '{0}' AND GROUP_DESCRIPTION = '{1}'", CType(Registro("GROUP_NAME"), String).Replace("'", "''"), CType(Registro("GROUP_DESCRIPTION"), String).Replace("'", "''")))
                 If rows IsNot Nothing AndAlso rows.Length > 0 Then
                     MessageBox.Show("Ya existe un grupo con los mismos datos", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     NombreTextEdit.Focus()
@@ -112,7 +112,7 @@ Public Class xCCP220010
     Private Sub DeleteGroup()
         Try
 
-            If Registro("IdInterno") IsNot DBNull.Value AndAlso String.IsNullOrEmpty(CType(Registro("IdInterno"), String)) Then
+            If Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(CType(Registro("IdInterno"), String)) Then
                 Dim Row As DataRow() = dtGruposFinal.Select(String.Format("IdInterno = '{0}'", Registro("IdInterno")))
                 Dim RowConflic As DataRow() = dtGruposConflictos.Select(String.Format("IdInterno = '{0}'", Registro("IdInterno")))
                 If Row.Length > 0 Then

@@ -194,6 +194,7 @@ Public Class xCCP230010
             End If
         Catch ex As Exception
             MessageBox.Show(String.Format("DeletePuesto: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Throw
         End Try
     End Sub
 #End Region

@@ -83,7 +83,9 @@ Public Class xCCP250010
             If Not ProjectsProductsList Is Nothing Then
                 ProjectsProductsList.Sort(Function(x, y) CType(x, CLS_ProjectInfo).Id.CompareTo(CType(y, CLS_ProjectInfo).Id))
             End If
-            GetProducts(ProjectsProductsList)
+            If Not GetProducts(ProjectsProductsList) Then
+                UpdateProductsWizardControl.SelectedPage.AllowNext = False
+            End If
         Catch ex As Exception
             MessageBox.Show(String.Format("xCNC370010_Load: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
@@ -327,6 +329,7 @@ Public Class xCCP250010
             End If
             Return True
         Catch ex As Exception
+            MessageBox.Show(String.Format("GetProducts: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
         End Try
     End Function
@@ -622,6 +625,7 @@ Public Class xCCP250010
             End If
         Catch ex As Exception
             Console.WriteLine(String.Format("UpdateProductVersion: {0}", ex.Message))
+            UpdateError = True
         End Try
     End Sub
 
@@ -630,7 +634,9 @@ Public Class xCCP250010
     End Sub
 
     Private Sub RestoreCurrentUser()
-        gUsuario = CurrentUser
+        If Not CurrentUser Is Nothing Then
+            gUsuario = CurrentUser
+        End If
     End Sub
 
 #End Region

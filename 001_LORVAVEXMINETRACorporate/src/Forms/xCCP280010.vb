@@ -147,7 +147,7 @@ Namespace Forms
 
                 Else
 
-                    Dim BDLevelInfo As CLS_Level_Info = LevelBal.GetLevelByAlias(AliasTextEdit.Text)
+                    Dim BDLevelInfo As CLS_Level_Info = LevelBal.GetLevelByAlias(AliasTextEdit.Text.Trim())
                     If BDLevelInfo IsNot Nothing Then
                         If LevelInfo.Id <> BDLevelInfo.Id Then
                             AliasTextEdit.Focus()

@@ -81,10 +81,11 @@ Public Class xCNC190010
                         ' Index 1 is the default, so a project with differing settings keeps it.
                         CreateProjectXtraUserControl1.ServerRadioGroup.SelectedIndex = 1
                         ' Radio index 0 is chosen only when the Password, Estuder and Ebook
-                        ' entries share one server, one user and one password, all compared
-                        ' case-insensitively. If any Password value is Nothing or any pair
-                        ' differs, index 1 from the line above stays.
-                        If ProjectInfo.PasswordServer IsNot Nothing AndAlso ProjectInfo.PasswordServer.Equals(ProjectInfo.EstuderServer, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordServer.Equals(ProjectInfo.EbookServer, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordUser IsNot Nothing AndAlso ProjectInfo.PasswordUser.Equals(ProjectInfo.EstuderUser, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordUser.Equals(ProjectInfo.EbookUser, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordPassword IsNot Nothing AndAlso ProjectInfo.PasswordPassword.Equals(ProjectInfo.EstuderPassword, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordPassword.Equals(ProjectInfo.EbookPassword, StringComparison.OrdinalIgnoreCase) Then
+                        ' entries share one server, one user and one password. Servers and
+                        ' users are compared case-insensitively and passwords exactly. If any
+                        ' Password value is Nothing or any pair differs, index 1 from the line
+                        ' above stays.
+                        If ProjectInfo.PasswordServer IsNot Nothing AndAlso ProjectInfo.PasswordServer.Equals(ProjectInfo.EstuderServer, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordServer.Equals(ProjectInfo.EbookServer, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordUser IsNot Nothing AndAlso ProjectInfo.PasswordUser.Equals(ProjectInfo.EstuderUser, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordUser.Equals(ProjectInfo.EbookUser, StringComparison.OrdinalIgnoreCase) AndAlso ProjectInfo.PasswordPassword IsNot Nothing AndAlso ProjectInfo.PasswordPassword.Equals(ProjectInfo.EstuderPassword, StringComparison.Ordinal) AndAlso ProjectInfo.PasswordPassword.Equals(ProjectInfo.EbookPassword, StringComparison.Ordinal) Then
                             CreateProjectXtraUserControl1.ServerRadioGroup.SelectedIndex = 0
                         End If
                         ' The radio index and ProjectInfo are both set before BindControls is

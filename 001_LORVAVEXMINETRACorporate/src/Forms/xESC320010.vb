@@ -140,9 +140,9 @@ Public Class xESC320010
             Dim sNewMailDestiny As String = InputBox("Correo destino", "Información")
             ' The recipient text is split on ";" into the list that is passed to the send call; a
             ' single address gives a one-item list.
-            Dim listMailDestiny As List(Of String) = sNewMailDestiny.Split(";"c).ToList()
+            Dim listMailDestiny As List(Of String) = sNewMailDestiny.Split(";"c).Select(Function(m) m.Trim()).ToList()
 
-            If CLS_Email.IsValidEmailAddress(sNewMailDestiny) Then
+            If listMailDestiny.TrueForAll(Function(m) CLS_Email.IsValidEmailAddress(m)) Then
                 Dim iRet As Integer
 
                 Dim strHostSender As String = ServerTextEdit.Text

@@ -69,10 +69,11 @@ Public Class ImportProjectsXtraUserControl
                     bEnableEvents = True
                 Case "FINISHED"
                 Case "LOAD_PROJECTS"
-                    ' A missing or empty list leaves the grid's data source as it was, but
-                    ' ListProjects itself still takes the new value.
-                    ListProjects = TryCast(e.Response.Obj, List(Of BusinessLayer.CLS_ProjectImporter.CLS_ProjectInfo))
-                    If ListProjects IsNot Nothing AndAlso ListProjects.Count > 0 Then
+                    ' A missing or empty list leaves both the grid's data source and
+                    ' ListProjects as they were.
+                    Dim NewList As List(Of BusinessLayer.CLS_ProjectImporter.CLS_ProjectInfo) = TryCast(e.Response.Obj, List(Of BusinessLayer.CLS_ProjectImporter.CLS_ProjectInfo))
+                    If NewList IsNot Nothing AndAlso NewList.Count > 0 Then
+                        ListProjects = NewList
                         ProjectsGridControl.DataSource = ListProjects
                     End If
                     ProjectsGridView.RefreshData()
@@ -292,9 +293,11 @@ Public Class ImportProjectsXtraUserControl
     Private Function ViewConflicts(ByVal ImportInfo As BusinessLayer.CLS_ProjectImporter.CLS_Import_Info) As Boolean
         Try
             ' OK from the conflicts dialog means the import may go on with this ImportInfo.
-            If (New Forms.xCCP190011 With {.ImportInfo = ImportInfo}).ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Return True
-            End If
+            Using vConflicts As New Forms.xCCP190011 With {.ImportInfo = ImportInfo}
+                If vConflicts.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Return True
+                End If
+            End Using
 
             Try
                 ' On cancel, the downloaded tables and name lists are emptied and disposed, so

@@ -371,7 +371,7 @@ Public Class CLS_Corporate_BAL
                         ' Each user takes the description of the first puesto with the same
                         ' CVEPUESS. Users with no match keep a Null DESPUESS. An empty puestos
                         ' table skips the lookup entirely.
-                        Dim rowPuestos() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUsuario("CVEPUESS").ToString()}'")
+                        Dim rowPuestos() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUsuario("CVEPUESS").ToString().Replace("'", "''")}'")
 
                         If Not rowPuestos Is Nothing AndAlso rowPuestos.Length > 0 Then
                             rowUsuario("DESPUESS") = rowPuestos(0)("DESPUESS").ToString()
@@ -707,13 +707,13 @@ Public Class CLS_Corporate_BAL
                     Select Case TableName
                         Case "Proyectos"
                         Case "Productos"
-                            filter = $"ProjectId = {row("ProjectId").ToString()} AND PROGRAMCODE = '{row("PROGRAMCODE").ToString()}'"
+                            filter = $"ProjectId = {row("ProjectId").ToString()} AND PROGRAMCODE = '{row("PROGRAMCODE").ToString().Replace("'", "''")}'"
                         Case "Usuarios"
-                            filter = $"LOGIN = '{row("LOGIN").ToString()}'"
+                            filter = $"LOGIN = '{row("LOGIN").ToString().Replace("'", "''")}'"
                         Case "Grupos"
-                            filter = $"GROUP_NAME = '{row("GROUP_NAME").ToString()}'"
+                            filter = $"GROUP_NAME = '{row("GROUP_NAME").ToString().Replace("'", "''")}'"
                         Case "Puestos"
-                            filter = $"CVEPUESS = '{row("CVEPUESS").ToString()}'"
+                            filter = $"CVEPUESS = '{row("CVEPUESS").ToString().Replace("'", "''")}'"
                     End Select
 
                     If Not filter Is Nothing Then
@@ -806,11 +806,11 @@ Public Class CLS_Corporate_BAL
                 sBuilder.AppendFormat(";Connection Timeout={0}", Timeout)
             End If
 
-            If String.IsNullOrWhiteSpace(sBuilder.ToString()) Then
+            If String.IsNullOrWhiteSpace(ConnectionString) Then
                 Throw New Exception("No se recibió la cadena conexión.")
             End If
 
-            Using Connection As New SqlConnection(ConnectionString)
+            Using Connection As New SqlConnection(sBuilder.ToString())
                 Connection.Open()
                 Connection.Close()
             End Using

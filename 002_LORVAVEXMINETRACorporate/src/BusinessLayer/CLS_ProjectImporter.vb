@@ -26,8 +26,8 @@ Public Class CLS_ProjectImporter
             ' yields no projects.
             If daProjects Is Nothing Then Throw New Exception($"La licnecia {License} no tiene proyectos.")
 
-            ' Versions are compared as strings, character by character, not by numeric parts.
-            daProjects = daProjects.FindAll(Function(x) x.Exe_Version > "5.1.0.0")
+            ' Versions are compared by numeric parts; a value that does not parse is compared as a string.
+            daProjects = daProjects.FindAll(Function(x) IsNewerVersion(x.Exe_Version, "5.1.0.0"))
 
             Dim Projects As List(Of CLS_ProjectImporter.CLS_ProjectInfo) = CLS_ProjectInfo.ConvertList(daProjects)
 
@@ -64,6 +64,12 @@ Public Class CLS_ProjectImporter
     Public Sub PostCallbackObject(StepCustom As String, Obj As Object)
         If Callback IsNot Nothing Then Callback.FireEvent(New CLS_BackgroundResponseInfo() With {.StepCustom = StepCustom, .Obj = Obj})
     End Sub
+
+    Private Shared Function IsNewerVersion(value As String, minimum As String) As Boolean
+        Dim parsed As Version = Nothing
+        If Version.TryParse(value, parsed) Then Return parsed > Version.Parse(minimum)
+        Return value > minimum
+    End Function
 
     Public Sub DownloadInformation(ListProjects As List(Of CLS_ProjectImporter.CLS_ProjectInfo))
         Try
@@ -208,7 +214,7 @@ Public Class CLS_ProjectImporter
 
                         For Each row As DataRow In dtG.Rows
                             If dtCorpGroups IsNot Nothing AndAlso dtCorpGroups.Rows.Count > 0 Then
-                                Dim dr() As DataRow = dtCorpGroups.Select($"GROUP_NAME = '{row("GROUP_NAME")}'")
+                                Dim dr() As DataRow = dtCorpGroups.Select($"GROUP_NAME = '{row("GROUP_NAME").ToString.Replace("'", "''")}'")
                                 row("ExistsInCorp") = If(dr IsNot Nothing AndAlso dr.Length > 0, True, False)
                             End If
                             row("ParentKey") = row("GROUP_NAME")
@@ -234,7 +240,7 @@ Public Class CLS_ProjectImporter
                                         ' stays ready in every project. It is also the fallback
                                         ' group name when a user is imported.
                                         If Not String.IsNullOrWhiteSpace(thisGroupName) AndAlso thisGroupName = "Grupo Default" Then Continue For
-                                        Dim dr() As DataRow = otherdt.Select($"GROUP_NAME = '{thisGroupName}'")
+                                        Dim dr() As DataRow = otherdt.Select($"GROUP_NAME = '{thisGroupName.Replace("'", "''")}'")
                                         If dr IsNot Nothing AndAlso dr.Length > 0 Then
                                             row("ReadyToImport") = False
                                             importer.HasConflictsInGroups = True
@@ -650,7 +656,7 @@ Public Class CLS_ProjectImporter
                                             ' ExistsInCorp, so the name is only added after a
                                             ' positive insert result.
                                             For Each ot As String In Importer.GroupsTableNameList
-                                                Dim drOT() As DataRow = Importer.dsDATA.Tables(ot).Select($"GROUP_NAME = '{dtGpos(0)("GROUP_NAME")}' AND ReadyToImport = 1")
+                                                Dim drOT() As DataRow = Importer.dsDATA.Tables(ot).Select($"GROUP_NAME = '{dtGpos(0)("GROUP_NAME").ToString.Replace("'", "''")}' AND ReadyToImport = 1")
                                                 If drOT IsNot Nothing AndAlso drOT.Length > 0 Then
                                                     If Not drOT(0)("ExistsInCorp") AndAlso CBool(drOT(0)("ReadyToImport")) Then
                                                         'El Usuario al importarlo, ya habia sido importado en otro proyecto
@@ -682,7 +688,7 @@ Public Class CLS_ProjectImporter
                                 Usuario.GroupsNames = CorpGroupsNames
 
                                 'Puesto
-                                Dim drPT() As DataRow = dtPuestos.Select($"ID = {rowUsuario("PUESTO")}")
+                                Dim drPT() As DataRow = If(IsDBNull(rowUsuario("PUESTO")), New DataRow() {}, dtPuestos.Select($"ID = {rowUsuario("PUESTO")}"))
                                 If drPT IsNot Nothing AndAlso drPT.Length > 0 Then
                                     If CBool(drPT(0)("ExistsInCorp")) Then
                                         Usuario.ClavePuesto = CType(drPT(0)("CVEPUESS"), String)
@@ -692,7 +698,7 @@ Public Class CLS_ProjectImporter
                                         ' inserted on demand. ClavePuesto is set only when a row
                                         ' is found.
                                         For Each ot As String In Importer.PuestosTableNameList
-                                            Dim drOT() As DataRow = Importer.dsDATA.Tables(ot).Select($"CVEPUESS = '{drPT(0)("CVEPUESS")}' AND ReadyToImport = 1")
+                                            Dim drOT() As DataRow = Importer.dsDATA.Tables(ot).Select($"CVEPUESS = '{drPT(0)("CVEPUESS").ToString.Replace("'", "''")}' AND ReadyToImport = 1")
                                             If drOT IsNot Nothing AndAlso drOT.Length > 0 Then
                                                 If Not drOT(0)("ExistsInCorp") AndAlso CBool(drOT(0)("ReadyToImport")) Then
                                                     Dim PuestoItem As PROCNASA.Classes.CLS_PUESTO = PROCNASA.Classes.CLS_PUESTO.GetEntityObject(drOT(0))

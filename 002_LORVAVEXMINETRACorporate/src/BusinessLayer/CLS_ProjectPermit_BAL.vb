@@ -213,16 +213,17 @@ Public Class CLS_ProjectPermit_BAL
                 For Each Permit In ProjectsDestination
 
                     ' Each project has its own Try, so one failure does not stop the rest.
-                    ' Replicated is True whenever the branch finishes without throwing.
+                    ' Replicated is True only when the branch finishes and its step reports success.
                     Try
+                        Dim StepOk As Boolean = True
                         If Permit.Permit Then
-                            ReplicateUser(User.Iniciales, Permit.ProjectKey)
+                            StepOk = ReplicateUser(User.Iniciales, Permit.ProjectKey)
                         Else
                             If Not UserHasPermition(User.Iniciales, Permit.ProjectKey) Then
-                                DeleteUserInProject(User.Iniciales, Permit.ProjectKey)
+                                StepOk = (DeleteUserInProject(User.Iniciales, Permit.ProjectKey) <> 0)
                             End If
                         End If
-                        Permit.Replicated = True
+                        Permit.Replicated = StepOk
                     Catch ex As Exception
                         Permit.Replicated = False
                     Finally

@@ -127,9 +127,9 @@ Public Class CLS_Level_DAL
     Function Delete(Level As CLS_Level_Info) As Integer
         Dim strsql As New StringBuilder
         strsql.AppendFormat("DELETE FROM dbLEVELS WHERE {0} = {1} AND {0} <> 1;", "CVE_ENC", Level.Id) ''NO disminuir NIVEL Organizacion
-        ' This runs even when the first statement deletes nothing, including for CVE_ENC 1, so
-        ' links for that alias are removed anyway.
-        strsql.AppendFormat("DELETE FROM dbLEVELS_PROJECT WHERE {0} = '{1}'", "ALIAS", SqlText(Level.LevelAlias))
+        ' This runs only when the first statement deletes the level row, so links for CVE_ENC 1
+        ' are kept.
+        strsql.AppendFormat("IF @@ROWCOUNT > 0 DELETE FROM dbLEVELS_PROJECT WHERE {0} = '{1}'", "ALIAS", SqlText(Level.LevelAlias))
         Return SqlHelper.ExecuteNonQuery(strsql.ToString(), ConnectionString)
     End Function
     Function GetLevelByAlias(LevelAlias As String) As CLS_Level_Info
@@ -189,7 +189,7 @@ Public Class CLS_Level_DAL
             strsql.AppendFormat("'{0}' ", SqlText(Assignment.Clave))
             strsql.Append(");")
             strsql.Append("SELECT @@IDENTITY ")
-            Return SqlHelper.ExecuteNonQuery(strsql.ToString, ConnectionString)
+            Return CInt(SqlHelper.ExecuteScalar(strsql.ToString, ConnectionString))
         Catch ex As Exception
             Throw New Exception($"AssignProject: {ex.Message}")
         End Try

@@ -227,6 +227,8 @@ Friend Class SesionSql
                 destino.CopyFrom(archivo)
             End Using
             w.Done(0, 0, False)
+        ElseIf TypeOf st Is PredicateSetStatement Then
+            ' SET XACT_ABORT ON and the like: an error already ends the batch and rolls back its transaction
         ElseIf TypeOf st Is SetIdentityInsertStatement Then
             ' SQLite accepts explicit values in an INTEGER PRIMARY KEY column
         Else

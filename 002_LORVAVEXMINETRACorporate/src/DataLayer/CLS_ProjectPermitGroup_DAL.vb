@@ -32,7 +32,7 @@ Public Class CLS_ProjectPermitGroup_DAL
     Public Function SavePermissions(GroupCode As String, ListPermissions As List(Of CLS_ProjectGroupPermission_Info)) As Boolean
         Try
             Dim Query As New System.Text.StringBuilder
-            Query.Append("BEGIN TRAN;")
+            Query.Append("SET XACT_ABORT ON;BEGIN TRAN;")
             Query.Append(String.Format("DELETE dbPROJECT_PERMIT_GROUPS WHERE GROUP_CODE = '{0}';", SqlText(GroupCode)))
             For Each item As CLS_ProjectGroupPermission_Info In ListPermissions
                 Query.Append("INSERT INTO dbPROJECT_PERMIT_GROUPS (")

@@ -4,6 +4,7 @@ Imports System
 Imports System.Collections.Generic
 Imports System.Data
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports System.Text
 Imports System.Windows.Forms
 
@@ -63,10 +64,11 @@ Namespace DataLayer
             ' In VB a Nothing string compares equal to "", so both empty and Nothing user names
             ' select integrated Windows security.
             If Not UserName = "" Then
-                SQLCnMaster.ConnectionString = String.Format("server={0};uid={1};pwd={2};database=master",
-                                                             Server, UserName, Password)
-                SQLCnDatabase.ConnectionString = String.Format("server={0};uid={1};pwd={2};database={3}",
-                                                               Server, UserName, Password, Database)
+                Dim Builder As New SqlConnectionStringBuilder With {.DataSource = If(Server, ""), .UserID = UserName,
+                                                                    .Password = If(Password, ""), .InitialCatalog = "master"}
+                SQLCnMaster.ConnectionString = Builder.ConnectionString
+                Builder.InitialCatalog = If(Database, "")
+                SQLCnDatabase.ConnectionString = Builder.ConnectionString
             Else
                 SQLCnMaster.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog=master; Server={0}", Server)
                 SQLCnDatabase.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog={0}; Server={1}",
@@ -92,8 +94,7 @@ Namespace DataLayer
 
                 'Set test database
                 If Not UserName = "" Then
-                    SqlCnDatabaseTest.ConnectionString = String.Format("server={0};uid={1};pwd={2};database={3}",
-                                                                       Server, UserName, Password, Database)
+                    SqlCnDatabaseTest.ConnectionString = SQLCnDatabase.ConnectionString
                 Else
                     SqlCnDatabaseTest.ConnectionString =
                         String.Format(
@@ -265,7 +266,7 @@ Namespace DataLayer
 
                 Sql.Append("UPDATE dbPROJECTS SET ")
                 Sql.AppendFormat("EXE_VERSION = '{0}' ", SqlValue(Version))
-                Sql.AppendFormat("WHERE PROJECTID = {0}", ProjectId)
+                Sql.AppendFormat("WHERE PROJECTID = {0}; SELECT @@ROWCOUNT;", ProjectId)
 
                 Return CInt(SqlHelper.ExecuteScalar(Sql.ToString, CONFIG_CORP.DbMinetraConnectionString))
             Catch ex As Exception
@@ -310,7 +311,7 @@ Namespace DataLayer
 
                 Return Result
             Catch ex As Exception
-                Throw New Exception(Format("GetProjects: {0}", ex.Message))
+                Throw New Exception(String.Format("GetProjects: {0}", ex.Message))
             End Try
         End Function
 
@@ -509,9 +510,9 @@ Namespace DataLayer
 
                 With ProjectInfo
                     Sql.Append("(")
-                    ' This is a month-first text literal; the server reads it under the session's
-                    ' date format setting.
-                    Sql.AppendFormat("'{0}',", Format(.CreationDate, "MM/dd/yyyy HH:mm:ss"))
+                    ' This is an ISO 8601 text literal; the server reads it the same way under any
+                    ' session date format setting.
+                    Sql.AppendFormat("'{0}',", .CreationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture))
 
                     Sql.AppendFormat("{0},", .Id.ToString)
                     Sql.AppendFormat("'{0}',", SqlValue(.ProjectKey))
@@ -599,7 +600,7 @@ Namespace DataLayer
                     ' DateTime.MinValue (year 1) would fail. Any date before 1900-01-01 is
                     ' replaced by the server clock through GETDATE().
                     If .CreationDate >= DateNull Then
-                        Sql.AppendFormat("'{0}',", Format(.CreationDate, "MM/dd/yyyy HH:mm:ss"))
+                        Sql.AppendFormat("'{0}',", .CreationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture))
                     Else
                         Sql.Append("GETDATE(),")
                     End If

@@ -159,8 +159,8 @@ Public Class CLS_Usuario_DAL
         Try
             Dim sb As New System.Text.StringBuilder
             sb.Append("BEGIN TRAN;")
+            sb.AppendFormat("DELETE dbREL_GROUP_USER where INICPW IN (SELECT INICPW FROM dbTABPASS WHERE CVE_ENC={0});", Id)
             sb.AppendFormat("DELETE FROM dbTABPASS WHERE CVE_ENC={0};", Id)
-            sb.AppendFormat("DELETE dbREL_GROUP_USER where USER_ID={0}", Id)
             sb.Append("COMMIT TRAN;")
             Dim returnValue As Integer = SqlHelper.ExecuteNonQuery(sb.ToString(), [GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
             Return returnValue

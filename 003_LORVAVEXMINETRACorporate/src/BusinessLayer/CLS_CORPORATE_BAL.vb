@@ -590,13 +590,13 @@ Public Class CLS_Corporate_BAL
                         ' Products must match on both project and program code. Users, groups and
                         ' positions match on one key across the whole central table, whatever
                         ' project the central row belongs to.
-                        whereDB = $"ProjectId = {dr("ProjectId").ToString()} AND PROGRAMCODE = '{dr("PROGRAMCODE").ToString()}'"
+                        whereDB = $"ProjectId = {dr("ProjectId").ToString()} AND PROGRAMCODE = '{Replace(dr("PROGRAMCODE").ToString(), "'", "''")}'"
                     Case "Usuarios"
-                        whereDB = $"LOGIN = '{dr("LOGIN").ToString()}'"
+                        whereDB = $"LOGIN = '{Replace(dr("LOGIN").ToString(), "'", "''")}'"
                     Case "Grupos"
-                        whereDB = $"GROUP_NAME = '{dr("GROUP_NAME").ToString()}'"
+                        whereDB = $"GROUP_NAME = '{Replace(dr("GROUP_NAME").ToString(), "'", "''")}'"
                     Case "Puestos"
-                        whereDB = $"CVEPUESS = '{dr("CVEPUESS").ToString()}'"
+                        whereDB = $"CVEPUESS = '{Replace(dr("CVEPUESS").ToString(), "'", "''")}'"
                 End Select
                 If whereDB IsNot Nothing Then
                     Dim drsDB = dbcDataSource.Select(whereDB)
@@ -682,10 +682,10 @@ Public Class CLS_Corporate_BAL
             Dim strCn As New StringBuilder
             strCn.Append(ConnectionString)
             If Timeout > 0 Then strCn.AppendFormat(";Connection Timeout={0}", Timeout)
-            If String.IsNullOrWhiteSpace(strCn.ToString()) Then Throw New Exception("No se recibió la cadena conexión.")
+            If String.IsNullOrWhiteSpace(ConnectionString) Then Throw New Exception("No se recibió la cadena conexión.")
             ' Opening and closing only proves the connection works. Any failure is rethrown with
             ' the "CheckDataBase:" prefix.
-            Using cn As New SqlClient.SqlConnection(ConnectionString)
+            Using cn As New SqlClient.SqlConnection(strCn.ToString())
                 cn.Open()
                 cn.Close()
             End Using

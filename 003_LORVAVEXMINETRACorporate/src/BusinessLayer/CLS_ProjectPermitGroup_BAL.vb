@@ -27,6 +27,7 @@ Public Class CLS_ProjectPermitGroup_BAL
         Try
 
             Dim BalPermits As New CLS_ProjectPermit_BAL
+            Dim AllReplicated As Boolean = True
             ' CONFIG is process-wide and is not restored afterwards. ReplicateUser then overwrites
             ' its password connection fields for each user.
             LORVAVEX.PROCNASA.GLOBAL.CONFIG = New CLS_Project().GetConnectionStringsObject(Project)
@@ -45,11 +46,13 @@ Public Class CLS_ProjectPermitGroup_BAL
 
                     Dim passConn = SqlHelper.BuildSQLConnectionString(Project.PasswordServer, Project.PasswordUser, Project.PasswordPassword, Project.PasswordDatabase)
                     ' ReplicateUser returns False instead of throwing, so one failed user does not
-                    ' stop the loop, and this method still returns True.
-                    CLS_ProjectPermit_BAL.ReplicateUser(User, passConn)
+                    ' stop the loop, and this method then returns False.
+                    If Not CLS_ProjectPermit_BAL.ReplicateUser(User, passConn) Then
+                        AllReplicated = False
+                    End If
                 Next
             End If
-            Return True
+            Return AllReplicated
         Catch ex As Exception
             Throw New Exception($"ReplicateUsersByGroup: {ex.Message}")
         End Try

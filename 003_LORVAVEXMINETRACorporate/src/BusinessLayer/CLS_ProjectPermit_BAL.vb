@@ -194,13 +194,14 @@ Public Class CLS_ProjectPermit_BAL
                 Dim BalProject As New CLS_Proyecto_BAL
                 For Each permit In PermitsToSave
                     Try
+                        Dim succeeded As Boolean = True
                         If permit.Permit Then
-                            ReplicateUser(User.Iniciales, permit.ProjectKey)
+                            succeeded = ReplicateUser(User.Iniciales, permit.ProjectKey)
                         ElseIf Not UserHasPermition(User.Iniciales, permit.ProjectKey) Then
-                            DeleteUserInProject(User.Iniciales, permit.ProjectKey)
+                            succeeded = DeleteUserInProject(User.Iniciales, permit.ProjectKey) <> 0
                         End If
-                        ' Replicated becomes False only when a call in this block throws.
-                        permit.Replicated = True
+                        ' Replicated becomes False when a call in this block fails or throws.
+                        permit.Replicated = succeeded
                     Catch ex As Exception
                         permit.Replicated = False
                     Finally

@@ -118,8 +118,7 @@ Namespace DataLayer
 
         ''' <summary>
         ''' Inserts a settings row and returns the rows affected (1 on success), not the new id. The
-        ''' connection is built from the global corporate setting; the ConnectionString property is
-        ''' only checked for being non-blank.
+        ''' connection is built from the ConnectionString property, which must be non-blank.
         ''' </summary>
         Public Function InsertDbMinetra(ConfigurationInfo As ENT.CLS_Config_Info) As Integer
             Dim retVal As Integer
@@ -131,7 +130,7 @@ Namespace DataLayer
                 If Not Me.m_ConnectionString Is Nothing AndAlso Not String.IsNullOrWhiteSpace(Me.m_ConnectionString) Then
 
                     ' Open connection.
-                    cn = New SqlConnection(LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP.DbMinetraConnectionString)
+                    cn = New SqlConnection(Me.m_ConnectionString)
                     cn.Open()
 
                     cmd = New SqlCommand()
@@ -146,7 +145,7 @@ Namespace DataLayer
                         .Parameters.Add(New SqlParameter("@smtpserver", SqlDbType.NVarChar, 100, "smtpserver"))
                         .Parameters.Add(New SqlParameter("@smtpport", SqlDbType.Int, 25, "smtpport"))
                         .Parameters.Add(New SqlParameter("@smtplogin", SqlDbType.NVarChar, 50, "smtplogin"))
-                        .Parameters.Add(New SqlParameter("@smtppass", SqlDbType.NVarChar, 50, "smtppass"))
+                        .Parameters.Add(New SqlParameter("@smtppass", SqlDbType.NVarChar, -1, "smtppass"))
                         .Parameters.Add(New SqlParameter("@adminemail", SqlDbType.NVarChar, 300, "adminemail"))
                         .Parameters.Add(New SqlParameter("@smtpssl", SqlDbType.Bit, 100, "smtpssl"))
                         .Parameters.Add(New SqlParameter("@isproxy", SqlDbType.Bit, 100, "isproxy"))
@@ -154,7 +153,7 @@ Namespace DataLayer
                         .Parameters.Add(New SqlParameter("@proxyport", SqlDbType.Int, 80, "proxyport"))
                         .Parameters.Add(New SqlParameter("@proxydomain", SqlDbType.NVarChar, 100, "proxydomain"))
                         .Parameters.Add(New SqlParameter("@proxylogin", SqlDbType.NVarChar, 50, "proxylogin"))
-                        .Parameters.Add(New SqlParameter("@proxypass", SqlDbType.NVarChar, 50, "proxypass"))
+                        .Parameters.Add(New SqlParameter("@proxypass", SqlDbType.NVarChar, -1, "proxypass"))
 
                         .Parameters("@smtpserver").Value = ConfigurationInfo.SmtpServer
                         ' "@smtpPort" finds "@smtpport" because parameter-name lookup in the
@@ -225,7 +224,7 @@ Namespace DataLayer
                         .Parameters.Add(New SqlParameter("@smtpserver", SqlDbType.NVarChar, 100, "smtpserver"))
                         .Parameters.Add(New SqlParameter("@smtpPort", SqlDbType.Int, 100, "smtpPort"))
                         .Parameters.Add(New SqlParameter("@smtplogin", SqlDbType.NVarChar, 50, "smtplogin"))
-                        .Parameters.Add(New SqlParameter("@smtppass", SqlDbType.NVarChar, 50, "smtppass"))
+                        .Parameters.Add(New SqlParameter("@smtppass", SqlDbType.NVarChar, -1, "smtppass"))
                         .Parameters.Add(New SqlParameter("@AdminEmail", SqlDbType.NVarChar, 300, "AdminEmail"))
                         .Parameters.Add(New SqlParameter("@smtpSSL", SqlDbType.Bit, 100, "smtpSSL"))
                         .Parameters.Add(New SqlParameter("@IsProxy", SqlDbType.Bit, 100, "IsProxy"))
@@ -233,7 +232,7 @@ Namespace DataLayer
                         .Parameters.Add(New SqlParameter("@ProxyPort", SqlDbType.Int, 100, "ProxyPort"))
                         .Parameters.Add(New SqlParameter("@ProxyDomain", SqlDbType.NVarChar, 100, "ProxyDomain"))
                         .Parameters.Add(New SqlParameter("@ProxyLogin", SqlDbType.NVarChar, 50, "ProxyLogin"))
-                        .Parameters.Add(New SqlParameter("@ProxyPass", SqlDbType.NVarChar, 50, "ProxyPass"))
+                        .Parameters.Add(New SqlParameter("@ProxyPass", SqlDbType.NVarChar, -1, "ProxyPass"))
 
                         .Parameters("@smtpserver").Value = ConfigurationInfo.SmtpServer
                         .Parameters("@smtpPort").Value = ConfigurationInfo.SmtpPort

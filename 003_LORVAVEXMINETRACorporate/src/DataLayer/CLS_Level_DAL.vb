@@ -187,9 +187,9 @@ Public Class CLS_Level_DAL
     Public Function Delete(Level As CLS_Level_Info) As Integer
         Dim sqlString As New StringBuilder
         ' The row with CVE_ENC 1 is never deleted by this statement. The assignment delete that
-        ' follows runs in the same batch and matches on ALIAS.
+        ' follows runs in the same batch, matches on ALIAS and is skipped for that row too.
         sqlString.AppendFormat("DELETE FROM dbLEVELS WHERE {0} = {1} AND {0} <> 1;", "CVE_ENC", Level.Id)
-        sqlString.AppendFormat("DELETE FROM dbLEVELS_PROJECT WHERE {0} = '{1}'",
+        sqlString.AppendFormat("IF @@ROWCOUNT > 0 DELETE FROM dbLEVELS_PROJECT WHERE {0} = '{1}'",
                                "ALIAS",
                                SqlText(Level.LevelAlias))
         Return SqlHelper.ExecuteNonQuery(sqlString.ToString, ConnectionString)
@@ -243,7 +243,12 @@ Public Class CLS_Level_DAL
             sqlString.AppendFormat("'{0}' ", SqlText(Assignment.Clave))
             sqlString.Append(");")
             sqlString.Append("SELECT @@IDENTITY ")
-            Return SqlHelper.ExecuteNonQuery(sqlString.ToString, ConnectionString)
+            Using connection As New SqlConnection(ConnectionString)
+                Using command As New SqlCommand(sqlString.ToString, connection)
+                    connection.Open()
+                    Return CInt(command.ExecuteScalar())
+                End Using
+            End Using
         Catch ex As Exception
             Throw New Exception($"AssignProject: {ex.Message}")
         End Try

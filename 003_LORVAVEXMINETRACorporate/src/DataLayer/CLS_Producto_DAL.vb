@@ -74,12 +74,12 @@ Namespace DataLayer
                 strSQL.AppendFormat("'{0}',", EscapeSql(SateliteInfo.ExeFile))
                 strSQL.AppendFormat("'{0}',", EscapeSql(SateliteInfo.Icon))
                 If SateliteInfo.ExpirationDate <> Nothing Then
-                    ' The text is month-first with a 24-hour clock, so the server reads it as
-                    ' month/day/year.
-                    strSQL.AppendFormat("'{0}',", SateliteInfo.ExpirationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+                    ' The text is ISO 8601 with a 24-hour clock, so the server reads it the same
+                    ' way whatever its language.
+                    strSQL.AppendFormat("'{0}',", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 End If
                 If SateliteInfo.InstallationDate <> Nothing Then
-                    strSQL.AppendFormat("'{0}',", SateliteInfo.InstallationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+                    strSQL.AppendFormat("'{0}',", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 End If
                 strSQL.AppendFormat(" {0} ,", ProjectId)
                 strSQL.AppendFormat(" '{0}' ,", EscapeSql(ProjectKey))
@@ -111,8 +111,8 @@ Namespace DataLayer
                 strSQL.AppendFormat("{0} = '{1}',", "URL", EscapeSql(SateliteInfo.URL))
                 strSQL.AppendFormat("{0} = '{1}',", "ExeFile", EscapeSql(SateliteInfo.ExeFile))
                 strSQL.AppendFormat("{0} = '{1}',", "Icon", EscapeSql(SateliteInfo.Icon))
-                If SateliteInfo.ExpirationDate <> Nothing Then strSQL.AppendFormat("{0} = '{1}',", "ExpirationDate", SateliteInfo.ExpirationDate.ToString("MM/dd/yyyy HH:mm:ss"))
-                If SateliteInfo.InstallationDate <> Nothing Then strSQL.AppendFormat("{0} = '{1}',", "InstallationDate", SateliteInfo.InstallationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+                If SateliteInfo.ExpirationDate <> Nothing Then strSQL.AppendFormat("{0} = '{1}',", "ExpirationDate", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                If SateliteInfo.InstallationDate <> Nothing Then strSQL.AppendFormat("{0} = '{1}',", "InstallationDate", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 strSQL.AppendFormat("PROJECT_ID = '{0}',", EscapeSql(ProjectId))
                 strSQL.AppendFormat("LICENSE = '{0}',", EscapeSql(License))
                 strSQL.AppendFormat("{0} = '{1}' ", "ProductLicense", EscapeSql(SateliteInfo.License))

@@ -54,8 +54,7 @@ Public Class CLS_ProjectPermit_DAL
                                SQLscripts.Append("INSERT INTO dbProjectPermit (INICIALES,PROJECTKEY,PERMIT,NIVEL,REPLICATED) ")
                                SQLscripts.Append(String.Format("VALUES ('{0}','{1}',{2},{3},{4});", SqlText(Iniciales), SqlText(Permit.ProjectKey), If(Permit.Permit, 1, 0), Permit.Nivel, If(Permit.Replicated, 1, 0)))
                            End Sub)
-        PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(SQLscripts.ToString(), Me.ConnectionString)
-        Return -1
+        Return PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(SQLscripts.ToString(), Me.ConnectionString)
     End Function
 
     ''' <summary>

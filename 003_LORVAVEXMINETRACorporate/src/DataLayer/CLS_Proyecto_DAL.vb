@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.Text
 Imports System.Windows.Forms
 Imports LORVAVEX.EVRERA.DataAccess
@@ -17,8 +18,8 @@ Public Class CLS_Proyecto_DAL
         ' An empty user name selects Windows integrated security. Any other value selects SQL
         ' login with uid/pwd, and the same rule is repeated for the check connection below.
         If UserName <> "" Then
-            cn_check.ConnectionString = String.Format("server={0};uid={1};pwd={2};database=master", Server, UserName, Password)
-            cn_create.ConnectionString = String.Format("server={0};uid={1};pwd={2};database={3}", Server, UserName, Password, Database)
+            cn_check.ConnectionString = LoginConnectionString(Server, UserName, Password, "master")
+            cn_create.ConnectionString = LoginConnectionString(Server, UserName, Password, Database)
         Else
             cn_check.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog=master; Server={0}", Server)
             cn_create.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog={0}; Server={1}", Database, Server)
@@ -34,7 +35,7 @@ Public Class CLS_Proyecto_DAL
             cmd_check.ExecuteNonQuery()
             cmd_check.Connection.Close()
             If UserName <> "" Then
-                cn_createCheck.ConnectionString = String.Format("server={0};uid={1};pwd={2};database={3}", Server, UserName, Password, Database)
+                cn_createCheck.ConnectionString = LoginConnectionString(Server, UserName, Password, Database)
             Else
                 cn_createCheck.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog={0}; Server={1}", Database, Server)
             End If
@@ -188,7 +189,7 @@ Public Class CLS_Proyecto_DAL
             ' SqlText doubles single quotes so the value stays inside the string literal. For
             ' example, 1.2'3 becomes 1.2''3.
             strSQL.AppendFormat("EXE_VERSION = '{0}' ", SqlText(Version))
-            strSQL.AppendFormat("WHERE PROJECTID = {0}", ProjectId)
+            strSQL.AppendFormat("WHERE PROJECTID = {0}; SELECT @@ROWCOUNT;", ProjectId)
             Dim nuResult As Integer = SQLHelper.ExecuteScalar(strSQL.ToString, EVRERA.GLOBAL.CONFIG_CORP.DbMinetraConnectionString)
             Return nuResult
         Catch ex As Exception
@@ -387,9 +388,9 @@ Public Class CLS_Proyecto_DAL
             sql.AppendLine()
             With ProjectInfo
                 sql.Append("(")
-                ' The date is sent as text in MM/dd/yyyy HH:mm:ss format with no check on its
-                ' range, so the server has to be able to read that format.
-                sql.AppendFormat("'{0}',", Format(.CreationDate, "MM/dd/yyyy HH:mm:ss"))
+                ' The date is sent as ISO 8601 text (yyyy-MM-ddTHH:mm:ss) with no check on its
+                ' range.
+                sql.AppendFormat("'{0}',", .CreationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture))
                 sql.AppendFormat("{0},", .Id.ToString())
                 sql.AppendFormat("'{0}',", SqlText(.ProjectKey))
                 sql.AppendFormat("'{0}',", SqlText(.ConfigurationName))
@@ -458,10 +459,10 @@ Public Class CLS_Proyecto_DAL
             sql.AppendLine()
             With ProjectInfo
                 ' A CreationDate before 1900-01-01, such as an unset DateTime, falls back to the
-                ' server's GETDATE(). Any later date is sent as literal text in MM/dd/yyyy
-                ' HH:mm:ss format.
+                ' server's GETDATE(). Any later date is sent as literal text in ISO 8601
+                ' (yyyy-MM-ddTHH:mm:ss) format.
                 If .CreationDate >= minDate Then
-                    sql.AppendFormat("'{0}',", Format(.CreationDate, "MM/dd/yyyy HH:mm:ss"))
+                    sql.AppendFormat("'{0}',", .CreationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture))
                 Else
                     sql.Append("GETDATE(),")
                 End If
@@ -674,6 +675,15 @@ Public Class CLS_Proyecto_DAL
     Private Shared Function SqlName(ByVal Value As String) As String
         If Value Is Nothing Then Return String.Empty
         Return "[" & Value.Replace("]", "]]") & "]"
+    End Function
+
+    Private Shared Function LoginConnectionString(ByVal Server As String, ByVal UserName As String, ByVal Password As String, ByVal Database As String) As String
+        Dim csb As New SqlClient.SqlConnectionStringBuilder()
+        csb.DataSource = If(Server, "")
+        csb.UserID = UserName
+        csb.Password = If(Password, "")
+        csb.InitialCatalog = If(Database, "")
+        Return csb.ConnectionString
     End Function
 End Class
 End Namespace

@@ -109,7 +109,7 @@ Partial Friend Class MyApplication
             If MINETRA.Corporate.Classes.Funciones.VerifyDatabaseConnection(PROCNASA.GLOBAL.CONFIG_CORP.DbMinetraConnectionString) Then
                 'Verificar si se pasan parámetros por línea de comandos.
                 If PROCNASA.GLOBAL.gUsuario Is Nothing OrElse PROCNASA.GLOBAL.gUsuario.Login.Trim = "" Then
-                    If e.CommandLine.Count > 0 Then
+                    If e.CommandLine.Count > 1 Then
                         If CLS_USUARIO.ExistUsuarioDbMinetra(e.CommandLine(0), e.CommandLine(1), PROCNASA.GLOBAL.CONFIG_CORP.DbMinetraConnectionString) Then
                             PROCNASA.GLOBAL.gUsuario = CLS_USUARIO.GetUsuarioByLoginDbMinetra(e.CommandLine(0))
                         Else

@@ -835,7 +835,7 @@ Partial Class xCCP190011
         Me.UsersConflictsCounterBadge.Properties.Location = New System.Nullable(Of System.Drawing.ContentAlignment)(System.Drawing.ContentAlignment.MiddleRight)
         Me.UsersConflictsCounterBadge.Properties.Offset = New System.Nullable(Of System.Drawing.Point)(New System.Drawing.Point(0, 0))
         Me.UsersConflictsCounterBadge.Properties.PaintStyle = New System.Nullable(Of DevExpress.Utils.VisualEffects.BadgePaintStyle)(CType(1, DevExpress.Utils.VisualEffects.BadgePaintStyle))
-        Me.UsersConflictsCounterBadge.TargetElement = Me.VersionBarStaticItem
+        Me.UsersConflictsCounterBadge.TargetElement = Me.UsersXtraTabPage
         Me.UsersConflictsCounterBadge.TargetElementRegion = CType(2, DevExpress.Utils.VisualEffects.TargetElementRegion)
         '
         'GroupsConflictsCounterBadge

@@ -100,7 +100,9 @@ Public Class xCCP250010
                 ProjectsProductsList.Sort(Function(x, y) x.Id.CompareTo(y.Id))
             End If
 
-            GetProducts(ProjectsProductsList)
+            If Not GetProducts(ProjectsProductsList) Then
+                UpdateProductsWizardControl.SelectedPage.AllowNext = False
+            End If
 
         Catch ex As Exception
             MessageBox.Show($"xCNC370010_Load: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -314,8 +316,8 @@ Public Class xCCP250010
     End Function
 
     ''' <summary>
-    ''' Returns False on any exception. Projects handled before the failure keep the product lists
-    ''' already built.
+    ''' Shows any exception and returns False. Projects handled before the failure keep the product
+    ''' lists already built.
     ''' </summary>
     Private Function GetProducts(Projects As List(Of CLS_SatelliteInstaller.CLS_ProjectInfo)) As Boolean
         Dim ProductsBal As New CLS_ProductoSatelliteBAL
@@ -342,6 +344,7 @@ Public Class xCCP250010
 
             Return True
         Catch ex As Exception
+            MessageBox.Show($"GetProducts: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function
@@ -624,12 +627,13 @@ Public Class xCCP250010
 
             End If
             ' The version in the Ebook database is written last, using the project's own server
-            ' credentials. If an earlier step throws, this write is skipped and the error goes
-            ' only to the console.
+            ' credentials. If an earlier step throws, this write is skipped and the update is
+            ' reported as failed.
             CLS_Producto_BAL.UpdateProductVersionInEbook(status.ProductName, status.Version, ConnectionString)
 
         Catch ex As Exception
             Console.WriteLine($"UpdateProductVersion: {ex.Message}")
+            UpdateError = True
         End Try
     End Sub
 
@@ -639,7 +643,9 @@ Public Class xCCP250010
     End Sub
 
     Private Sub RestoreCurrentUser()
-        LORVAVEX.PROCNASA.[GLOBAL].gUsuario = CurrentUser
+        If CurrentUser IsNot Nothing Then
+            LORVAVEX.PROCNASA.[GLOBAL].gUsuario = CurrentUser
+        End If
     End Sub
 #End Region
 

@@ -77,9 +77,9 @@ Public Class CLS_Level_BAL
         Try
             Dim Resultado As String = String.Empty
             Dim listLevels As List(Of CLS_Level_Info) = GetListLevels()
-            ' Every level is loaded and filtered in memory. The ordering compares the full keys as
-            ' strings.
-            Dim levelKeys As List(Of CLS_Level_Info) = (From item In listLevels Where item.LevelParent = ParentKey Order By item.Level Descending).ToList()
+            ' Every level is loaded and filtered in memory. The ordering compares key length first,
+            ' then the full keys as strings.
+            Dim levelKeys As List(Of CLS_Level_Info) = (From item In listLevels Where item.LevelParent = ParentKey Order By item.Level.Length Descending, item.Level Descending).ToList()
             If (Not levelKeys Is Nothing AndAlso levelKeys.Count > 0) Then
                 Dim result As String() = levelKeys(0).Level.Split(".")
                 Dim keyWait As String = CStr(result(result.Length - 1))

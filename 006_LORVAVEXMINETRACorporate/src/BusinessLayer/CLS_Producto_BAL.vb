@@ -94,7 +94,7 @@ Public Class CLS_Producto_BAL
                     _newProduct = GetProductSatelliteInfo(ProjectId, SateliteInfo.Name, LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP.LicenseSerial)
                     _productWS.Id = _newProduct.Id
                     ws.SaveProducto(_productWS, ProjectId, LORVAVEX.PROCNASA.GLOBAL.CONFIG_CORP.LicenseSerial)
-                    Return AffectedRows
+                    Return _newProduct.Id
                 End If
             End If
         Catch ex As Exception

@@ -145,12 +145,12 @@ Public Class CLS_Level_DAL
 #Region "Delete"
     ''' <summary>
     ''' Both deletes run as one batch, and the returned count covers both statements. The level with
-    ''' CVE_ENC 1 is never deleted, yet project rows for its alias still are.
+    ''' CVE_ENC 1 is never deleted, and neither are the project rows for its alias.
     ''' </summary>
     Public Function Delete(Level As CLS_Level_Info) As Integer
         Dim Sql As New Text.StringBuilder
         Sql.AppendFormat("DELETE FROM dbLEVELS WHERE {0} = {1} AND {0} <> 1;", "CVE_ENC", Level.Id)
-        Sql.AppendFormat("DELETE FROM dbLEVELS_PROJECT WHERE {0} = '{1}'", "ALIAS", EscapeSql(Level.LevelAlias))
+        Sql.AppendFormat("IF @@ROWCOUNT > 0 DELETE FROM dbLEVELS_PROJECT WHERE {0} = '{1}'", "ALIAS", EscapeSql(Level.LevelAlias))
         Return SqlHelper.ExecuteNonQuery(Sql.ToString(), ConnectionString)
 
     End Function
@@ -166,7 +166,7 @@ Public Class CLS_Level_DAL
     Public Function GetLevelByAlias(LevelAlias As String) As CLS_Level_Info
         Try
             Dim Sql As New Text.StringBuilder
-            Sql.AppendFormat("SELECT TOP 1 * FROM dbLEVELS WHERE {0} = '{1}'", "ALIAS", EscapeSql(LevelAlias))
+            Sql.AppendFormat("SELECT TOP 1 L.CVE_ENC, L.LEVEL_SUM, L.CLAVE, L.ALIAS, L.[LEVEL], L.LEVEL_PARENT, LP.PROJECTID, LP.PROJECTNAME FROM dbLEVELS AS L LEFT JOIN dbLEVELS_PROJECT AS LP ON L.ALIAS = LP.ALIAS WHERE L.{0} = '{1}'", "ALIAS", EscapeSql(LevelAlias))
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql.ToString, ConnectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 Return GetEntityObject(dt.Rows(0))
@@ -183,7 +183,7 @@ Public Class CLS_Level_DAL
     Public Function GetLevelByClave(Clave As String) As CLS_Level_Info
         Try
             Dim Sql As New Text.StringBuilder
-            Sql.AppendFormat("SELECT TOP 1 * FROM dbLEVELS WHERE {0} = '{1}'", "CLAVE", EscapeSql(Clave))
+            Sql.AppendFormat("SELECT TOP 1 L.CVE_ENC, L.LEVEL_SUM, L.CLAVE, L.ALIAS, L.[LEVEL], L.LEVEL_PARENT, LP.PROJECTID, LP.PROJECTNAME FROM dbLEVELS AS L LEFT JOIN dbLEVELS_PROJECT AS LP ON L.ALIAS = LP.ALIAS WHERE L.{0} = '{1}'", "CLAVE", EscapeSql(Clave))
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql.ToString, ConnectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 Return GetEntityObject(dt.Rows(0))
@@ -200,7 +200,7 @@ Public Class CLS_Level_DAL
     Public Function GetLevelById(Id As Integer) As CLS_Level_Info
         Try
             Dim Sql As New Text.StringBuilder
-            Sql.AppendFormat("SELECT TOP 1 * FROM dbLEVELS WHERE {0} = '{1}'", "CVE_ENC", Id)
+            Sql.AppendFormat("SELECT TOP 1 L.CVE_ENC, L.LEVEL_SUM, L.CLAVE, L.ALIAS, L.[LEVEL], L.LEVEL_PARENT, LP.PROJECTID, LP.PROJECTNAME FROM dbLEVELS AS L LEFT JOIN dbLEVELS_PROJECT AS LP ON L.ALIAS = LP.ALIAS WHERE L.{0} = '{1}'", "CVE_ENC", Id)
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql.ToString, ConnectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 Return GetEntityObject(dt.Rows(0))
@@ -214,7 +214,7 @@ Public Class CLS_Level_DAL
     Public Function GetLevelByProjectId(ProjectId As Integer) As CLS_Level_Info
         Try
             Dim Sql As New Text.StringBuilder
-            Sql.AppendFormat("SELECT TOP 1 * FROM dbLEVELS WHERE {0} = {1}", "PROJECTID", ProjectId)
+            Sql.AppendFormat("SELECT TOP 1 L.CVE_ENC, L.LEVEL_SUM, L.CLAVE, L.ALIAS, L.[LEVEL], L.LEVEL_PARENT, LP.PROJECTID, LP.PROJECTNAME FROM dbLEVELS AS L INNER JOIN dbLEVELS_PROJECT AS LP ON L.ALIAS = LP.ALIAS WHERE LP.{0} = {1}", "PROJECTID", ProjectId)
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(Sql.ToString, ConnectionString)
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 Return GetEntityObject(dt.Rows(0))
@@ -232,7 +232,7 @@ Public Class CLS_Level_DAL
 
     ''' <summary>
     ''' Tuple order is alias, project id, project name, clave. Item3 and Item4 are easy to swap. The
-    ''' result is the ExecuteNonQuery count, so the trailing SELECT's value is not read.
+    ''' result is the new row's identity, read from the trailing SELECT.
     ''' </summary>
     Public Function InsertAssignmentProject(Assignment As (String, Integer, String, String)) As Integer
         Try
@@ -247,7 +247,7 @@ Public Class CLS_Level_DAL
             Sql.AppendFormat("'{0}' ", EscapeSql(Assignment.Item4))
             Sql.Append(");")
             Sql.Append("SELECT @@IDENTITY ")
-            Return SqlHelper.ExecuteNonQuery(Sql.ToString(), ConnectionString)
+            Return CInt(SqlHelper.ExecuteScalar(Sql.ToString(), ConnectionString))
         Catch ex As Exception
             Throw New Exception(String.Format("AssignProject: {0}", ex.Message))
         End Try

@@ -115,7 +115,7 @@ Public Class CLS_Producto_DAL
             ' is set to the same value it is matched on.
             strSQL.AppendFormat(" WHERE NUM_DOC = {0} AND LICENSE = '{1}' AND PROJECTKEY = '{2}'", SateliteInfo.Id, SqlText(License), SqlText(ProjectKey))
             'Actualizamos
-            Return ProcLorvavexData.SqlHelper.ExecuteScalar(strSQL.ToString(), Me.ConnectionString)
+            Return ProcLorvavexData.SqlHelper.ExecuteNonQuery(strSQL.ToString(), Me.ConnectionString)
         Catch ex As Exception
             Throw New Exception(String.Format("UpdateInDbMinetra: {0}", ex.Message))
         End Try

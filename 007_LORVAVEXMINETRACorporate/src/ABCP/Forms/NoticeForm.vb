@@ -68,11 +68,13 @@ Public Class NoticeForm
             Dim UserDC As New CLS_User
             Dim UserObj As CLS_UserInfo = UserDC.GetEntityObject(FlagObj.DestinationId)
 
-            ' When no user matches DestinationId, the initials and name keep whatever they showed
-            ' before.
+            ' When no user matches DestinationId, the initials and name are cleared.
             If Not UserObj Is Nothing Then
                 ToInititalsButtonEdit.Text = UserObj.Initials
                 ToNameButtonEdit.Text = UserObj.Name
+            Else
+                ToInititalsButtonEdit.Text = ""
+                ToNameButtonEdit.Text = ""
             End If
         End If
     End Sub

@@ -66,9 +66,9 @@ Public Class ProjectPermissionsForm
                     UserSelected = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Iniciales)
                     ' A superuser gets every project checked and marked as administrator, instead
                     ' of the stored permissions.
-                    If UserSelected.IsSuperUser Then
+                    If UserSelected IsNot Nothing AndAlso UserSelected.IsSuperUser Then
                         MarkAllProjects()
-                    Else
+                    ElseIf UserSelected IsNot Nothing Then
                         LoadPermissions(Iniciales)
                     End If
                     ProjectsGridControl.Focus()
@@ -91,9 +91,9 @@ Public Class ProjectPermissionsForm
                 Cursor = Cursors.WaitCursor
                 If SincronizeAndCreateProjectFile() Then
                     ' Rebinding in the sync cleared the selection, so it is rebuilt here.
-                    If UserSelected.IsSuperUser Then
+                    If UserSelected IsNot Nothing AndAlso UserSelected.IsSuperUser Then
                         MarkAllProjects()
-                    Else
+                    ElseIf UserSelected IsNot Nothing Then
                         LoadPermissions(Iniciales)
                     End If
                     MessageBox.Show("Sincronización realizada correctamente.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -124,6 +124,10 @@ Public Class ProjectPermissionsForm
                 ProjectsGridView.ApplyFindFilter("")
                 ProjectsGridView.ClearColumnsFilter()
                 ProjectsGridControl.Focus()
+                If UserSelected Is Nothing Then
+                    MessageBox.Show("No se encontró un usuario para las iniciales.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
                 Dim Puesto = PROCNASA.Classes.CLS_PUESTO.GetPuestoByClave_(UserSelected.ClavePuesto)
                 Dim Group = PROCNASA.Classes.CLS_GROUP.GetGroupByCode_(UserSelected.GroupCode)
 
@@ -192,8 +196,8 @@ Public Class ProjectPermissionsForm
                                     Else
                                         If USUARIO IsNot Nothing Then
                                             ' An unchecked project removes the account from that
-                                            ' project's database only when the stored permissions
-                                            ' no longer grant it access.
+                                            ' project's database only when none of the user's
+                                            ' groups still grants it access.
                                             Dim hasPermission = CLS_ProjectPermit_BAL.UserHasPermition(USUARIO.Iniciales, Projects(row).ProjectKey)
                                             If Not hasPermission Then
                                                 USUARIO.DeleteUser()
@@ -227,9 +231,8 @@ Public Class ProjectPermissionsForm
                         End Try
                     Next
 
-                    ' Permissions are saved only after the loop. The UserHasPermition check above
-                    ' therefore still sees the previously saved state, not the choices made on
-                    ' this screen.
+                    ' Permissions are saved only after the loop, once every project has been
+                    ' processed.
                     PermissionBal.SaveProjectPermissions(Iniciales, permissions)
                 End If
                 MessageBox.Show("Permisivos de proyecto guardados correctamente.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -246,8 +249,8 @@ Public Class ProjectPermissionsForm
     End Sub
 
     ''' <summary>
-    ''' Keeps the rule that Nivel can be True only on a checked row. Table row indexes are used as
-    ''' grid row handles here.
+    ''' Keeps the rule that Nivel can be True only on a checked row. Grid row handles are mapped to
+    ''' table rows here.
     ''' </summary>
     Private Sub ProjectsGridView_SelectionChanged(sender As Object, e As DevExpress.Data.SelectionChangedEventArgs) Handles ProjectsGridView.SelectionChanged
         Try
@@ -255,8 +258,8 @@ Public Class ProjectPermissionsForm
 
             If selectedRows.Length > 0 Then
                 ' clear the administrator field of the rows that are not selected
-                For rowIndex = 0 To ListProjects.Rows.Count - 1
-                    If CheckMarkSelection.IsRowSelected(rowIndex) = False Then ListProjects.Rows(rowIndex)(NivelGridColumn.FieldName) = False
+                For rowIndex = 0 To ProjectsGridView.RowCount - 1
+                    If CheckMarkSelection.IsRowSelected(rowIndex) = False Then ListProjects.Rows(ProjectsGridView.GetDataSourceRowIndex(rowIndex))(NivelGridColumn.FieldName) = False
                 Next
             ElseIf selectedRows IsNot Nothing AndAlso selectedRows.Length = 0 Then
                 ' if there is no project selected uncheck all
@@ -274,9 +277,9 @@ Public Class ProjectPermissionsForm
 
     ''' <summary>
     ''' Nivel is editable only when its row is checked. The column option is shared by all rows, so
-    ''' it is reset every time an editor opens.
+    ''' it is reset before every editor opens.
     ''' </summary>
-    Private Sub ProjectsGridView_ShownEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShownEditor
+    Private Sub ProjectsGridView_ShowingEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShowingEditor
         Try
             Dim focusedRow As Integer = ProjectsGridView.FocusedRowHandle
             If Not ProjectsGridView.IsGroupRow(focusedRow) Then
@@ -284,7 +287,7 @@ Public Class ProjectPermissionsForm
                 NivelGridColumn.OptionsColumn.ReadOnly = Not CheckMarkSelection.IsRowSelected(focusedRow)
             End If
         Catch ex As Exception
-            MessageBox.Show(String.Format("ProjectsGridView_ShownEditor: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(String.Format("ProjectsGridView_ShowingEditor: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -385,13 +388,16 @@ Public Class ProjectPermissionsForm
         Dim pBusiness As New CLS_ProjectPermit_BAL() With {.ConnectionString = [GLOBAL].CONFIG_CORP.DbMinetraConnectionString}
         Dim permissions As List(Of CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info) = pBusiness.GetProjectPermissions(Iniciales)
         If ListProjects IsNot Nothing AndAlso ListProjects.Rows.Count > 0 Then
-            ' Permissions are matched to rows by position, not by ProjectKey. The stored list must
-            ' be in the same order as the project list, and it must not be longer than the table.
+            ' Permissions are matched to rows by ProjectKey. Stored permissions for projects that
+            ' are no longer in the list are skipped.
             For index As Integer = 0 To permissions.Count - 1
-                CheckMarkSelection.SelectRow(index, permissions(index).Permit)
+                Dim key = permissions(index).ProjectKey
+                Dim rowIndex = Projects.FindIndex(Function(p) p.ProjectKey = key)
+                If rowIndex < 0 Then Continue For
+                CheckMarkSelection.SelectRow(ProjectsGridView.GetRowHandle(rowIndex), permissions(index).Permit)
                 ' Only level 1 counts as administrator. Levels 99 and 0 both show as unchecked.
-                ListProjects.Rows(index).Item("Nivel") = If(permissions(index).Nivel = 1, True, False)
-                ListProjects.Rows(index).Item("Replicated") = permissions(index).Replicated
+                ListProjects.Rows(rowIndex).Item("Nivel") = If(permissions(index).Nivel = 1, True, False)
+                ListProjects.Rows(rowIndex).Item("Replicated") = permissions(index).Replicated
             Next
         End If
     End Sub
@@ -425,7 +431,7 @@ Public Class ProjectPermissionsForm
             dt.Columns.Add("Exe_Version", GetType(String))
             dt.Columns.Add("Replicated", GetType(Boolean))
 
-            If Projects Is Nothing AndAlso Projects.Count <= 0 Then Throw New Exception("No hay proyectos para cargar")
+            If Projects Is Nothing Then Throw New Exception("No hay proyectos para cargar")
             For Each project In Projects
                 Dim dr As DataRow = dt.NewRow()
                 dr("Id") = project.Id

@@ -54,7 +54,7 @@ Namespace ABCP.Forms
 
                         dtGroups.Merge(dtAllGroups.Copy())
 
-                        If dtPuestos IsNot Nothing Then
+                        If dtGroups IsNot Nothing Then
                             dtGroups.DefaultView.Sort = "GROUP_DESCRIPTION"
                             cmbGroup.DataSource = dtGroups
                             cmbGroup.DisplayMember = "GROUP_DESCRIPTION"
@@ -165,9 +165,11 @@ Namespace ABCP.Forms
                                 Else
                                     mUSUARIO.InicialesJefe = userLeader.Iniciales
                                 End If
+                            Else
+                                mUSUARIO.InicialesJefe = String.Empty
                             End If
                             r = BusinessLayer.CLS_Usuario_BAL.Update(mUSUARIO)
-                            mUSER.ID = mUSUARIO.ID
+                            If r > 0 Then mUSER.ID = mUSUARIO.ID Else mUSER.ID = 0
                         Else
                             'SE VALIDA SI NO EXCEDE LAS LICENCIAS
                             If Not canCreateUser(nMaxUsers) Then
@@ -398,6 +400,7 @@ Namespace ABCP.Forms
                                 Dim form As New xESC120011
                                 form.suggestedUser = InicialesTextEdit.Text.Trim
                                 form.ShowDialog()
+                                form.Dispose()
                             Else
                                 Throw New Exception(String.Format("Antes de continuar debe guardar la configuración del usuario."))
                             End If
@@ -547,6 +550,7 @@ Namespace ABCP.Forms
 
                         End If
                     End If
+                    formGroupsMultiplesOption.Dispose()
                 End If
 
             Catch ex As Exception

@@ -190,6 +190,10 @@ Public Class xPWC340010
         ListProjects = ConvertToTable(Projects)
         ProjectsGridControl.DataSource = ListProjects
 
+        If Not String.IsNullOrEmpty(GroupCode) Then
+            LoadPermissions(GroupCode)
+        End If
+
         Dim ProjectBAL As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
         ProjectBAL.SerializeProjects(Projects)
 
@@ -234,7 +238,7 @@ Public Class xPWC340010
             ResultTable.Columns.Add("Nivel", GetType(Boolean))
             ResultTable.Columns.Add("Exe_Version", GetType(String))
 
-            If Projects Is Nothing AndAlso Not Projects.Count > 0 Then
+            If Projects Is Nothing Then
                 Throw New Exception("No hay proyectos para cargar")
             End If
 

@@ -352,8 +352,8 @@ Public Class UpdateProductsXtraUserControl
                             Dim IsUpdated As Boolean = True
                             For Each rowproduct As DataRow In RowsProjects
 
-                                Dim ProductInfo As CLS_ProductoSatelliteInfo = listProducts.Find(Function(x) x.Name.Equals(rowproduct(Me.ProductNameGridColumn.FieldName).ToString(), StringComparison.OrdinalIgnoreCase))
-                                If ProductInfo.Version = rowproduct(Me.ProductVersionGridColumn.FieldName) Then
+                                Dim ProductInfo As CLS_ProductoSatelliteInfo = listProducts?.Find(Function(x) x.Name.Equals(rowproduct(Me.ProductNameGridColumn.FieldName).ToString(), StringComparison.OrdinalIgnoreCase))
+                                If ProductInfo IsNot Nothing AndAlso ProductInfo.Version = rowproduct(Me.ProductVersionGridColumn.FieldName) Then
                                     rowproduct(Me.ProductStatusGridColumn.FieldName) = Funciones.StatusProduct.Updated
                                 Else
                                     rowproduct(Me.ProductStatusGridColumn.FieldName) = Funciones.StatusProduct.Unpdated

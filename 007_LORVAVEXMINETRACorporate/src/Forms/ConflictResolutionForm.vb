@@ -28,8 +28,8 @@ Public Class ConflictResolutionForm
 #End Region
     ''' <summary>
     ''' One flag per tab. Load sets a flag to True when its table is Nothing or empty, so an empty
-    ''' tab never blocks closing. Edit and delete overwrite the flag with the result of the last
-    ''' action on that tab, not with the number of rows still left.
+    ''' tab never blocks closing. Edit overwrites the flag with the result of the last edit on
+    ''' that tab; delete sets it True once no key is left twice in the tab's table.
     ''' </summary>
     Private UserResolved As Boolean
     Private GroupResolved As Boolean
@@ -101,7 +101,7 @@ Public Class ConflictResolutionForm
 
                     'Usuarios
                     If UserResolved Then
-                        DtConflictosUsuarios.Clear()
+                        If DtConflictosUsuarios IsNot Nothing Then DtConflictosUsuarios.Clear()
                         UsuariosTabNavigationPage.Enabled = False
                     Else
                         ' Each unresolved tab selects itself. When several remain, the last one
@@ -112,7 +112,7 @@ Public Class ConflictResolutionForm
 
                     'Grupos
                     If GroupResolved Then
-                        DtConflictosGrupos.Clear()
+                        If DtConflictosGrupos IsNot Nothing Then DtConflictosGrupos.Clear()
                         GruposTabNavigationPage.Enabled = False
                     Else
                         TabPane1.SelectedPageIndex = 1
@@ -120,7 +120,7 @@ Public Class ConflictResolutionForm
 
                     'Puestos
                     If PuestoResolved Then
-                        DtConflictosPuestos.Clear()
+                        If DtConflictosPuestos IsNot Nothing Then DtConflictosPuestos.Clear()
                         PuestosTabNavigationPage.Enabled = False
                     Else
                         TabPane1.SelectedPageIndex = 2
@@ -153,15 +153,15 @@ Public Class ConflictResolutionForm
                     ' Grupos and 2 is Puestos.
                     Select Case TabPane1.SelectedPageIndex
                         Case 0
-                            ' The focused handle is used as a table index. It therefore matches
-                            ' the right row only while the grid shows rows in table order. When no
-                            ' row is focused the handle is negative, and the row lookup throws
+                            ' The focused handle is converted to a table index, so the right row
+                            ' is used even when the grid is sorted or filtered. When no
+                            ' row is focused the index is negative, and the row lookup throws
                             ' inside the edit method's own handler.
-                            EditUser(UsuariosGridView.FocusedRowHandle)
+                            EditUser(UsuariosGridView.GetDataSourceRowIndex(UsuariosGridView.FocusedRowHandle))
                         Case 1
-                            EditGroup(GruposGridView.FocusedRowHandle)
+                            EditGroup(GruposGridView.GetDataSourceRowIndex(GruposGridView.FocusedRowHandle))
                         Case 2
-                            EditPuesto(PuestosGridView.FocusedRowHandle)
+                            EditPuesto(PuestosGridView.GetDataSourceRowIndex(PuestosGridView.FocusedRowHandle))
                     End Select
                 End If
             Catch ex As Exception
@@ -182,22 +182,22 @@ Public Class ConflictResolutionForm
                             ' The RowCount check keeps Delete from doing anything on an empty tab.
                             If UsuariosGridView.RowCount > 0 Then
                                 If MessageBox.Show("¿Seguro que desea eliminar el Usuario?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                                    DeleteUser(UsuariosGridView.FocusedRowHandle)
-                                    UserResolved = True
+                                    DeleteUser(UsuariosGridView.GetDataSourceRowIndex(UsuariosGridView.FocusedRowHandle))
+                                    UserResolved = DtConflictosUsuarios.DefaultView.ToTable(True, "INICPW").Rows.Count = DtConflictosUsuarios.Rows.Count
                                 End If
                             End If
                         Case 1
                             If GruposGridView.RowCount > 0 Then
                                 If MessageBox.Show("¿Seguro que desea eliminar el Grupo?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                                    DeleteGrupo(GruposGridView.FocusedRowHandle)
-                                    GroupResolved = True
+                                    DeleteGrupo(GruposGridView.GetDataSourceRowIndex(GruposGridView.FocusedRowHandle))
+                                    GroupResolved = DtConflictosGrupos.DefaultView.ToTable(True, "GROUP_NAME", "GROUP_DESCRIPTION").Rows.Count = DtConflictosGrupos.Rows.Count
                                 End If
                             End If
                         Case 2
                             If PuestosGridView.RowCount > 0 Then
                                 If MessageBox.Show("¿Seguro que desea eliminar el Puesto?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                                    DeletePuesto(PuestosGridView.FocusedRowHandle)
-                                    PuestoResolved = True
+                                    DeletePuesto(PuestosGridView.GetDataSourceRowIndex(PuestosGridView.FocusedRowHandle))
+                                    PuestoResolved = DtConflictosPuestos.DefaultView.ToTable(True, "CVEPUESS").Rows.Count = DtConflictosPuestos.Rows.Count
                                 End If
                             End If
                     End Select
@@ -211,15 +211,15 @@ Public Class ConflictResolutionForm
 #Region "Editar"
     Private Sub EditUser(RowIndex As Integer)
         Try
-            Dim editForm As New UserEditForm
+            Using editForm As New UserEditForm
             ' Rows from DBMINETRA already exist in DbMinetra. They can be deleted here but not
             ' edited.
-            If DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
+            If DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") IsNot DBNull.Value AndAlso DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
 
 
-                editForm.Registro = DtConflictosUsuarios.Rows(UsuariosGridView.GetRowHandle(RowIndex))
+                editForm.Registro = DtConflictosUsuarios.Rows(RowIndex)
                 editForm.dtUsuariosFinal = DtUsuariosFinal
                 editForm.dtUsuariosConflictos = DtConflictosUsuarios
 
@@ -251,6 +251,7 @@ Public Class ConflictResolutionForm
                     MessageBox.Show("No se han corregido los conflictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(String.Format("EditUser: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
@@ -259,8 +260,8 @@ Public Class ConflictResolutionForm
 
     Private Sub EditGroup(RowIndex As Integer)
         Try
-            Dim editForm As New GroupEditForm
-            If DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") IsNot DBNull.Value And DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
+            Using editForm As New GroupEditForm
+            If DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") IsNot DBNull.Value AndAlso DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
 
@@ -288,6 +289,7 @@ Public Class ConflictResolutionForm
                     MessageBox.Show("No se han corregido los complictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(String.Format("EditGroup: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
@@ -296,8 +298,8 @@ Public Class ConflictResolutionForm
 
     Private Sub EditPuesto(RowIndex As Integer)
         Try
-            Dim editForm As New PostEditForm
-            If DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") IsNot DBNull.Value And DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
+            Using editForm As New PostEditForm
+            If DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") IsNot DBNull.Value AndAlso DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
 
@@ -327,6 +329,7 @@ Public Class ConflictResolutionForm
                     MessageBox.Show("No se han corregido los complictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(String.Format("EditPuesto: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
@@ -417,6 +420,8 @@ Public Class ConflictResolutionForm
             Dim DialogResult As DialogResult = MessageBox.Show(String.Format("Se presentaron conflictos con algunos registros{0}¿Desea ignorar los conflictos?", Environment.NewLine), "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If DialogResult = DialogResult.Yes Then
                 e.Cancel = False
+            Else
+                e.Cancel = True
             End If
         Else
             ' Cancelling here also blocks the window's close box until all three flags are set.

@@ -89,8 +89,9 @@ Public Class xCCP120010
         Try
             If (bEnableEvents) Then
                 bEnableEvents = False
-                Dim group As New ABCP.Forms.xPWC170011
-                group.ShowDialog()
+                Using group As New ABCP.Forms.xPWC170011
+                    group.ShowDialog()
+                End Using
                 LoadGroups()
             End If
         Catch ex As Exception
@@ -119,7 +120,8 @@ Public Class xCCP120010
     Private Sub DataGridControl_DoubleClick(sender As Object, e As EventArgs) Handles DataGridControl.DoubleClick
         Try
             If Not (DataGridView.GetFocusedRow Is Nothing) Then
-                With New ABCP.Forms.xPWC170011
+                Using editForm As New ABCP.Forms.xPWC170011
+                With editForm
                     Dim groupId As Integer = DataGridView.GetFocusedRowCellValue(IDGridColumn)
                     ' A focused row whose ID is zero or negative opens no dialog.
                     If (groupId > 0) Then
@@ -130,6 +132,7 @@ Public Class xCCP120010
                         LoadGroups()
                     End If
                 End With
+                End Using
             End If
         Catch ex As Exception
             MessageBox.Show(String.Format("DataGridControl_DoubleClick: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -47,7 +47,9 @@ Public Class xCCP250010
             If ProjectsProductsList IsNot Nothing Then
                 ProjectsProductsList.Sort(Function(x, y) x.Id.CompareTo(y.Id))
             End If
-            GetProducts(ProjectsProductsList)
+            If Not GetProducts(ProjectsProductsList) Then
+                UpdateProductsWizardControl.SelectedPage.AllowNext = False
+            End If
         Catch ex As Exception
             MessageBox.Show($"xCNC370010_Load: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
@@ -246,7 +248,7 @@ Public Class xCCP250010
 
     ''' <summary>
     ''' Every project gets a fresh product list, empty when it has no rows in Products. Any error is
-    ''' swallowed and reported only through the False return.
+    ''' shown in a message and reported through the False return.
     ''' </summary>
     Private Function GetProducts(Projects As List(Of Classes.CLS_SatelliteInstaller.CLS_ProjectInfo)) As Boolean
         Dim ProductsBAL As New CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_ProductoSatelliteBAL
@@ -265,6 +267,7 @@ Public Class xCCP250010
             End If
             Return True
         Catch ex As Exception
+            MessageBox.Show($"GetProducts: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
 
@@ -334,7 +337,7 @@ Public Class xCCP250010
                                 End If
                                 filteredRows(0).EndEdit()
                             End If
-                            If status.Status = Classes.CLS_Process.StatusStepType.Success Then
+                            If status.Status = Classes.CLS_Process.StatusStepType.Error Then
                                 ErrorStatus()
                             End If
                             ' EnableButtons follows the last step reported, so a later success

@@ -60,6 +60,9 @@ Public Class xCCP270010
     Private Sub DeleteLevelBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles DeleteLevelBarButtonItem.ItemClick
         Try
             Dim Level As CLS_Level_Info = LevelsTreeList.GetDataRecordByNode(LevelsTreeList.FocusedNode)
+            If Level Is Nothing OrElse LevelsTreeList.FocusedNode Is Nothing Then
+                Exit Sub
+            End If
             ' LevelSum 1 marks the top level, which may not be deleted.
             If Level IsNot Nothing AndAlso Level.LevelSum = 1 Then
                 MessageBox.Show("No se puede eliminar este nivel", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -39,7 +39,7 @@ Namespace DataLayer
                 Dim strSQL As New StringBuilder()
                 ' BEGIN and COMMIT are in the same batch, so the delete and the inserts commit
                 ' together.
-                strSQL.Append("BEGIN TRAN;")
+                strSQL.Append("SET XACT_ABORT ON;BEGIN TRAN;")
                 strSQL.Append(String.Format("DELETE dbPROJECT_PERMIT_GROUPS WHERE GROUP_CODE = '{0}';", EscapeSql(GroupCode)))
 
                 For Each Permission As CLS_ProjectGroupPermission_Info In ListPermissions

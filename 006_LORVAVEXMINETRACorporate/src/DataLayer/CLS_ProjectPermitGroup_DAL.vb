@@ -40,7 +40,7 @@ Public Class CLS_ProjectPermitGroup_DAL
     Public Function SavePermissions(GroupCode As String, Permisivos As Hashtable) As Boolean
         Try
             Dim strSQL As New System.Text.StringBuilder
-            strSQL.Append("BEGIN TRAN;")
+            strSQL.Append("SET XACT_ABORT ON;BEGIN TRAN;")
             strSQL.Append(String.Format("DELETE dbPROJECT_PERMIT_GROUPS WHERE GROUP_CODE = '{0}';", SqlText(GroupCode)))
             'recorremos
             For Each Key As String In Permisivos.Keys

@@ -237,7 +237,7 @@ Public Class CLS_Corporate_BAL
                     ' Users are joined to permissions by INICPW = INICIALES. A user with two
                     ' permission rows is imported twice, once per PROJECTKEY. ImportRow copies the
                     ' key value set just before it.
-                    Dim rowUsers() As DataRow = dtUsuarios.Select($"INICPW = '{row("INICIALES")}'")
+                    Dim rowUsers() As DataRow = dtUsuarios.Select($"INICPW = '{row("INICIALES").ToString().Replace("'", "''")}'")
 
                     If Not rowUsers Is Nothing AndAlso rowUsers.Length > 0 Then
                         For Each rowUser As DataRow In rowUsers
@@ -425,7 +425,7 @@ Public Class CLS_Corporate_BAL
                 If dtPuestos.Rows.Count > 0 Then
                     For Each rowUser As DataRow In dtUsers.Rows
                         ' Same lookup as in GetUsuarios, but written to PUESTO.
-                        Dim rowPuesto() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUser("CVEPUESS").ToString()}'")
+                        Dim rowPuesto() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUser("CVEPUESS").ToString().Replace("'", "''")}'")
 
                         If Not rowPuesto Is Nothing AndAlso rowPuesto.Length > 0 Then
                             rowUser("PUESTO") = rowPuesto(0)("DESPUESS").ToString()

@@ -120,12 +120,14 @@ Public Class xCCP110010
     End Sub
 
     Private Sub AddBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles AddBarButtonItem.ItemClick
+        If Not bEnableEvents Then Exit Sub
         Try
             If bEnableEvents Then
                 bEnableEvents = False
 
                 Dim addUser As New ABCP.Forms.UserConfigForm
                 addUser.ShowDialog()
+                addUser.Dispose()
 
                 LoadUsers()
             End If
@@ -153,6 +155,7 @@ Public Class xCCP110010
 
                         xModify.UserInitialsParm = User.Iniciales
                         xModify.ShowDialog()
+                        xModify.Dispose()
 
                         LoadUsers()
                     End If

@@ -86,6 +86,7 @@ Public Class xCCP120010
     End Sub
 
     Private Sub AddBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles AddBarButtonItem.ItemClick
+        If Not bEnableEvents Then Exit Sub
         Try
             If (bEnableEvents) Then
                 bEnableEvents = False
@@ -103,6 +104,7 @@ Public Class xCCP120010
     End Sub
 
     Private Sub EditBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles EditBarButtonItem.ItemClick
+        If Not bEnableEvents Then Exit Sub
         Try
             If (bEnableEvents) Then
                 bEnableEvents = False

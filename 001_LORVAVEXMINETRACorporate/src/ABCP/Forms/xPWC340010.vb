@@ -192,9 +192,8 @@ Public Class xPWC340010
 
 #Region "Functions"
     ''' <summary>
-    ''' This replaces both Projects and the grid table, so the current check marks are lost and
-    ''' LoadPermissions is not run again. It always returns True; any failure propagates to the
-    ''' click handler.
+    ''' This replaces both Projects and the grid table, then loads the stored marks again. It
+    ''' always returns True; any failure propagates to the click handler.
     ''' </summary>
     Private Function SincronizeAndCreateProjectFile() As Boolean
         Dim serviceProxy = New CoreFoundation.Chk_Net.BusinessLayer.CLS_LicenseServiceProxy()
@@ -205,6 +204,7 @@ Public Class xPWC340010
 
         ListProjects = ConvertToTable(Projects)
         ProjectsGridControl.DataSource = ListProjects
+        If Not String.IsNullOrEmpty(GroupCode) Then LoadPermissions(GroupCode)
 
         Dim ProjectObj = New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project()
         ProjectObj.SerializeProjects(Projects)
@@ -245,7 +245,7 @@ Public Class xPWC340010
             ProjectTable.Columns.Add("Nivel", GetType(Boolean))
             ProjectTable.Columns.Add("Exe_Version", GetType(String))
 
-            If Projects Is Nothing AndAlso Projects.Count <= 0 Then
+            If Projects Is Nothing Then
                 Throw New Exception("No hay proyectos para cargar")
             End If
 

@@ -115,21 +115,21 @@ Public Class xCCP190010
                 If UserResolved Then
                     ' Clear empties the caller's conflict table too, because the property holds
                     ' the same DataTable.
-                    DtConflictosUsuarios.Clear()
+                    If DtConflictosUsuarios IsNot Nothing Then DtConflictosUsuarios.Clear()
                     UsuariosTabNavigationPage.Enabled = False
                 Else
                     TabPane1.SelectedPageIndex = 0
                 End If
 
                 If GroupResolved Then
-                    DtConflictosGrupos.Clear()
+                    If DtConflictosGrupos IsNot Nothing Then DtConflictosGrupos.Clear()
                     GruposTabNavigationPage.Enabled = False
                 Else
                     TabPane1.SelectedPageIndex = 1
                 End If
 
                 If PuestoResolved Then
-                    DtConflictosPuestos.Clear()
+                    If DtConflictosPuestos IsNot Nothing Then DtConflictosPuestos.Clear()
                     PuestosTabNavigationPage.Enabled = False
                 Else
                     TabPane1.SelectedPageIndex = 2
@@ -158,11 +158,11 @@ Public Class xCCP190010
                 ' Page indexes follow the order of TabPane1.Pages: 0 users, 1 groups, 2 positions.
                 Select Case TabPane1.SelectedPageIndex
                     Case 0
-                        EditUser(UsuariosGridView.FocusedRowHandle)
+                        EditUser(UsuariosGridView.GetDataSourceRowIndex(UsuariosGridView.FocusedRowHandle))
                     Case 1
-                        EditGroup(GruposGridView.FocusedRowHandle)
+                        EditGroup(GruposGridView.GetDataSourceRowIndex(GruposGridView.FocusedRowHandle))
                     Case 2
-                        EditPuesto(PuestosGridView.FocusedRowHandle)
+                        EditPuesto(PuestosGridView.GetDataSourceRowIndex(PuestosGridView.FocusedRowHandle))
                 End Select
             End If
 
@@ -182,19 +182,19 @@ Public Class xCCP190010
                         ' AndAlso means the confirmation is asked only when the grid has at least
                         ' one row. An empty tab does nothing.
                         If UsuariosGridView.RowCount > 0 AndAlso MessageBox.Show("¿Seguro que desea eliminar el Usuario?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                            DeleteUser(UsuariosGridView.FocusedRowHandle)
+                            DeleteUser(UsuariosGridView.GetDataSourceRowIndex(UsuariosGridView.FocusedRowHandle))
                             UserResolved = True
                         End If
 
                     Case 1
                         If GruposGridView.RowCount > 0 AndAlso MessageBox.Show("¿Seguro que desea eliminar el Grupo?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                            DeleteGrupo(GruposGridView.FocusedRowHandle)
+                            DeleteGrupo(GruposGridView.GetDataSourceRowIndex(GruposGridView.FocusedRowHandle))
                             GroupResolved = True
                         End If
 
                     Case 2
                         If PuestosGridView.RowCount > 0 AndAlso MessageBox.Show("¿Seguro que desea eliminar el Puesto?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                            DeletePuesto(PuestosGridView.FocusedRowHandle)
+                            DeletePuesto(PuestosGridView.GetDataSourceRowIndex(PuestosGridView.FocusedRowHandle))
                             PuestoResolved = True
                         End If
                 End Select
@@ -214,11 +214,11 @@ Public Class xCCP190010
             Dim xCNC310011 As New xCCP200010
             ' Rows whose PROJECT_NAME is DBMINETRA already exist in the target database. They are
             ' listed here for reference only and are never handed to the edit dialog.
-            If DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
+            If DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") IsNot DBNull.Value AndAlso DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Else
-                xCNC310011.Registro = DtConflictosUsuarios.Rows(UsuariosGridView.GetRowHandle(RowIndex))
+                xCNC310011.Registro = DtConflictosUsuarios.Rows(RowIndex)
                 xCNC310011.dtUsuariosFinal = DtUsuariosFinal
                 xCNC310011.dtUsuariosConflictos = DtConflictosUsuarios
                 xCNC310011.ShowDialog()
@@ -261,7 +261,7 @@ Public Class xCCP190010
     Private Sub EditGroup(ByVal RowIndex As Integer)
         Try
             Dim xCNC310012 As New xCCP220010
-            If Not DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") Is DBNull.Value And DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
+            If Not DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") Is DBNull.Value AndAlso DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Else
@@ -301,7 +301,7 @@ Public Class xCCP190010
     Private Sub EditPuesto(ByVal RowIndex As Integer)
         Try
             Dim xCNC310013 As New xCCP230010
-            If Not DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") Is DBNull.Value And DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
+            If Not DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") Is DBNull.Value AndAlso DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Else
@@ -418,6 +418,8 @@ Public Class xCCP190010
         If Not IsFirstImport Then
             If MessageBox.Show("Se presentaron conflictos con algunos registros" & Environment.NewLine & "¿Desea ignorar los conflictos?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                 e.Cancel = False
+            Else
+                e.Cancel = True
             End If
         Else
             ' On a first import the dialog closes only when all three categories are resolved.

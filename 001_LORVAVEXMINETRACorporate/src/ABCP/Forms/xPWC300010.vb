@@ -312,10 +312,9 @@ Public Class xPWC300010
             Dim SelectedRowHandles As Integer() = ProjectsGridView.GetSelectedRows()
 
             If SelectedRowHandles.Length > 0 Then
-                ' The loop index is used both as the DataTable row and as the grid row handle.
-                ' These line up only while no filter, sort or grouping reorders the view.
+                ' Each table row's own Select value is read, so a find filter doesn't matter.
                 For i As Integer = 0 To ListProjects.Rows.Count - 1
-                    Dim isMarked As Boolean = CheckMarkSelection.IsRowSelected(i)
+                    Dim isMarked As Boolean = CBool(ListProjects.Rows(i)("Select"))
                     If Not isMarked Then
                         ListProjects.Rows(i)(NivelGridColumn.FieldName) = False
                     End If
@@ -367,7 +366,7 @@ Public Class xPWC300010
                     For i As Integer = 0 To ListProjects.Rows.Count - 1
                         ' Selected rows become administrators, and the admin mark on every
                         ' unselected row is cleared.
-                        ListProjects.Rows(i)(NivelGridColumn.FieldName) = CheckMarkSelection.IsRowSelected(i)
+                        ListProjects.Rows(i)(NivelGridColumn.FieldName) = CBool(ListProjects.Rows(i)("Select"))
                     Next
 
                 End If
@@ -428,7 +427,7 @@ Public Class xPWC300010
                     For Each RowIndex As Integer In iSelectedRows
                         ' Every handle here is selected, so Not IsRowSelected yields False and the
                         ' admin mark is cleared on the selected rows.
-                        ListProjects.Rows(RowIndex)(NivelGridColumn.FieldName) = Not CheckMarkSelection.IsRowSelected(RowIndex)
+                        ListProjects.Rows(ProjectsGridView.GetDataSourceRowIndex(RowIndex))(NivelGridColumn.FieldName) = Not CheckMarkSelection.IsRowSelected(RowIndex)
                     Next
 
                 End If

@@ -72,6 +72,7 @@ Public Class xCCP270010
     Private Sub DeleteLevelBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles DeleteLevelBarButtonItem.ItemClick
         Try
             Dim level = DirectCast(LevelsTreeList.GetDataRecordByNode(LevelsTreeList.FocusedNode), CLS_Level_Info)
+            If level Is Nothing OrElse LevelsTreeList.FocusedNode Is Nothing Then Return
             ' A LevelSum of 1 marks the top level, which cannot be deleted; a non-numeric LevelSum
             ' throws and ends in the warning below.
             If (level IsNot Nothing AndAlso CDbl(level.LevelSum) = 1) Then

@@ -107,6 +107,7 @@ Friend Module TdsValues
         "M/d/yyyy H:mm:ss", "M/d/yyyy H:mm", "M/d/yyyy", "M/d/yyyy H:mm:ss.fff", "H:mm:ss", "H:mm", "H:mm:ss.fff"}
     Private ReadOnly _mdy As New Regex("^\s*(\d{1,2})/(\d{1,2})/(\d{4})(?:\s+(\d{1,2}):(\d{2})(?::(\d{2})(?:\.(\d{1,3}))?)?)?\s*$")
     Private ReadOnly _hms As New Regex("^\s*(\d{1,2}):(\d{2})(?::(\d{2})(?:\.(\d{1,3}))?)?\s*$")
+    Private ReadOnly _isoT As New Regex("^\s*\d{4}-\d{2}-\d{2}T\d{2}:\d{2}:\d{2}(?:\.\d{1,3})?\s*$")
 
     ''' <summary>Formato de almacenamiento de fechas (igual al de strftime('%Y-%m-%d %H:%M:%f')).</summary>
     Public Function FormatDate(d As DateTime) As String
@@ -123,9 +124,9 @@ Friend Module TdsValues
         Return False
     End Function
 
-    ''' <summary>Convierte un literal 'MM/dd/yyyy HH:mm:ss' o 'HH:mm:ss' a texto ISO; Nothing si no es una fecha.</summary>
+    ''' <summary>Convierte un literal 'MM/dd/yyyy HH:mm:ss', 'yyyy-MM-ddTHH:mm:ss' o 'HH:mm:ss' a texto ISO; Nothing si no es una fecha.</summary>
     Public Function LiteralFecha(texto As String) As String
-        If Not (_mdy.IsMatch(texto) OrElse _hms.IsMatch(texto)) Then Return Nothing
+        If Not (_mdy.IsMatch(texto) OrElse _hms.IsMatch(texto) OrElse _isoT.IsMatch(texto)) Then Return Nothing
         Dim d As DateTime
         If ParseDate(texto, d) Then Return FormatDate(d)
         Return Nothing

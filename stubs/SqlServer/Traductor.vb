@@ -4,7 +4,7 @@ Imports Microsoft.SqlServer.TransactSql.ScriptDom
 ''' <summary>
 ''' Recorre un fragmento de T-SQL y produce el texto equivalente para SQLite, token por token:
 ''' [x] → "x", #t → "#t", TOP n → LIMIT n, GETDATE() → hora local, CONVERT → CAST, @@IDENTITY/SCOPE_IDENTITY()/@@ROWCOUNT → valores de la sesión,
-''' OBJECT_ID/COL_LENGTH → valores del catálogo, DELETE t → DELETE FROM t, literales 'MM/dd/yyyy HH:mm:ss' y 'HH:mm:ss' → texto ISO.
+''' OBJECT_ID/COL_LENGTH → valores del catálogo, DELETE t → DELETE FROM t, literales 'MM/dd/yyyy HH:mm:ss', 'yyyy-MM-ddTHH:mm:ss' y 'HH:mm:ss' → texto ISO.
 ''' </summary>
 Friend Class Traductor
     Inherits TSqlFragmentVisitor

@@ -69,10 +69,10 @@ Public Class CLS_Producto_DAL
             Sentencia.AppendFormat("'{0}',", SqlText(SateliteInfo.ExeFile))
             Sentencia.AppendFormat("'{0}',", SqlText(SateliteInfo.Icon))
             If SateliteInfo.ExpirationDate <> Nothing Then
-                Sentencia.AppendFormat("'{0}',", SateliteInfo.ExpirationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+                Sentencia.AppendFormat("'{0}',", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             End If
             If SateliteInfo.InstallationDate <> Nothing Then
-                Sentencia.AppendFormat("'{0}',", SateliteInfo.InstallationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+                Sentencia.AppendFormat("'{0}',", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             End If
             Sentencia.AppendFormat(" {0} ,", ProjectId)
             Sentencia.AppendFormat(" '{0}' ,", SqlText(ProjectKey))
@@ -107,10 +107,10 @@ Public Class CLS_Producto_DAL
             Sentencia.AppendFormat("{0} = '{1}',", "Icon", SqlText(SateliteInfo.Icon))
             ' A date that is not set leaves the stored date unchanged rather than clearing it.
             If SateliteInfo.ExpirationDate <> Nothing Then
-                Sentencia.AppendFormat("{0} = '{1}',", "ExpirationDate", SateliteInfo.ExpirationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+                Sentencia.AppendFormat("{0} = '{1}',", "ExpirationDate", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             End If
             If SateliteInfo.InstallationDate <> Nothing Then
-                Sentencia.AppendFormat("{0} = '{1}',", "InstallationDate", SateliteInfo.InstallationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+                Sentencia.AppendFormat("{0} = '{1}',", "InstallationDate", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             End If
             Sentencia.AppendFormat("PROJECT_ID = {0},", CInt(ProjectId))
             Sentencia.AppendFormat("LICENSE = '{0}',", SqlText(License))
@@ -166,9 +166,9 @@ Public Class CLS_Producto_DAL
             Sentencia.Append("INSERT INTO BitacoraProductos ")
             Sentencia.Append("(FECHA, FECHA_UPDATE, USUARIO,PROJECT, PRODUCT, STATUS, STEP, MESSAGE, PROJECT_ID")
             Sentencia.Append(") VALUES (")
-            ' Both timestamps take the local client clock, written month first.
-            Sentencia.AppendFormat("'{0}',", Now.ToString("MM/dd/yyyy HH:mm:ss"))
-            Sentencia.AppendFormat("'{0}',", Now.ToString("MM/dd/yyyy HH:mm:ss"))
+            ' Both timestamps take the local client clock, written as ISO 8601.
+            Sentencia.AppendFormat("'{0}',", Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+            Sentencia.AppendFormat("'{0}',", Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             ' The user is stored as an empty string when nobody is logged in.
             Sentencia.AppendFormat("'{0}',", SqlText(If([GLOBAL].gUsuario IsNot Nothing, [GLOBAL].gUsuario.Iniciales, "")))
             Sentencia.AppendFormat("'{0}',", SqlText(ProjectKey))

@@ -165,8 +165,8 @@ Namespace DataLayer
                 strSQL.Append("(FECHA, FECHA_UPDATE, USUARIO,PROJECT, PRODUCT, STATUS, STEP, MESSAGE, PROJECT_ID")
                 strSQL.Append(") VALUES (")
                 ' Both time columns get this machine's local clock, not the server's.
-                strSQL.AppendFormat("'{0}',", Now.ToString("MM/dd/yyyy HH:mm:ss"))
-                strSQL.AppendFormat("'{0}',", Now.ToString("MM/dd/yyyy HH:mm:ss"))
+                strSQL.AppendFormat("'{0}',", Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                strSQL.AppendFormat("'{0}',", Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 ' Logs empty initials when no user is loaded.
                 strSQL.AppendFormat("'{0}',", EscapeSql(If(gUsuario IsNot Nothing, gUsuario.Iniciales, "")))
                 strSQL.AppendFormat("'{0}',", EscapeSql(ProjectKey))

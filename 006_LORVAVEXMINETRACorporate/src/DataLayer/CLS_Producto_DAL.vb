@@ -73,9 +73,9 @@ Public Class CLS_Producto_DAL
             strSQL.AppendFormat("'{0}',", SqlText(SateliteInfo.Icon))
             ' These values must keep the same order and conditions as the column list above.
             If Not SateliteInfo.ExpirationDate = Nothing Then _
-            strSQL.AppendFormat("'{0}',", SateliteInfo.ExpirationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+            strSQL.AppendFormat("'{0}',", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             If Not SateliteInfo.InstallationDate = Nothing Then _
-            strSQL.AppendFormat("'{0}',", SateliteInfo.InstallationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+            strSQL.AppendFormat("'{0}',", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             strSQL.AppendFormat(" {0} ,", ProjectId)
             strSQL.AppendFormat(" '{0}' ,", SqlText(ProjectKey))
             strSQL.AppendFormat("'{0}',", SqlText(License))
@@ -105,9 +105,9 @@ Public Class CLS_Producto_DAL
             strSQL.AppendFormat("{0} = '{1}',", "ExeFile", SqlText(SateliteInfo.ExeFile))
             strSQL.AppendFormat("{0} = '{1}',", "Icon", SqlText(SateliteInfo.Icon))
             If Not SateliteInfo.ExpirationDate = Nothing Then _
-            strSQL.AppendFormat("{0} = '{1}',", "ExpirationDate", SateliteInfo.ExpirationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+            strSQL.AppendFormat("{0} = '{1}',", "ExpirationDate", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             If Not SateliteInfo.InstallationDate = Nothing Then _
-            strSQL.AppendFormat("{0} = '{1}',", "InstallationDate", SateliteInfo.InstallationDate.ToString("MM/dd/yyyy HH:mm:ss"))
+            strSQL.AppendFormat("{0} = '{1}',", "InstallationDate", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             strSQL.AppendFormat("PROJECT_ID = {0},", CInt(ProjectId))
             strSQL.AppendFormat("LICENSE = '{0}',", SqlText(License))
             strSQL.AppendFormat("{0} = '{1}'", "ProductLicense", SqlText(SateliteInfo.License))
@@ -157,9 +157,9 @@ Public Class CLS_Producto_DAL
             strSQL.Append("(FECHA,FECHA_INSTALL, FECHA_UPDATE, USUARIO, PROJECT, PRODUCT, STATUS, STEP, MESSAGE")
             strSQL.Append(") VALUES (")
             ' FECHA and FECHA_UPDATE both take the client clock at the time of logging.
-            strSQL.AppendFormat("'{0}',", Date.Now.ToString("MM/dd/yyyy HH:mm:ss"))
-            strSQL.AppendFormat("'{0}',", CType(Status.InstallationDate, Date).ToString("MM/dd/yyyy HH:mm:ss"))
-            strSQL.AppendFormat("'{0}',", Date.Now.ToString("MM/dd/yyyy HH:mm:ss"))
+            strSQL.AppendFormat("'{0}',", Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+            strSQL.AppendFormat("'{0}',", CType(Status.InstallationDate, Date).ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+            strSQL.AppendFormat("'{0}',", Date.Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
             ' With no current user, USUARIO is stored empty.
             strSQL.AppendFormat("'{0}',", SqlText(If([GLOBAL].gUsuario Is Nothing, "", [GLOBAL].gUsuario.Iniciales)))
             strSQL.AppendFormat("'{0}',", SqlText(Status.ProjectName))

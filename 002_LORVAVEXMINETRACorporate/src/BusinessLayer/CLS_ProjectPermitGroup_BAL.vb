@@ -35,6 +35,7 @@ Public Class CLS_ProjectPermitGroup_BAL
 
             Dim ProjectPermitBal As New CLS_ProjectPermit_BAL
             Dim GlobalsBal As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
+            Dim AllReplicated As Boolean = True
             ' [GLOBAL].CONFIG is shared state. It is set to this project once, before any user is
             ' copied, and keeps that value after return.
             [GLOBAL].CONFIG = GlobalsBal.GetConnectionStringsObject(Project)
@@ -55,13 +56,15 @@ Public Class CLS_ProjectPermitGroup_BAL
                                                                         Project.PasswordPassword,
                                                                         Project.PasswordDatabase)
                     ' Any exception is rethrown with the method name prefixed to its message.
-                    ' Otherwise the method returns True.
-                    CLS_ProjectPermit_BAL.ReplicateUser(User, PassConectionString)
+                    ' A user that ReplicateUser could not copy makes the method return False.
+                    If Not CLS_ProjectPermit_BAL.ReplicateUser(User, PassConectionString) Then
+                        AllReplicated = False
+                    End If
                 Next
             End If
 
 
-            Return True
+            Return AllReplicated
         Catch ex As Exception
             Throw New Exception($"ReplicateUsersByGroup: {ex.Message}")
         End Try

@@ -195,7 +195,7 @@ Public Class CLS_Corporate_BAL
             If Not IsNothing(PermisosPorProyectos) AndAlso Not IsNothing(dbcUsuarios) Then
                 For Each drPermiso As DataRow In PermisosPorProyectos.Rows
                     ' Users are matched by initials, INICPW against INICIALES.
-                    Dim drUsuarios = dbcUsuarios.Select($"INICPW = '{drPermiso("INICIALES")}'")
+                    Dim drUsuarios = dbcUsuarios.Select($"INICPW = '{Replace(drPermiso("INICIALES").ToString(), "'", "''")}'")
                     If Not IsNothing(drUsuarios) AndAlso drUsuarios.Length > 0 Then
                         For Each drUSuario As DataRow In drUsuarios
                             ' The key is written on the shared source row just before ImportRow
@@ -300,7 +300,7 @@ Public Class CLS_Corporate_BAL
             ' matching position supplies the description.
             If dbcPuestos IsNot Nothing AndAlso dbcPuestos.Rows.Count > 0 Then
                 For Each Renglon As DataRow In dbcUsuarios.Rows
-                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Renglon("CVEPUESS").ToString()}'")
+                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Replace(Renglon("CVEPUESS").ToString(), "'", "''")}'")
                     If drPuestos IsNot Nothing AndAlso drPuestos.Length > 0 Then Renglon("DESPUESS") = drPuestos(0)("DESPUESS").ToString()
                 Next
             End If
@@ -341,7 +341,7 @@ Public Class CLS_Corporate_BAL
             Dim dbcPuestos = CLS_PUESTO.GetAllPuestos([GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
             If dbcPuestos IsNot Nothing AndAlso dbcPuestos.Rows.Count > 0 Then
                 For Each Renglon As DataRow In dbcUsuarios.Rows
-                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Renglon("CVEPUESS").ToString()}'")
+                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Replace(Renglon("CVEPUESS").ToString(), "'", "''")}'")
                     If drPuestos IsNot Nothing AndAlso drPuestos.Length > 0 Then Renglon("PUESTO") = drPuestos(0)("DESPUESS").ToString()
                 Next
             End If

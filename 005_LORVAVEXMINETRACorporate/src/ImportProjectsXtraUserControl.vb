@@ -85,11 +85,12 @@ Public Class ImportProjectsXtraUserControl
                 Case "FINISHED" 'Finalizo la importación
 
                 Case "LOAD_PROJECTS"
-                    ListProjects = TryCast(e.Response.Obj, List(Of BusinessLayer.CLS_ProjectImporter.CLS_ProjectInfo))
+                    Dim NewList = TryCast(e.Response.Obj, List(Of BusinessLayer.CLS_ProjectImporter.CLS_ProjectInfo))
 
-                    ' The grid's data source is only replaced when the new list has rows, but
-                    ' ListProjects takes the new value either way.
-                    If Not ListProjects Is Nothing AndAlso ListProjects.Count > 0 Then
+                    ' A missing or empty list leaves both the grid's data source and ListProjects
+                    ' as they were.
+                    If Not NewList Is Nothing AndAlso NewList.Count > 0 Then
+                        ListProjects = NewList
                         ProjectsGridControl.DataSource = ListProjects
                     End If
                     ProjectsGridView.RefreshData()
@@ -307,7 +308,9 @@ Public Class ImportProjectsXtraUserControl
             frm.ImportInfo = ImportInfo
             ' Only OK lets the import continue. Closing the form any other way discards the
             ' downloaded data.
-            If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Dim Result As DialogResult = frm.ShowDialog()
+            frm.Dispose()
+            If Result = Windows.Forms.DialogResult.OK Then
                 Return True
             Else
                 Try

@@ -164,6 +164,8 @@ Public Class ProductUpdateTests
                     Control.CancelButton.PerformClick()
                 End Sub)
             StartTests.Member(Screen, "UpdateProductsSimpleButton").PerformClick()
+            ' Cancelled before the update page, the wizard leaves the logged-in user as it was.
+            Assert.Equal("ADMIN", [GLOBAL].gUsuario?.Iniciales)
         End Using
         Dim Installed As DataTable = Query("SELECT VERSION FROM DBSATELLITES WHERE PROGRAMCODE = 'Nomina'", EbookConnection(Behind))
         Assert.Equal("1.0", Installed.Rows(0)("VERSION"))

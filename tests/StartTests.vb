@@ -96,6 +96,13 @@ Public Class StartTests
         Assert.DoesNotContain("START ENDED", Output)
     End Sub
 
+    <Fact>
+    Public Sub J2_ALoginWithoutItsPassword_StartsAsWithNoArguments()
+        Dim Output As String = RunChild(Copy.Folder, "start", "j2alone")
+        Assert.DoesNotContain("MESSAGE:", Output)
+        Assert.Contains("START ENDED", Output)
+    End Sub
+
     ''' <summary>Adds a user to the central database as a logged-in administrator does (CLS_Usuario_BAL.Insert).</summary>
     Private Sub AddUser(Initials As String, Login As String, Password As String, SuperUser As Boolean)
         [GLOBAL].gUsuario = New CLS_USUARIO With {.ID = 1, .Iniciales = "ADMIN"}

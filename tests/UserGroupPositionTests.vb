@@ -176,6 +176,27 @@ Public Class UserGroupPositionTests
         Assert.Equal({"Grupo Default"}, Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6H'").Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub J6_ClearingTheLeader_SavesTheUserWithoutOne()
+        AddUser("J6K", "j6k", "Grupo Default", "SIST")
+        Using Boxes As New MessageBoxes, Form As New ABCP.Forms.UserConfigForm
+            Form.Show()
+            TypeNewUser(Form, "J6M", "Usuario Con Jefe", "conjefe@empresa.com")
+            Text(Form, "txtIniJefe") = "J6K"
+            ChooseGroups(Form, "Grupo Default")
+            ClickItem(Form, "SaveBarButtonItem")
+
+            Text(Form, "InicialesTextEdit") = "J6M"
+            Member(Form, "txtNombre").Focus()
+            Application.DoEvents()
+            Assert.Equal("J6K", Text(Form, "txtIniJefe"))
+            Text(Form, "txtIniJefe") = ""
+            ClickItem(Form, "SaveBarButtonItem")
+            Assert.True(Boxes.Shown("La información ha sido actualizada."), String.Join("|", Boxes.Texts))
+        End Using
+        Assert.Equal("", Convert.ToString(Query("SELECT INICPW_JEFE FROM dbTABPASS WHERE INICPW = 'J6M'").Rows(0)(0)).Trim())
+    End Sub
+
     ''' <summary>A new user's fields, typed in the editor; leaving the initials looks the user up (InicialesTextEdit_LostFocus), as tabbing on does.</summary>
     Private Shared Sub TypeNewUser(Form As Form, Initials As String, Name As String, Mail As String)
         Text(Form, "InicialesTextEdit") = Initials
@@ -205,6 +226,19 @@ Public Class UserGroupPositionTests
 #End Region
 
 #Region "J8 Grupos"
+    <Fact>
+    Public Sub J5_J8_APositionKeyWithAnApostrophe_ListsItsUserAndTheGroups()
+        AddPuesto("J8'Q", "Comillas")
+        AddUser("J8Q", "j8q", "Grupo Default", "J8'Q")
+        Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
+            Dim Users As Forms.xCCP110010 = OpenFromMenu(Of Forms.xCCP110010)(Main, "UsuariosBarButtonItem")
+            Assert.True(RowOf(Member(Users, "DataGridView"), "INICPW", "J8Q") >= 0)
+            Dim Groups As Forms.xCCP120010 = OpenFromMenu(Of Forms.xCCP120010)(Main, "GruposBarButtonItem")
+            Assert.True(RowOf(Member(Groups, "DataGridView"), "GROUP_NAME", "Grupo Default") >= 0)
+            Assert.Empty(Boxes.Texts)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub J8_Groups_AddEditAndDelete()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes

@@ -796,7 +796,7 @@ Public Class CreateProjectXtraUserControl
         End Select
     End Function
 
-    Private Sub WindowsAuthCheckEdit_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles WindowsAuthPCheckEdit.CheckedChanged
+    Private Sub WindowsAuthPCheckEdit_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles WindowsAuthPCheckEdit.CheckedChanged
         If Me.WindowsAuthPCheckEdit.Checked Then
             Me.UserNamePTextEdit.Enabled = False
             Me.PasswordPTextEdit.Enabled = False

@@ -22,7 +22,7 @@ Partial Public Class xCCP160010
 #End Region
 
 #Region "Metodos Generales"
-    Private Sub xCCP1610010_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub xCCP160010_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             FormNameBarStaticItem.Caption = Name
             ' The splash must exist before any "SHOWLOADING" message arrives.

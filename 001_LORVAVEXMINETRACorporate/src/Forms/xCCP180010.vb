@@ -61,7 +61,7 @@ Public Class xCCP180010
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub xCNC300010_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub xCCP180010_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If bEnableEvents Then
             ' desactivar eventos del formulario
             bEnableEvents = False
@@ -227,7 +227,7 @@ Public Class xCCP180010
         End If
     End Sub
 
-    Private Sub WizardPage1_PageInit(sender As Object, e As EventArgs) Handles MigrationWizardPage.PageInit
+    Private Sub MigrationWizardPage_PageInit(sender As Object, e As EventArgs) Handles MigrationWizardPage.PageInit
         MigrateProjectsXtraUserControl1.LoadProjects()
         ' Cancel stays off on this page. Leaving it goes through the Next confirmation instead.
         MigrationWizardPage.AllowCancel = False
@@ -288,7 +288,7 @@ Public Class xCCP180010
         End Try
     End Sub
 
-    Private Sub xCNC300010_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub xCCP180010_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' Once the database exists, leaving before the super user is configured gets its own
         ' warning. Exit Sub prevents a second prompt.
         If DbMinetraIsCreated Then

@@ -195,7 +195,7 @@ Public Class xCCP180011
         End If
     End Sub
 
-    Private Sub WizardPage1_PageInit(sender As Object, e As EventArgs) Handles MigrationWizardPage.PageInit
+    Private Sub MigrationWizardPage_PageInit(sender As Object, e As EventArgs) Handles MigrationWizardPage.PageInit
         ' LicenseInfo must be set before this page opens, because its SerialKey is read without a
         ' null check.
         ImportProjectsXtraUserControl1.LoadProjects(LicenseInfo.SerialKey, LicenseServiceProxy)
@@ -241,7 +241,7 @@ Public Class xCCP180011
         End Try
     End Sub
 
-    Private Sub xCNC300010_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub xCCP180011_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         ' The stronger warning appears only once the database exists but the super user page has
         ' not been passed yet.

@@ -61,7 +61,7 @@ Public Class xCCP250010
 #End Region
 
 #Region "..:: SUBRUTINAS ::.."
-    Private Sub xCNC370010_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub xCCP250010_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
             ' The welcome page shows "Iniciar". RequerimientosWizardPage_PageInit switches the
             ' text to "Siguiente".
@@ -81,7 +81,7 @@ Public Class xCCP250010
             VerifyGridControl.DataSource = dtRequerimientos
             ProjectsProductsList = GetProjects(ProjectsIds)
             If Not ProjectsProductsList Is Nothing Then
-                ProjectsProductsList.Sort(Function(x, y) CType(x, CLS_ProjectInfo).Id.CompareTo(CType(y, CLS_ProjectInfo).Id))
+                ProjectsProductsList.Sort(Function(x, y) x.Id.CompareTo(y.Id))
             End If
             If Not GetProducts(ProjectsProductsList) Then
                 UpdateProductsWizardControl.SelectedPage.AllowNext = False
@@ -190,7 +190,7 @@ Public Class xCCP250010
         End Try
     End Sub
 
-    Private Sub KeepFileCheckEdit_CheckedChanged(sender As Object, e As EventArgs) Handles KeepDownloadedFileCheckEdit.CheckedChanged
+    Private Sub KeepDownloadedFileCheckEdit_CheckedChanged(sender As Object, e As EventArgs) Handles KeepDownloadedFileCheckEdit.CheckedChanged
         updater.KeepDownloadedFile = KeepDownloadedFileCheckEdit.Checked
     End Sub
 

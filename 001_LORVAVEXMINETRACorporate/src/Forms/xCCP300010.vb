@@ -6,10 +6,7 @@ Public Class xCCP300010
         UpdateProductsXtraUserControl1.OpenAssistantUpdate()
     End Sub
 
-    ''' <summary>
-    ''' Handles this form's Load event despite its name.
-    ''' </summary>
-    Private Sub Test_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub xCCP300010_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Shows the form's Name, "xCCP300010", not its Text title.
         FormNameBarStaticItem.Caption = Name
         UpdateProductsXtraUserControl1.LoadDataControl()

@@ -12,7 +12,7 @@ Public Class xESC320010
 
 #End Region
 
-    Private Sub ProxyWizardPage_PageCommit(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProxyWizardPage.PageValidating
+    Private Sub ProxyWizardPage_PageValidating(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProxyWizardPage.PageValidating
 
         ' The completion page cannot go back or forward until a save succeeds; only the successful
         ' path below re-enables Next.

@@ -184,10 +184,10 @@ Public Class MigrateProjectsXtraUserControl
     End Sub
 
     Private Sub ProjectsGridView_ShownEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShownEditor
-        Dim radioGroupEdit As GridView = CType(sender, GridView)
+        Dim view As GridView = CType(sender, GridView)
         ' A DBNull Import makes the checkbox read-only. CheckProjects skips the same rows, so such
         ' projects can't be selected.
-        radioGroupEdit.ActiveEditor.Properties.ReadOnly = ProjectsGridView.GetRowCellValue(ProjectsGridView.FocusedRowHandle, "Import") Is DBNull.Value
+        view.ActiveEditor.Properties.ReadOnly = ProjectsGridView.GetRowCellValue(ProjectsGridView.FocusedRowHandle, "Import") Is DBNull.Value
     End Sub
 
     Private Sub SeleccionarTodosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SeleccionarTodosToolStripMenuItem.Click
@@ -682,7 +682,7 @@ Public Class MigrateProjectsXtraUserControl
     End Function
 
     Private Function ObtenerPuestos(ByVal ListPuestos As DataTable) As Boolean
-        Dim HayGrupoEnProyecto As Boolean
+        Dim HayPuestoEnProyecto As Boolean
         If ListPuestos IsNot Nothing AndAlso ListPuestos.Rows.Count > 0 Then
             AddControlColumns(ListPuestos)
             If ConfigPuesto Then
@@ -713,7 +713,7 @@ Public Class MigrateProjectsXtraUserControl
                                     rowC("PROJECT_NAME") = "DBMINETRA"
                                 End If
                                 dtConflictosPuestos.ImportRow(rowC)
-                                HayGrupoEnProyecto = True
+                                HayPuestoEnProyecto = True
                             End If
                         Next
                         dtConflictosPuestos.ImportRow(row1)
@@ -725,7 +725,7 @@ Public Class MigrateProjectsXtraUserControl
                 End If
             Next
         End If
-        Return HayGrupoEnProyecto
+        Return HayPuestoEnProyecto
     End Function
 
     Private Function ObtenerRelaciones(ByVal ListRelation As DataTable) As Boolean
@@ -789,7 +789,7 @@ Public Class MigrateProjectsXtraUserControl
                     End If
 
                     If RowsMinetra IsNot Nothing AndAlso RowsMinetra.Length > 0 Then '¿Ya existe
-                        Dim Email As String = RowsMinetra(0)("INICPW")
+                        Dim Initials As String = RowsMinetra(0)("INICPW")
                         ' A match with the same email is dropped, and the user is neither queued
                         ' nor marked as a conflict.
                         If RowsMinetra(0)("EMAIL") <> row1("EMAIL") Then
@@ -1007,15 +1007,15 @@ Public Class MigrateProjectsXtraUserControl
                                         ' A user whose initials already exist in the central
                                         ' database is not imported again. Its existing id is used,
                                         ' and project permissions are still written.
-                                        Dim CLS_USER As PROCNASA.Classes.CLS_USUARIO = CType(LORVAVEX.MINETRA.CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(User.Iniciales), PROCNASA.Classes.CLS_USUARIO)
-                                        If CLS_USER Is Nothing Then
+                                        Dim ExistingUser As PROCNASA.Classes.CLS_USUARIO = LORVAVEX.MINETRA.CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(User.Iniciales)
+                                        If ExistingUser Is Nothing Then
                                             ' RowRUG holds the user's group relation from the
                                             ' project. With no match, RowRUG(0) throws and the
                                             ' catch below records NewId = 0.
                                             IdUsuario = User.ImportToDbMinetra(RowRUG(0), License)
 
                                         Else
-                                            IdUsuario = CLS_USER.ID
+                                            IdUsuario = ExistingUser.ID
                                         End If
 
                                         If IdUsuario > 0 Then
@@ -1407,9 +1407,9 @@ Public Class MigrateProjectsXtraUserControl
     'Permitir visualizar los proyectos de las bades de datos exterior
     Public Sub SavePermisivoProyecto(ByVal User As PROCNASA.Classes.CLS_USUARIO)
         Try
-            Dim LicensePermisssonBal As New CLS_ProjectPermit_BAL
+            Dim ProjectPermitBal As New CLS_ProjectPermit_BAL
             If User IsNot Nothing Then
-                Dim ProjectPermissionsList As List(Of CLS_ProjectPermission_Info) = LicensePermisssonBal.GetProjectPermissions(User.Iniciales)
+                Dim ProjectPermissionsList As List(Of CLS_ProjectPermission_Info) = ProjectPermitBal.GetProjectPermissions(User.Iniciales)
                 Dim ActualUser As DataRow() = dtRelationProjectsUsers.Select($"INICPW = '{User.Iniciales}'")
 
                 If ActualUser IsNot Nothing AndAlso ActualUser.Length > 0 Then
@@ -1449,7 +1449,7 @@ Public Class MigrateProjectsXtraUserControl
                 End If
 
                 ' The whole list is saved once per user, even when nothing was added.
-                LicensePermisssonBal.SaveProjectPermissions(User.Iniciales, ProjectPermissionsList)
+                ProjectPermitBal.SaveProjectPermissions(User.Iniciales, ProjectPermissionsList)
             End If
 
         Catch ex As Exception

@@ -211,41 +211,41 @@ Public Class xCCP190010
 #Region "Métodos"
     Private Sub EditUser(ByVal RowIndex As Integer)
         Try
-            Dim xCNC310011 As New xCCP200010
+            Dim UserConflictForm As New xCCP200010
             ' Rows whose PROJECT_NAME is DBMINETRA already exist in the target database. They are
             ' listed here for reference only and are never handed to the edit dialog.
             If DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") IsNot DBNull.Value AndAlso DtConflictosUsuarios.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Else
-                xCNC310011.Registro = DtConflictosUsuarios.Rows(RowIndex)
-                xCNC310011.dtUsuariosFinal = DtUsuariosFinal
-                xCNC310011.dtUsuariosConflictos = DtConflictosUsuarios
-                xCNC310011.ShowDialog()
+                UserConflictForm.Registro = DtConflictosUsuarios.Rows(RowIndex)
+                UserConflictForm.dtUsuariosFinal = DtUsuariosFinal
+                UserConflictForm.dtUsuariosConflictos = DtConflictosUsuarios
+                UserConflictForm.ShowDialog()
 
                 ' The child dialog's result overwrites the flag. A later edit that is not resolved
                 ' turns the category back to unresolved, even after an earlier success.
-                UserResolved = xCNC310011.ConflictResolved
+                UserResolved = UserConflictForm.ConflictResolved
 
                 If UserResolved Then
                     ' If the child dialog reports Delete, nothing is copied into the final table.
-                    If Not xCNC310011.Delete Then
+                    If Not UserConflictForm.Delete Then
                         ' A non-empty IdInterno means the record already has a row in the final
                         ' table, which is updated in place by that key. Without it the record is
                         ' new and is added.
-                        If xCNC310011.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(xCNC310011.Registro("IdInterno")) Then
-                            Dim EditRow As DataRow() = DtUsuariosFinal.Select(String.Format("IdInterno = '{0}'", xCNC310011.Registro("IdInterno")))
+                        If UserConflictForm.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(UserConflictForm.Registro("IdInterno")) Then
+                            Dim EditRow As DataRow() = DtUsuariosFinal.Select(String.Format("IdInterno = '{0}'", UserConflictForm.Registro("IdInterno")))
                             If EditRow.Length > 0 Then
                                 ' Only initials, name and email are copied. Every other column of
                                 ' the final row keeps its value.
-                                EditRow(0).Item("INICPW") = xCNC310011.Registro("INICPW") '2020-05-15
-                                EditRow(0).Item("NOMBREPW") = xCNC310011.Registro("NOMBREPW")
-                                EditRow(0).Item("EMAIL") = xCNC310011.Registro("EMAIL")
+                                EditRow(0).Item("INICPW") = UserConflictForm.Registro("INICPW") '2020-05-15
+                                EditRow(0).Item("NOMBREPW") = UserConflictForm.Registro("NOMBREPW")
+                                EditRow(0).Item("EMAIL") = UserConflictForm.Registro("EMAIL")
                             End If
                         Else
                             ' ImportRow copies the row into DtUsuariosFinal. Later changes to
                             ' Registro do not reach the final table.
-                            DtUsuariosFinal.ImportRow(xCNC310011.Registro)
+                            DtUsuariosFinal.ImportRow(UserConflictForm.Registro)
                         End If
                     End If
                 Else
@@ -260,32 +260,32 @@ Public Class xCCP190010
 
     Private Sub EditGroup(ByVal RowIndex As Integer)
         Try
-            Dim xCNC310012 As New xCCP220010
+            Dim GroupConflictForm As New xCCP220010
             If Not DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") Is DBNull.Value AndAlso DtConflictosGrupos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Else
-                xCNC310012.Registro = DtConflictosGrupos.Rows(RowIndex)
-                xCNC310012.dtGruposFinal = DtGruposFinal
-                xCNC310012.dtGruposConflictos = DtConflictosGrupos
-                xCNC310012.ShowDialog()
+                GroupConflictForm.Registro = DtConflictosGrupos.Rows(RowIndex)
+                GroupConflictForm.dtGruposFinal = DtGruposFinal
+                GroupConflictForm.dtGruposConflictos = DtConflictosGrupos
+                GroupConflictForm.ShowDialog()
 
                 ' Same rule as for users: the last edit decides whether the groups category counts
                 ' as resolved.
-                GroupResolved = xCNC310012.ConflictResolved
+                GroupResolved = GroupConflictForm.ConflictResolved
 
                 If GroupResolved Then
-                    If Not xCNC310012.Delete Then
-                        If xCNC310012.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(xCNC310012.Registro("IdInterno")) Then
-                            Dim EditRow As DataRow() = DtGruposFinal.Select(String.Format("IdInterno = {0}", xCNC310012.Registro("IdInterno")))
+                    If Not GroupConflictForm.Delete Then
+                        If GroupConflictForm.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(GroupConflictForm.Registro("IdInterno")) Then
+                            Dim EditRow As DataRow() = DtGruposFinal.Select(String.Format("IdInterno = {0}", GroupConflictForm.Registro("IdInterno")))
                             If EditRow.Length > 0 Then
                                 ' Only name and description are copied. Every other column of the
                                 ' final group row keeps its value.
-                                EditRow(0).Item("GROUP_NAME") = xCNC310012.Registro("GROUP_NAME")
-                                EditRow(0).Item("GROUP_DESCRIPTION") = xCNC310012.Registro("GROUP_DESCRIPTION")
+                                EditRow(0).Item("GROUP_NAME") = GroupConflictForm.Registro("GROUP_NAME")
+                                EditRow(0).Item("GROUP_DESCRIPTION") = GroupConflictForm.Registro("GROUP_DESCRIPTION")
                             End If
                         Else
-                            DtGruposFinal.ImportRow(xCNC310012.Registro)
+                            DtGruposFinal.ImportRow(GroupConflictForm.Registro)
                         End If
                     End If
                 Else
@@ -300,30 +300,30 @@ Public Class xCCP190010
 
     Private Sub EditPuesto(ByVal RowIndex As Integer)
         Try
-            Dim xCNC310013 As New xCCP230010
+            Dim PuestoConflictForm As New xCCP230010
             If Not DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") Is DBNull.Value AndAlso DtConflictosPuestos.Rows(RowIndex)("PROJECT_NAME") = "DBMINETRA" Then
                 MessageBox.Show("El registro que intenta editar ya se encuentra en DbMinetra y no es editable desde este formulario", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Else
-                xCNC310013.Registro = DtConflictosPuestos.Rows(RowIndex)
-                xCNC310013.dtPuestosFinal = DtPuestosFinal
-                xCNC310013.dtPuestosConflictos = DtConflictosPuestos
-                xCNC310013.ShowDialog()
+                PuestoConflictForm.Registro = DtConflictosPuestos.Rows(RowIndex)
+                PuestoConflictForm.dtPuestosFinal = DtPuestosFinal
+                PuestoConflictForm.dtPuestosConflictos = DtConflictosPuestos
+                PuestoConflictForm.ShowDialog()
 
                 ' The last edit decides whether the positions category counts as resolved.
-                PuestoResolved = xCNC310013.ConflictResolved
+                PuestoResolved = PuestoConflictForm.ConflictResolved
 
                 If PuestoResolved Then
-                    If xCNC310013.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(xCNC310013.Registro("IdInterno")) Then
-                        Dim EditRow As DataRow() = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", xCNC310013.Registro("IdInterno")))
+                    If PuestoConflictForm.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(PuestoConflictForm.Registro("IdInterno")) Then
+                        Dim EditRow As DataRow() = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", PuestoConflictForm.Registro("IdInterno")))
                         If EditRow.Length > 0 Then
                             ' Only key and description are copied. Every other column of the final
                             ' position row keeps its value.
-                            EditRow(0).Item("CVEPUESS") = xCNC310013.Registro("CVEPUESS")
-                            EditRow(0).Item("DESPUESS") = xCNC310013.Registro("DESPUESS")
+                            EditRow(0).Item("CVEPUESS") = PuestoConflictForm.Registro("CVEPUESS")
+                            EditRow(0).Item("DESPUESS") = PuestoConflictForm.Registro("DESPUESS")
                         End If
                     Else
-                        DtPuestosFinal.ImportRow(xCNC310013.Registro)
+                        DtPuestosFinal.ImportRow(PuestoConflictForm.Registro)
                     End If
                 Else
                     MessageBox.Show("No se han corregido los complictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

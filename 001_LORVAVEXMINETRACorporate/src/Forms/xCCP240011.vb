@@ -10,7 +10,7 @@ Public Class xCCP240011
 
     Public Property Importer As CLS_ProjectImporter.CLS_Import_Info
 
-    Private Sub xCNC360010_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub xCCP240011_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.FormNameBarStaticItem.Caption = Me.Name
             ' Grids are bound in order inside one Try, so the first failure leaves this and every
@@ -29,8 +29,7 @@ Public Class xCCP240011
         Try
             ' Only projects with HasAccess are listed; FindAll gives an empty list, not Nothing,
             ' when none match.
-            Dim res As List(Of CLS_ProjectImporter.CLS_ProjectInfo) = Importer.ProjectsToImport.FindAll(Function(x) x.HasAccess)
-            Return res
+            Return Importer.ProjectsToImport.FindAll(Function(x) x.HasAccess)
         Catch ex As Exception
             Throw New Exception($"GetProjectsImported: {ex.Message}")
         End Try
@@ -38,29 +37,29 @@ Public Class xCCP240011
 
     Private Function GetUsersImported() As DataTable
         Try
-            Dim dtUsersExision As DataTable = Nothing
+            Dim dtUsersExist As DataTable = Nothing
             ' With an empty name list the result stays Nothing and the grid shows no rows.
             For Each tblName In Importer.UsersTableNameList
 
                 Dim dtUsers As DataTable = Importer.dsDATA.Tables(tblName)
-                If dtUsersExision Is Nothing Then
+                If dtUsersExist Is Nothing Then
                     ' The first table's schema is used for all; ImportRow fills only columns whose
                     ' names match.
-                    dtUsersExision = dtUsers.Clone()
+                    dtUsersExist = dtUsers.Clone()
                 End If
 
                 For Each user As DataRow In dtUsers.Rows
                     ' A row is skipped only when an earlier row with the same INICPW has
                     ' ExistsInCorp = 1; repeats not in corp are kept. Quotes are doubled for the
                     ' filter, e.g. O'Neil becomes 'O''Neil'.
-                    Dim exists() As DataRow = dtUsersExision.Select($"INICPW = '{user("INICPW").ToString().Replace("'", "''")}' AND ExistsInCorp = 1")
+                    Dim exists() As DataRow = dtUsersExist.Select($"INICPW = '{user("INICPW").ToString().Replace("'", "''")}' AND ExistsInCorp = 1")
                     If exists Is Nothing OrElse exists.Length <= 0 Then
-                        dtUsersExision.ImportRow(user)
+                        dtUsersExist.ImportRow(user)
                     End If
                 Next
             Next
 
-            Return dtUsersExision
+            Return dtUsersExist
         Catch ex As Exception
             Throw New Exception($"GetUsersImported: {ex.Message}")
         End Try

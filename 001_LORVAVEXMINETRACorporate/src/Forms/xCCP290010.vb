@@ -58,9 +58,9 @@ Public Class xCCP290010
 #End Region
 
     Private Sub SaveAssigned()
-        Dim SelectorectedProject = CType(ProjectsLookUpEdit.GetSelectedDataRow(), CLS_ProjectInfo)
-        If SelectorectedProject IsNot Nothing Then
-            Dim AssignLevel As (String, Integer, String, String) = (Level.LevelAlias, SelectorectedProject.Id, SelectorectedProject.ProjectName, Level.Clave)
+        Dim SelectedProject = CType(ProjectsLookUpEdit.GetSelectedDataRow(), CLS_ProjectInfo)
+        If SelectedProject IsNot Nothing Then
+            Dim AssignLevel As (String, Integer, String, String) = (Level.LevelAlias, SelectedProject.Id, SelectedProject.ProjectName, Level.Clave)
             LevelBal.SaveAssignment(AssignLevel)
         End If
     End Sub
@@ -86,7 +86,7 @@ Public Class xCCP290010
 
     Private Function FormIsValid() As Boolean
         Try
-            Dim SelectorectedProject = CType(ProjectsLookUpEdit.GetSelectedDataRow(), CLS_ProjectInfo)
+            Dim SelectedProject = CType(ProjectsLookUpEdit.GetSelectedDataRow(), CLS_ProjectInfo)
 
             ' Id 0 is the placeholder row added in LoadProjects, so it counts as no project
             ' chosen.

@@ -82,7 +82,7 @@ Public Class xPWC300010
                     If Not String.IsNullOrWhiteSpace(Iniciales) Then
                         InicialesButtonEdit.Text = Iniciales
 
-                        UserSelected = CType(CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Iniciales), PROCNASA.Classes.CLS_USUARIO)
+                        UserSelected = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Iniciales)
                         If UserSelected IsNot Nothing Then
                             ' A super user has every project marked. Any other user gets the marks
                             ' stored for their initials.
@@ -496,16 +496,16 @@ Public Class xPWC300010
 
         If ListProjects IsNot Nothing AndAlso ListProjects.Rows.Count > 0 AndAlso PermissionCollection IsNot Nothing AndAlso PermissionCollection.Count > 0 Then
 
-            For Each row As CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info In PermissionCollection
+            For Each permission As CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info In PermissionCollection
                 ' Only the first row with a matching ProjectKey is updated. Stored permissions for
                 ' keys missing from the current list are ignored.
-                Dim dt() As DataRow = ListProjects.Select(String.Format("ProjectKey = '{0}'", row.ProjectKey))
-                If dt IsNot Nothing AndAlso dt.Length > 0 Then
+                Dim matches() As DataRow = ListProjects.Select(String.Format("ProjectKey = '{0}'", permission.ProjectKey))
+                If matches IsNot Nothing AndAlso matches.Length > 0 Then
                     ' Select is the view's CheckBoxSelectorField, so writing it checks the row in
                     ' the grid.
-                    dt(0)("Select") = CBool(row.Permit)
-                    dt(0)("Nivel") = CBool(row.Nivel = 1)
-                    dt(0)("Replicated") = CBool(row.Replicated)
+                    matches(0)("Select") = permission.Permit
+                    matches(0)("Nivel") = (permission.Nivel = 1)
+                    matches(0)("Replicated") = permission.Replicated
                 End If
             Next
         End If

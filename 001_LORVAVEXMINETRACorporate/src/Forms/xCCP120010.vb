@@ -195,15 +195,14 @@ Public Class xCCP120010
             End If
 
             If DataGridView.GetFocusedRow IsNot Nothing Then
-                Dim r = MessageBox.Show(String.Format("Confirma que desea eliminar el grupo {0}?", Group), "Eliminar grupo", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-                If r = DialogResult.Yes Then
+                If MessageBox.Show(String.Format("Confirma que desea eliminar el grupo {0}?", Group), "Eliminar grupo", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                     ' The default group is recognised only by this exact name.
                     If Group <> "Grupo Default" Then
                         ' The group is fetched again by ID, and the grid reloads only if the
                         ' delete removed rows.
                         Dim confGroup = CLS_GROUP.GetGroupById_(CInt(DataGridView.GetFocusedRowCellValue(IDGridColumn)))
-                        If CType(confGroup, CLS_GROUP) IsNot Nothing Then
-                            Dim Deletedrows = BusinessLayer.CLS_Grupo_BAL.Delete(CType(confGroup, CLS_GROUP).ID)
+                        If confGroup IsNot Nothing Then
+                            Dim Deletedrows = BusinessLayer.CLS_Grupo_BAL.Delete(confGroup.ID)
                             If Deletedrows > 0 Then
                                 MessageBox.Show("Grupo eliminado correctamente.", "Informacion", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 LoadGroups()

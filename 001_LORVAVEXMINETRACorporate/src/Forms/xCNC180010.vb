@@ -524,7 +524,7 @@ Public Class xCNC180010
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="DevExpress.XtraBars.ItemClickEventArgs" /> instance containing the event data.</param>
-    ''' <remarks>2017-10-18: Creado, Ticket: CC-1068</remarks>
+    ''' <remarks>2017-10-18: Creado</remarks>
     Private Sub RestoreDatabaseBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles RestoreDatabaseBarButtonItem.ItemClick
 
         If bEnableEvents Then
@@ -586,7 +586,7 @@ Public Class xCNC180010
     ''' <param name="e">The <see cref="DevExpress.XtraGrid.Views.Base.RowFilterEventArgs"/> instance containing the event data.</param>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 2018-04-11: Creado, ticket: CC-1567
+    ''' 2018-04-11: Creado
     ''' </history>
     Private Sub ProjectsGridView_CustomRowFilter(sender As Object, e As DevExpress.XtraGrid.Views.Base.RowFilterEventArgs) Handles ProjectsGridView.CustomRowFilter
 
@@ -615,7 +615,7 @@ Public Class xCNC180010
     ''' <param name="e">The <see cref="DevExpress.XtraGrid.Views.Grid.RowStyleEventArgs" /> instance containing the event data.</param>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 2018-04-13: Código agregado para mejorar el filtro, ticket: CC-1567
+    ''' 2018-04-13: Código agregado para mejorar el filtro
     ''' </history>
     Private Sub ProjectsGridView_RowStyle(sender As Object, e As RowStyleEventArgs) Handles ProjectsGridView.RowStyle
 

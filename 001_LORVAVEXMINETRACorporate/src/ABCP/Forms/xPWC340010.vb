@@ -70,9 +70,7 @@ Public Class xPWC340010
             Try
 
                 Cursor = Cursors.WaitCursor
-                Dim Success = SincronizeAndCreateProjectFile()
-
-                If (Success) Then
+                If SincronizeAndCreateProjectFile() Then
                     MessageBox.Show("Sincronización realizada correctamente.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             Catch ex As Exception

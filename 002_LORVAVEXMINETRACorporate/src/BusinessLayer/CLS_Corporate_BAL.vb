@@ -117,7 +117,7 @@ Public Class CLS_Corporate_BAL
                             ' The Password* settings point at the database that holds users,
                             ' groups and puestos. The Ebook* settings point at the one that holds
                             ' the satellite products.
-                            Dim licenseConnectionString As String = SqlHelper.BuildSQLConnectionString(pInfo.PasswordServer, pInfo.PasswordUser, pInfo.PasswordPassword, pInfo.PasswordDatabase)
+                            Dim passwordConnectionString As String = SqlHelper.BuildSQLConnectionString(pInfo.PasswordServer, pInfo.PasswordUser, pInfo.PasswordPassword, pInfo.PasswordDatabase)
                             Dim bookConnectionString As String = SqlHelper.BuildSQLConnectionString(pInfo.EbookServer, pInfo.EbookUser, pInfo.EbookPassword, pInfo.EbookDatabase)
 
                             ' Both servers are checked before any read, so an unreachable host or
@@ -128,21 +128,21 @@ Public Class CLS_Corporate_BAL
 
                             PostProgress(msgPrc, "Cargando usuarios", valorProgreso)
                             'GET USUARIOS
-                            Dim dtUser As DataTable = CLS_USUARIO.GetAllUsuario_(licenseConnectionString)
+                            Dim dtUser As DataTable = CLS_USUARIO.GetAllUsuario_(passwordConnectionString)
 
                             'POST USUARIOS
                             Dim UsersMigrate As Boolean = PostData("Usuarios", ProjectInfo, dtUser, dtUsers, ProyectoMigrado)
 
                             PostProgress(msgPrc, "Cargando grupos", valorProgreso)
                             'GET GRUPOS
-                            Dim dtGroup As DataTable = CLS_GROUP.GetAllGroups(licenseConnectionString)
+                            Dim dtGroup As DataTable = CLS_GROUP.GetAllGroups(passwordConnectionString)
 
                             'POST GRUPOS
                             Dim GroupsMigrate As Boolean = PostData("Grupos", ProjectInfo, dtGroup, dtGroups, ProyectoMigrado)
 
                             PostProgress(msgPrc, "Cargando puestos", valorProgreso)
                             'GET PUESTOS
-                            Dim dtPuesto As DataTable = CLS_PUESTO.GetAllPuestos(licenseConnectionString)
+                            Dim dtPuesto As DataTable = CLS_PUESTO.GetAllPuestos(passwordConnectionString)
 
                             'POST PUESTOS
                             Dim PuestosMigrate As Boolean = PostData("Puestos", ProjectInfo, dtPuesto, dtPuestos, ProyectoMigrado)
@@ -491,12 +491,12 @@ Public Class CLS_Corporate_BAL
         ' Relations are added only after all five tables are in the DataSet. With constraints
         ' created by default, ProjectId must be unique in Proyectos, and every non-null child
         ' ProjectId must exist there.
-        Dim rel0 As DataColumn = dtProyectos.Columns("ProjectId")
+        Dim projectIdColumn As DataColumn = dtProyectos.Columns("ProjectId")
 
-        dsProjects.Relations.Add("Usuarios", rel0, dtUsuarios.Columns("ProjectId"))
-        dsProjects.Relations.Add("Grupos", rel0, dtGrupos.Columns("ProjectId"))
-        dsProjects.Relations.Add("Puestos", rel0, dtPuestos.Columns("ProjectId"))
-        dsProjects.Relations.Add("Productos", rel0, dtProductos.Columns("ProjectId"))
+        dsProjects.Relations.Add("Usuarios", projectIdColumn, dtUsuarios.Columns("ProjectId"))
+        dsProjects.Relations.Add("Grupos", projectIdColumn, dtGrupos.Columns("ProjectId"))
+        dsProjects.Relations.Add("Puestos", projectIdColumn, dtPuestos.Columns("ProjectId"))
+        dsProjects.Relations.Add("Productos", projectIdColumn, dtProductos.Columns("ProjectId"))
 
         ' The dbc tables come from fresh calls, so they are separate instances from the renamed
         ' copies above. They are added without relations.
@@ -836,7 +836,7 @@ Public Class CLS_Corporate_BAL
         Dim MasterConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, "master")
         CheckDataBase(MasterConnectionString, 10)
 
-        Dim licenseConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, DataBase)
+        Dim databaseConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, DataBase)
 
         Dim sqlExist As String = "select 1 as [Exists] from sys.databases where name = @name"
         Dim Exists As Object
@@ -858,7 +858,7 @@ Public Class CLS_Corporate_BAL
 
         ' This final open proves the user can actually reach the target database, not just the
         ' server.
-        CheckDataBase(licenseConnectionString, 10)
+        CheckDataBase(databaseConnectionString, 10)
     End Sub
 
 #End Region

@@ -72,10 +72,10 @@ Namespace BusinessLayer
         Public Function SaveByName(ByVal SateliteInfo As CLS_ProductoSatelliteInfo, ByVal ProjectId As Integer, ByVal ProjectKey As String) As Integer
             Dim Id As Integer = 0
             Try
-                Dim CorpBussines As New CLS_TorsaVexWebService_BAL
+                Dim webServiceBal As New CLS_TorsaVexWebService_BAL
                 ' A missing product or an empty name saves nothing, and the method returns 0.
                 If Not SateliteInfo Is Nothing AndAlso Not String.IsNullOrEmpty(SateliteInfo.Name) Then
-                    Dim tmp As CLS_ProductoSatelliteInfo = GetProductByName(ProjectId, SateliteInfo.Name, CONFIG_CORP.LicenseSerial)
+                    Dim storedProduct As CLS_ProductoSatelliteInfo = GetProductByName(ProjectId, SateliteInfo.Name, CONFIG_CORP.LicenseSerial)
                     Dim ProductSatelliteInfo As New TorsaVexWebService.CLS_ProductoSatelliteInfo()
                     ProductSatelliteInfo.Name = SateliteInfo.Name
                     ProductSatelliteInfo.URL = SateliteInfo.URL
@@ -83,10 +83,10 @@ Namespace BusinessLayer
                     ' The service receives whichever of the incoming and stored versions compares
                     ' greater, so this call never lowers it there. The local write below still
                     ' uses SateliteInfo.Version as passed.
-                    If tmp Is Nothing OrElse SateliteInfo.Version > tmp.Version Then
+                    If storedProduct Is Nothing OrElse SateliteInfo.Version > storedProduct.Version Then
                         ProductSatelliteInfo.Version = SateliteInfo.Version
                     Else
-                        ProductSatelliteInfo.Version = tmp.Version
+                        ProductSatelliteInfo.Version = storedProduct.Version
                     End If
 
                     ProductSatelliteInfo.ExeFile = SateliteInfo.ExeFile
@@ -98,20 +98,20 @@ Namespace BusinessLayer
 
                     ' Copies the stored Id into the caller's object so the local update and the
                     ' service call target the same product.
-                    If Not tmp Is Nothing AndAlso tmp.Id > 0 Then
-                        SateliteInfo.Id = tmp.Id
+                    If Not storedProduct Is Nothing AndAlso storedProduct.Id > 0 Then
+                        SateliteInfo.Id = storedProduct.Id
                         ProductSatelliteInfo.Id = SateliteInfo.Id
                         ' The local write happens before the service call. If the service fails,
                         ' nothing here undoes the local change, and the error surfaces as
                         ' "SaveByName: ...".
                         Me.m_SateliteDAL.UpdateInDbMinetra(SateliteInfo, ProjectId, ProjectKey, CONFIG_CORP.LicenseSerial)
-                        CorpBussines.SaveProduct(CONFIG_CORP.LicenseSerial, ProjectId, ProductSatelliteInfo)
+                        webServiceBal.SaveProduct(CONFIG_CORP.LicenseSerial, ProjectId, ProductSatelliteInfo)
                         Id = SateliteInfo.Id
                     Else
                         ' A new product gets its Id from the local insert, and that Id is the one
                         ' sent to the service.
                         ProductSatelliteInfo.Id = Me.m_SateliteDAL.InsertInDbMinetra(SateliteInfo, ProjectId, ProjectKey, CONFIG_CORP.LicenseSerial)
-                        CorpBussines.SaveProduct(CONFIG_CORP.LicenseSerial, ProjectId, ProductSatelliteInfo)
+                        webServiceBal.SaveProduct(CONFIG_CORP.LicenseSerial, ProjectId, ProductSatelliteInfo)
                         Id = ProductSatelliteInfo.Id
                     End If
                 End If

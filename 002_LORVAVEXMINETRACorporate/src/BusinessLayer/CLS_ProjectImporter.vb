@@ -36,10 +36,10 @@ Public Class CLS_ProjectImporter
             ' Projects already in corp for the current license serial are matched by Id and marked
             ' ImportEstatus 1 with "IMPORTADO".
             For Each project As CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo In alreadyImportedProjects
-                Dim thisProjects = Projects.Find(Function(x) x.Id = project.Id)
-                If thisProjects IsNot Nothing Then
-                    thisProjects.ImportEstatus = 1
-                    thisProjects.Message = "IMPORTADO"
+                Dim importedProject = Projects.Find(Function(x) x.Id = project.Id)
+                If importedProject IsNot Nothing Then
+                    importedProject.ImportEstatus = 1
+                    importedProject.Message = "IMPORTADO"
                 End If
             Next
 
@@ -171,21 +171,21 @@ Public Class CLS_ProjectImporter
                                            .ProjectId = project.Id,
                                            .Status = 2,
                                            .MessageStatus = ex.Message})
-                        Dim dtNull As DataTable
-                        dtNull = dsDATA.Tables($"GPO_{project.ProjectKey}")
-                        If dtNull IsNot Nothing Then dtNull.Rows.Clear()
+                        Dim dtFailed As DataTable
+                        dtFailed = dsDATA.Tables($"GPO_{project.ProjectKey}")
+                        If dtFailed IsNot Nothing Then dtFailed.Rows.Clear()
 
-                        dtNull = dsDATA.Tables($"PTO_{project.ProjectKey}")
-                        If dtNull IsNot Nothing Then dtNull.Rows.Clear()
+                        dtFailed = dsDATA.Tables($"PTO_{project.ProjectKey}")
+                        If dtFailed IsNot Nothing Then dtFailed.Rows.Clear()
 
-                        dtNull = dsDATA.Tables($"USR_{project.ProjectKey}")
-                        If dtNull IsNot Nothing Then dtNull.Rows.Clear()
+                        dtFailed = dsDATA.Tables($"USR_{project.ProjectKey}")
+                        If dtFailed IsNot Nothing Then dtFailed.Rows.Clear()
 
-                        dtNull = dsDATA.Tables($"RGP_{project.ProjectKey}")
-                        If dtNull IsNot Nothing Then dtNull.Rows.Clear()
+                        dtFailed = dsDATA.Tables($"RGP_{project.ProjectKey}")
+                        If dtFailed IsNot Nothing Then dtFailed.Rows.Clear()
 
-                        dtNull = dsDATA.Tables($"PDO_{project.ProjectKey}")
-                        If dtNull IsNot Nothing Then dtNull.Rows.Clear()
+                        dtFailed = dsDATA.Tables($"PDO_{project.ProjectKey}")
+                        If dtFailed IsNot Nothing Then dtFailed.Rows.Clear()
                     End Try
                 Next
 
@@ -320,10 +320,10 @@ Public Class CLS_ProjectImporter
                 For Each PuestoTableName As String In PuestosTableNameList
                     If dsDATA IsNot Nothing AndAlso dsDATA.Tables.Count > 0 AndAlso dsDATA.Tables.Contains(PuestoTableName) Then
 
-                        Dim dtU As DataTable = dsDATA.Tables(PuestoTableName)
+                        Dim dtP As DataTable = dsDATA.Tables(PuestoTableName)
                         Dim thisProject = ListProjects.Find(Function(x) x.ProjectKey = PuestoTableName.Split("_")(1))
 
-                        For Each row As DataRow In dtU.Rows
+                        For Each row As DataRow In dtP.Rows
                             If dtCorpPuestos IsNot Nothing AndAlso dtCorpPuestos.Rows.Count > 0 Then
                                 Dim dr() As DataRow = dtCorpPuestos.Select($"CVEPUESS = '{row("CVEPUESS")}'")
                                 row("ExistsInCorp") = If(dr IsNot Nothing AndAlso dr.Length > 0, True, False)
@@ -340,7 +340,7 @@ Public Class CLS_ProjectImporter
                             If dsDATA IsNot Nothing AndAlso dsDATA.Tables.Count > 0 AndAlso dsDATA.Tables.Contains(OtherTable) Then
                                 Dim otherdt As DataTable = dsDATA.Tables(OtherTable)
 
-                                For Each row As DataRow In dtU.Rows
+                                For Each row As DataRow In dtP.Rows
                                     If CBool(row("ExistsInCorp")) Then Continue For
 
                                     If CBool(row("ReadyToImport")) Then
@@ -513,13 +513,13 @@ Public Class CLS_ProjectImporter
     End Class
 
 
-    Private Shared Sub SavePermisivoProyecto(User As PROCNASA.Classes.CLS_USUARIO, dtRelationUserProjects As DataTable, listprojects As List(Of CLS_ProjectImporter.CLS_ProjectInfo))
+    Private Shared Sub SaveUserProjectPermissions(User As PROCNASA.Classes.CLS_USUARIO, dtRelationUserProjects As DataTable, listprojects As List(Of CLS_ProjectImporter.CLS_ProjectInfo))
         Try
             Dim proBal As New CLS_ProjectPermit_BAL
 
             If User IsNot Nothing Then
 
-                Dim lstPermsiss As List(Of CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info) = proBal.GetProjectPermissions(User.Iniciales)
+                Dim lstPermissions As List(Of CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info) = proBal.GetProjectPermissions(User.Iniciales)
 
                 'Los agrego en la lista de proyectos
                 Dim resRelation() = dtRelationUserProjects.Select($"INICPW = '{User.Iniciales}'")
@@ -552,15 +552,15 @@ Public Class CLS_ProjectImporter
 
                             'Lo obtenemos solo en el foreach sin el where para verificar si 
                             'ya existe en las relaciones, en lugar de evaluar una estructura de datos,
-                            'evaluamos un objeto de lista ya existente [lstPermsiss] así evitamos
+                            'evaluamos un objeto de lista ya existente [lstPermissions] así evitamos
                             'hacer 2 arreglos de la misma info.
-                            Dim CorpProyectoPermit = lstPermsiss.Find(Function(perm) perm.ProjectKey = Key)
+                            Dim CorpProyectoPermit = lstPermissions.Find(Function(perm) perm.ProjectKey = Key)
 
                             ' Permissions that already exist for a key are kept as they are; only
                             ' missing project keys are added.
                             If CorpProyectoPermit Is Nothing Then
                                 'Agregamos la relación.
-                                lstPermsiss.Add(New CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info With {
+                                lstPermissions.Add(New CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info With {
                                         .Nivel = User.Nivel,
                                         .Permit = True,
                                         .Replicated = True,
@@ -572,7 +572,7 @@ Public Class CLS_ProjectImporter
                 End If
 
                 'Guardando dirtamente en corp
-                proBal.SaveProjectPermissions(User.Iniciales, lstPermsiss)
+                proBal.SaveProjectPermissions(User.Iniciales, lstPermissions)
             End If
         Catch ex As Exception
             Console.WriteLine($"SavePermisivoProyecto: {ex.Message}")
@@ -644,10 +644,10 @@ Public Class CLS_ProjectImporter
 
                                 Dim CorpGroupsNames As New List(Of String)
                                 For Each d As DataRow In drRGP
-                                    Dim dtGpos() As DataRow = dtGrupos.Select($"ID = {d("GROUP_ID")}")
-                                    If dtGpos IsNot Nothing AndAlso dtGpos.Length > 0 Then
-                                        If CBool(dtGpos(0)("ExistsInCorp")) Then
-                                            CorpGroupsNames.Add(CType(dtGpos(0)("GROUP_NAME"), String))
+                                    Dim drGpos() As DataRow = dtGrupos.Select($"ID = {d("GROUP_ID")}")
+                                    If drGpos IsNot Nothing AndAlso drGpos.Length > 0 Then
+                                        If CBool(drGpos(0)("ExistsInCorp")) Then
+                                            CorpGroupsNames.Add(CType(drGpos(0)("GROUP_NAME"), String))
                                         Else
                                             ' When the user's group is not yet in corp, every
                                             ' downloaded group table is searched for a ready row
@@ -656,7 +656,7 @@ Public Class CLS_ProjectImporter
                                             ' ExistsInCorp, so the name is only added after a
                                             ' positive insert result.
                                             For Each ot As String In Importer.GroupsTableNameList
-                                                Dim drOT() As DataRow = Importer.dsDATA.Tables(ot).Select($"GROUP_NAME = '{dtGpos(0)("GROUP_NAME").ToString.Replace("'", "''")}' AND ReadyToImport = 1")
+                                                Dim drOT() As DataRow = Importer.dsDATA.Tables(ot).Select($"GROUP_NAME = '{drGpos(0)("GROUP_NAME").ToString.Replace("'", "''")}' AND ReadyToImport = 1")
                                                 If drOT IsNot Nothing AndAlso drOT.Length > 0 Then
                                                     If Not drOT(0)("ExistsInCorp") AndAlso CBool(drOT(0)("ReadyToImport")) Then
                                                         'El Usuario al importarlo, ya habia sido importado en otro proyecto
@@ -726,7 +726,7 @@ Public Class CLS_ProjectImporter
                                     ' The relations table covers every downloaded project whose
                                     ' user table holds these initials, not only the project being
                                     ' imported now.
-                                    SavePermisivoProyecto(Usuario, Importer.RelationsUserProjects, Importer.ProjectsToImport)
+                                    SaveUserProjectPermissions(Usuario, Importer.RelationsUserProjects, Importer.ProjectsToImport)
                                 End If
 
                             End If

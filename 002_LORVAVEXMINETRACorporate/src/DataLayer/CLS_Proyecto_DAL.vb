@@ -294,17 +294,17 @@ Namespace DataLayer
             Try
                 Dim Result As New List(Of CLS_ProjectInfo)
                 Dim Sql As New StringBuilder
-                Dim DatatProjects As DataTable
+                Dim dtProjects As DataTable
 
                 ' The column name is a fixed literal; only the serial key is user data, and it is
                 ' escaped.
                 Sql.AppendFormat("SELECT * FROM dbPROJECTS WHERE {0} = '{1}'",
                                  "LICENSESERIAL", SqlValue(SerialKey))
 
-                DatatProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                dtProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
 
-                If DatatProjects IsNot Nothing AndAlso DatatProjects.Rows.Count > 0 Then
-                    For Each Row As DataRow In DatatProjects.Rows
+                If dtProjects IsNot Nothing AndAlso dtProjects.Rows.Count > 0 Then
+                    For Each Row As DataRow In dtProjects.Rows
                         Result.Add(GetEntityObjectDecrypt(Row))
                     Next
                 End If
@@ -323,18 +323,18 @@ Namespace DataLayer
         Public Function GetProjectsTable(ByVal SerialKey As String) As DataTable
             Try
                 Dim Sql As New StringBuilder
-                Dim DatatProjects As DataTable
+                Dim dtProjects As DataTable
 
                 Sql.AppendFormat("SELECT * FROM dbPROJECTS WHERE {0} = '{1}'",
                                  "LICENSESERIAL", SqlValue(SerialKey))
 
-                DatatProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                dtProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
 
-                If DatatProjects IsNot Nothing Then
-                    If DatatProjects.Columns.Contains("CVE_ENC") Then
-                        DatatProjects.PrimaryKey = {DatatProjects.Columns("CVE_ENC")}
+                If dtProjects IsNot Nothing Then
+                    If dtProjects.Columns.Contains("CVE_ENC") Then
+                        dtProjects.PrimaryKey = {dtProjects.Columns("CVE_ENC")}
                     End If
-                    Return DatatProjects
+                    Return dtProjects
                 End If
 
                 Return Nothing
@@ -353,14 +353,14 @@ Namespace DataLayer
             Try
                 Dim Result As New List(Of CLS_ProjectInfo)
                 Dim Sql As New StringBuilder
-                Dim DatatProjects As DataTable
+                Dim dtProjects As DataTable
 
                 Sql.AppendFormat("SELECT * FROM dbPROJECTS")
 
-                DatatProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                dtProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
 
-                If DatatProjects IsNot Nothing AndAlso DatatProjects.Rows.Count > 0 Then
-                    For Each Row As DataRow In DatatProjects.Rows
+                If dtProjects IsNot Nothing AndAlso dtProjects.Rows.Count > 0 Then
+                    For Each Row As DataRow In dtProjects.Rows
                         Result.Add(GetEntityObjectDecrypt(Row))
                     Next
                 End If
@@ -717,9 +717,9 @@ Namespace DataLayer
         ''' </summary>
         Public Shared Function VerifyConnection(ByVal Servidor As String, ByVal Usuario As String, ByVal Password As String, ByVal Database As String) As Boolean
             Try
-                Dim C1 As String = SqlHelper.BuildSQLConnectionString(Servidor, Usuario, Password, "master")
-                If SqlHelper.VerifyDatabaseConnection(C1) Then
-                    If ExistDatabase(Database, C1) Then
+                Dim masterConnectionString As String = SqlHelper.BuildSQLConnectionString(Servidor, Usuario, Password, "master")
+                If SqlHelper.VerifyDatabaseConnection(masterConnectionString) Then
+                    If ExistDatabase(Database, masterConnectionString) Then
                         Return SqlHelper.VerifyDatabaseConnection(Servidor, Usuario, Password, Database)
                     Else
                         Return False
@@ -777,12 +777,12 @@ Namespace DataLayer
         ''' </summary>
         Public Shared Sub CheckDataBase(IsNew As Boolean, Server As String, User As String, Password As String, DataBase As String)
 
-            Dim CS As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, "master")
-            If SqlHelper.VerifyDatabaseConnection(CS) Then
+            Dim masterConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, "master")
+            If SqlHelper.VerifyDatabaseConnection(masterConnectionString) Then
                 Dim IsExistDatabase As Boolean = False
                 If IsNew Then
                     Try
-                        IsExistDatabase = CLS_Proyecto_DAL.ExistDatabase(DataBase, CS)
+                        IsExistDatabase = CLS_Proyecto_DAL.ExistDatabase(DataBase, masterConnectionString)
                     Catch
                         IsExistDatabase = False
                     End Try
@@ -791,7 +791,7 @@ Namespace DataLayer
                     End If
                 Else
                     Try
-                        If CLS_Proyecto_DAL.ExistDatabase(DataBase, CS) Then
+                        If CLS_Proyecto_DAL.ExistDatabase(DataBase, masterConnectionString) Then
                             If Not SqlHelper.VerifyDatabaseConnection(Server, User, Password, DataBase) Then
                                 ' The empty message only jumps to the Catch below, which replaces
                                 ' it with the user-facing text.

@@ -137,7 +137,7 @@ Public Class xCCP190011
                     MarkResolvedRow(ConflictFieldName, ConflictValue, dtUsersInConflict, uProjectsConflictGridControl.DataSource)
 
                     ' Refreshes the unresolved count on the tab text after each click.
-                    ShowConunterConflitcts("Usuarios", UsersXtraTabPage, dtUsersInConflict)
+                    ShowConflictCount("Usuarios", UsersXtraTabPage, dtUsersInConflict)
 
                 End If
 
@@ -190,7 +190,7 @@ Public Class xCCP190011
 
                     MarkResolvedRow(ConflictFieldName, ConflictValue, dtGroupsInConflict, gProjectsConflictGridControl.DataSource)
 
-                    ShowConunterConflitcts("Grupos", GroupsXtraTabPage, dtGroupsInConflict)
+                    ShowConflictCount("Grupos", GroupsXtraTabPage, dtGroupsInConflict)
 
                 End If
 
@@ -244,7 +244,7 @@ Public Class xCCP190011
 
                     MarkResolvedRow(ConflictFieldName, ConflictValue, dtPuestosInConflict, pProjectsConflictGridControl.DataSource)
 
-                    ShowConunterConflitcts("Puestos", PuestosXtraTabPage, dtPuestosInConflict)
+                    ShowConflictCount("Puestos", PuestosXtraTabPage, dtPuestosInConflict)
 
                 End If
 
@@ -431,12 +431,12 @@ Public Class xCCP190011
                     gProjectsConflictGridControl.DataSource = dtProjectsInGroupsConflict
 
                     ' Shows the first key's projects before any row has been clicked.
-                    Dim FirstInitial As String = dtGroupsInConflict.Rows(0)("GROUP_NAME")
+                    Dim FirstGroupName As String = dtGroupsInConflict.Rows(0)("GROUP_NAME")
                     Dim FieldName As String = Me.gGroupNameGridColumn.FieldName
 
-                    ShowProjectsInConflict(FieldName, FirstInitial, dtProjectsInGroupsConflict, gProjectsConflictGridControl)
+                    ShowProjectsInConflict(FieldName, FirstGroupName, dtProjectsInGroupsConflict, gProjectsConflictGridControl)
 
-                    ShowConunterConflitcts("Grupos", GroupsXtraTabPage, dtGroupsInConflict)
+                    ShowConflictCount("Grupos", GroupsXtraTabPage, dtGroupsInConflict)
 
                 End If
 
@@ -549,7 +549,7 @@ Public Class xCCP190011
 
                     ShowProjectsInConflict(FieldName, FirstCvepuess, dtProjectsInPuestosConflict, pProjectsConflictGridControl)
 
-                    ShowConunterConflitcts("Puestos", PuestosXtraTabPage, dtPuestosInConflict)
+                    ShowConflictCount("Puestos", PuestosXtraTabPage, dtPuestosInConflict)
 
                 End If
 
@@ -663,7 +663,7 @@ Public Class xCCP190011
 
                     ShowProjectsInConflict(FieldName, FirstInitial, dtProjectsInUserConflict, uProjectsConflictGridControl)
 
-                    ShowConunterConflitcts("Usuarios", UsersXtraTabPage, dtUsersInConflict)
+                    ShowConflictCount("Usuarios", UsersXtraTabPage, dtUsersInConflict)
 
                 End If
 
@@ -978,7 +978,7 @@ Public Class xCCP190011
     ''' Writes the number of keys still unresolved into the tab text. Example: three group keys with
     ''' one resolved gives "Grupos (2)". A Nothing or empty table leaves the text unchanged.
     ''' </summary>
-    Private Sub ShowConunterConflitcts(TabName As String, XtraTab As DevExpress.XtraTab.XtraTabPage, dtConflictos As DataTable)
+    Private Sub ShowConflictCount(TabName As String, XtraTab As DevExpress.XtraTab.XtraTabPage, dtConflictos As DataTable)
 
         If dtConflictos IsNot Nothing AndAlso dtConflictos.Rows.Count > 0 Then
 

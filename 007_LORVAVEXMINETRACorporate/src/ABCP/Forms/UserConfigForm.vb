@@ -19,7 +19,7 @@ Namespace ABCP.Forms
         Dim dtAllGroups As DataTable = CLS_GROUP.GetAllGroups_()
         Dim EstuderGeneralConfig As CoreFoundation.Estuder.EntityObjects.CLS_EstuderConfigurationInfo
 
-        Private Sub xPWC100011_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Private Sub UserConfigForm_Load(sender As Object, e As EventArgs) Handles Me.Load
             If bStart Then
                 bStart = False
                 If bEnableEvents Then
@@ -89,7 +89,7 @@ Namespace ABCP.Forms
             End If
         End Sub
 
-        Private Sub xPWC100011_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        Private Sub UserConfigForm_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
             If e.KeyCode = Keys.Enter Then
                 Me.ProcessTabKey(True)
             End If
@@ -446,7 +446,7 @@ Namespace ABCP.Forms
             form.Dispose()
         End Sub
 
-        Private Sub btnShowPerm_Click(sender As Object, e As EventArgs) Handles PermitionResumeBarButtonItem.ItemClick
+        Private Sub PermitionResumeBarButtonItem_ItemClick(sender As Object, e As EventArgs) Handles PermitionResumeBarButtonItem.ItemClick
             If bEnableEvents Then
                 bEnableEvents = False
                 Cursor = Cursors.WaitCursor

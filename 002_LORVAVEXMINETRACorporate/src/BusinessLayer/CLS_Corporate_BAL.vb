@@ -769,8 +769,7 @@ Public Class CLS_Corporate_BAL
     Private Function AddressIsValid(ByVal IpString As String) As Boolean
         Try
             Dim ip As Net.IPAddress = Nothing
-            Dim IsValid As Boolean = Net.IPAddress.TryParse(IpString, ip)
-            Return IsValid
+            Return Net.IPAddress.TryParse(IpString, ip)
         Catch ex As Exception
             Return False
         End Try

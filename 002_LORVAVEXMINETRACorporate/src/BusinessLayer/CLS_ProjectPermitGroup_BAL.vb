@@ -47,9 +47,9 @@ Public Class CLS_ProjectPermitGroup_BAL
                         ' Level 99 is used when the user has no stored permissions, or none for
                         ' this project's key.
                         Dim Permission = ListPermissions.Find(Function(x) x.ProjectKey = Project.ProjectKey)
-                        CType(User, CLS_ELEMENTO).Nivel = If(Permission Is Nothing, 99, Permission.Nivel)
+                        User.Nivel = If(Permission Is Nothing, 99, Permission.Nivel)
                     Else
-                        CType(User, CLS_ELEMENTO).Nivel = 99
+                        User.Nivel = 99
                     End If
                     Dim PassConectionString = SqlHelper.BuildSQLConnectionString(Project.PasswordServer,
                                                                         Project.PasswordUser,

@@ -136,9 +136,7 @@ Public Class CLS_ProjectPermit_BAL
     End Function
 
     Public Shared Function DeletePermissions(Initials$) As Boolean
-        Dim Result As Boolean = False
-        Result = (CLS_ProjectPermit_DAL.DeletePermissions(Initials))
-        Return Result
+        Return (CLS_ProjectPermit_DAL.DeletePermissions(Initials))
     End Function
 
     ''' <summary>
@@ -172,7 +170,7 @@ Public Class CLS_ProjectPermit_BAL
                                                                            Project.PasswordPassword,
                                                                            Project.PasswordDatabase)
             ' False when no user with these initials is found.
-            Dim NewUser As CLS_USUARIO = CType(CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Initials), CLS_USUARIO)
+            Dim NewUser As CLS_USUARIO = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Initials)
             If Not NewUser Is Nothing Then
                 Return ReplicateUser(NewUser, PassConnectionString)
             End If

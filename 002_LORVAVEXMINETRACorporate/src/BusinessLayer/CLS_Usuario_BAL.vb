@@ -76,8 +76,7 @@ Public Class CLS_Usuario_BAL
             If Not User Is Nothing Then
                 If User.ID = 1 AndAlso User.IsSuperUser = True Then
                     Dim Provider As New CLS_TorsaVexWebService_BAL()
-                    Dim Admin As TorsaVexWebService.CLS_SuperUserInfo = ConvertToUserWS(User)
-                    Return Provider.SaveRootUser(CONFIG_CORP.LicenseSerial, Admin)
+                    Return Provider.SaveRootUser(CONFIG_CORP.LicenseSerial, ConvertToUserWS(User))
                 End If
             End If
             Return 0

@@ -226,8 +226,7 @@ Public Class CLS_Level_DAL
             strsql.AppendFormat("SELECT TOP 1 * FROM dbLEVELS_PROJECT WHERE PROJECTNAME = '{0}'", SqlText(ProjectName))
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(strsql.ToString(), ConnectionString)
             ' True when at least one link row has exactly this project name.
-            Dim Exists = If(dt IsNot Nothing AndAlso dt.Rows.Count > 0, True, False)
-            Return Exists
+            Return If(dt IsNot Nothing AndAlso dt.Rows.Count > 0, True, False)
         Catch ex As Exception
             Throw New Exception($"AssignmentExistByAlias: {ex.Message}")
         End Try
@@ -237,8 +236,7 @@ Public Class CLS_Level_DAL
             Dim strsql As New StringBuilder
             strsql.AppendFormat("SELECT TOP 1 * FROM dbLEVELS_PROJECT WHERE ALIAS = '{0}'", SqlText(LevelAlias))
             Dim dt As DataTable = SqlHelper.ExecuteDatatable(strsql.ToString(), ConnectionString)
-            Dim Exists = If(dt IsNot Nothing AndAlso dt.Rows.Count > 0, True, False)
-            Return Exists
+            Return If(dt IsNot Nothing AndAlso dt.Rows.Count > 0, True, False)
         Catch ex As Exception
             Throw New Exception($"AssignmentExistByAlias: {ex.Message}")
         End Try

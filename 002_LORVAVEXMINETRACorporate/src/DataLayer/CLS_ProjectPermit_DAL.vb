@@ -142,8 +142,7 @@ Namespace DataLayer
 
                     For Each row As DataRow In DT.Rows
 
-                        Dim ProjectPermiossion As CLS_ProjectPermission_Info = Me.GetProjectPermission(row)
-                        AssignedProjects.Add(ProjectPermiossion)
+                        AssignedProjects.Add(Me.GetProjectPermission(row))
 
                     Next
 

@@ -492,7 +492,7 @@ Namespace DataLayer
                 ' CONSECUTIVO here is one more than the highest CVE_ENC in the whole table, across
                 ' all licences. A highest key of 41 gives 42. An empty table gives NULL, so the
                 ' value becomes 1.
-                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + CInt(1)
+                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + 1
 
                 Sql.Clear()
 
@@ -576,7 +576,7 @@ Namespace DataLayer
                 ' CONSECUTIVO is counted per licence: one more than the highest CVE_ENC among rows
                 ' with this serial. If that highest key is 57, the new row gets 58. The first
                 ' project of a licence gets 1, because MAX over no rows is NULL.
-                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + CInt(1)
+                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + 1
 
                 Sql.Clear()
 
@@ -645,9 +645,7 @@ Namespace DataLayer
 
                 End With
 
-                Dim _Return As Integer
-                _Return = CInt(SqlHelper.ExecuteScalar(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString))
-                Return _Return
+                Return CInt(SqlHelper.ExecuteScalar(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString))
             Catch ex As Exception
                 Throw New Exception(String.Format("Insert: {0}", ex.Message))
             End Try
@@ -757,7 +755,7 @@ Namespace DataLayer
             Try
 
                 Dim Sql As String = String.Format("SELECT TOP 1 * FROM dbPROJECTS WHERE PROJECTKEY = '{0}'", SqlValue(Clave))
-                Dim Datatable As DataTable = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                Dim Datatable As DataTable = SqlHelper.ExecuteDatatable(Sql, CONFIG_CORP.DbMinetraConnectionString)
 
                 If Datatable IsNot Nothing AndAlso Datatable.Rows.Count > 0 Then
                     Return GetEntityObjectDecrypt(Datatable.Rows(0))

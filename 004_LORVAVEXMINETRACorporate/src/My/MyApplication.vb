@@ -120,8 +120,7 @@ Partial Friend Class MyApplication
 
                         'Realizar la acción requerida (SASS200121).
                         If e.CommandLine.Count > 2 Then
-                            Dim MenuOptionKeys As String = e.CommandLine(2)
-                            Dim MenuOption As New MINETRA.Corporate.Classes.CLS_MenuOption(MenuOptionKeys)
+                            Dim MenuOption As New MINETRA.Corporate.Classes.CLS_MenuOption(e.CommandLine(2))
 
                             'Si se indicaron parámetros, los ponemos en la lista de parámetros de la opción de menú.
                             If e.CommandLine.Count > 3 Then

@@ -864,7 +864,7 @@ Public Class xCCP190011
 
                         Dim dtTable As DataTable = dsDATA.Tables(TableName)
 
-                        Dim FoundRows() As DataRow = dtTable.Select(String.Format("{0} = '{1}'", FieldName, GroupRow(String.Format("{0}", FieldName)).ToString.Replace("'", "''")))
+                        Dim FoundRows() As DataRow = dtTable.Select(String.Format("{0} = '{1}'", FieldName, GroupRow(FieldName).ToString.Replace("'", "''")))
 
                         If FoundRows IsNot Nothing AndAlso FoundRows.Length > 0 Then
 

@@ -779,9 +779,8 @@ Namespace ABCP.Forms
         End Function
 
         Private Sub VerifyChanges()
-            Dim Ini As String = InicialesTextEdit.Text
             aPERMISOS.Clear()
-            mUSUARIO = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Ini)
+            mUSUARIO = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(InicialesTextEdit.Text)
             If mUSUARIO IsNot Nothing Then
                 InicialesTextEdit.Text = mUSUARIO.Iniciales
                 txtNombre.Text = mUSUARIO.Nombre

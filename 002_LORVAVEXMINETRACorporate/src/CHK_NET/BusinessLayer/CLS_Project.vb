@@ -884,7 +884,7 @@ Namespace CHK_NET.BusinessLayer
                     If String.IsNullOrEmpty(.PasswordUser) Then Throw New Exception("Debe especificar el usuario con el cual se conectará a la base de datos de password.")
                 End If
 
-                'Método ConfiurationIsvalid ya validaba en el bussiness Layer la versión, dejo el MSG de MC21/MP/124797
+                'Método ConfiurationIsvalid ya validaba en el bussiness Layer la versión, dejo aquí el mismo MSG
                 If String.IsNullOrEmpty(.Exe_Version) Then Throw New Exception("Debe especificar la versión del programa.")
                 ' IdSerial, LicenseObjectId and LicenseSerial link the project to its licence.
                 ' They are required before any database work starts.

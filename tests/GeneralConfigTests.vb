@@ -26,13 +26,13 @@ Public Class GeneralConfigTests
         Using Boxes As New MessageBoxes, Main As New Forms.xCCM100010
             Main.Show()
             WhenShown(Of Forms.xESC320010)(Sub(Wizard)
-                                               Pages(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
                                                FillSmtp(Wizard, "127.0.0.1", 2525, "avisos@minetra.local", "Clave.Smtp1", "admin@minetra.local")
-                                               Pages(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
                                                Dim Proxy As ProxyConfigurationXtraUserControl = Field(Wizard, "ProxyConfigurationXtraUserControl1")
                                                Proxy.ProxyServer = "proxy.minetra.local" : Proxy.ProxyPort = 8080 : Proxy.ProxyUserName = "proxyuser" : Proxy.ProxyPass = "Clave.Proxy1"
-                                               Pages(Wizard).PerformNextClick()
-                                               Pages(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
                                            End Sub)
             CType(Field(Main, "ConfigGeneralBarButtonItem"), BarItem).PerformClick()
             Assert.Empty(Boxes.Texts)
@@ -73,7 +73,7 @@ Public Class GeneralConfigTests
             Using Boxes As New MessageBoxes
                 Using Wizard As New Forms.xESC320010
                     WhenShown(Of Forms.xESC320010)(Sub(Shown)
-                                                       Pages(Shown).PerformNextClick()
+                                                       WizardOf(Shown).PerformNextClick()
                                                        FillSmtp(Shown, "127.0.0.1", MailPort, "avisos@minetra.local", "", "")
                                                        AnswerInputBox("destino@minetra.local")
                                                        CType(Field(Shown, "TestMailSimpleButton"), SimpleButton).PerformClick()
@@ -98,7 +98,7 @@ Public Class GeneralConfigTests
             Using Wizard As New Forms.xESC320010
                 Dim OnPage As New List(Of String)
                 WhenShown(Of Forms.xESC320010)(Sub(Shown)
-                                                   Dim Control As WizardControl = Pages(Shown)
+                                                   Dim Control As WizardControl = WizardOf(Shown)
                                                    Control.PerformNextClick()
                                                    FillSmtp(Shown, "", 25, "avisos@minetra.local", "", "admin.minetra.local")
                                                    Control.PerformNextClick()
@@ -140,7 +140,7 @@ Public Class GeneralConfigTests
         CType(Field(Wizard, "EmailTextEdit"), TextEdit).Text = AdminEmail
     End Sub
 
-    Private Shared Function Pages(Wizard As Form) As WizardControl
+    Private Shared Function WizardOf(Wizard As Form) As WizardControl
         Return Field(Wizard, "WizardControl1")
     End Function
 

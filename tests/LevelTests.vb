@@ -28,7 +28,7 @@ Public Class LevelTests
         AddProject(8, "OBRA SUR")
         Dim Entries As New Queue(Of String())
         Dim Projects As New Queue(Of Integer)
-        Dim Shown As TreeListNode = Nothing
+        Dim JefaturaNode As TreeListNode = Nothing
         Using Boxes As New MessageBoxes,
               LevelWindows As New WhenShown(Of Forms.xCCP280010)(Sub(Level) Fill(Level, Entries.Dequeue())),
               AssignWindows As New WhenShown(Of Forms.xCCP290010)(
@@ -46,7 +46,7 @@ Public Class LevelTests
                       Click(List, "DeleteLevelBarButtonItem", "TEMPORAL")
                       Projects.Enqueue(7) : Click(List, "AssignProjectBarButtonItem", "JEFATURA DE OBRA")
                       Projects.Enqueue(8) : Click(List, "EditAssignmentBarButtonItem", "JEFATURA DE OBRA")
-                      Shown = NodeOf(StartTests.Member(List, "LevelsTreeList").Nodes, "JEFATURA DE OBRA")
+                      JefaturaNode = NodeOf(StartTests.Member(List, "LevelsTreeList").Nodes, "JEFATURA DE OBRA")
                       List.Close()
                   End Sub),
               Main As New Forms.xCCM100010
@@ -60,8 +60,8 @@ Public Class LevelTests
         End Using
 
         ' The tree nests JEFATURA DE OBRA three levels below the top one and shows its project.
-        Assert.Equal(3, Shown.Level)
-        Assert.Equal("OBRA SUR", Shown.GetValue("ProjectName"))
+        Assert.Equal(3, JefaturaNode.Level)
+        Assert.Equal("OBRA SUR", JefaturaNode.GetValue("ProjectName"))
         Dim Rows = LevelRows().ToDictionary(Function(Row) CStr(Row("CLAVE")))
         Assert.False(Rows.ContainsKey("TMP"))
         Assert.Equal("JEFATURA DE OBRA", Rows("JEF")("ALIAS"))

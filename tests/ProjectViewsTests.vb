@@ -39,8 +39,8 @@ Public Class ProjectViewsTests
     <Fact>
     Public Sub J11_ProjectsSummary_ShowsTheProjectsDecrypted_AndTheUsersWithAPermit()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
-            Dim View As Form = OpenFromMenu(Main, "ProyectosBarButtonItem")
-            Dim Projects As DataTable = CType(Grid(View).DataSource, DataTable)
+            Dim Screen As Form = OpenFromMenu(Main, "ProyectosBarButtonItem")
+            Dim Projects As DataTable = CType(Grid(Screen).DataSource, DataTable)
             Dim North As DataRow = Projects.Select("ProjectId = 101").Single()
             Assert.Equal("Obra Norte", North("ProjectName"))
             Assert.Equal(Copy.Server, North("PASSWORDSERVER"))
@@ -49,9 +49,9 @@ Public Class ProjectViewsTests
             Assert.Equal({"NORTE1"}, North.GetChildRows("Usuarios").Select(Function(User) CStr(User("INICPW")).Trim()).ToArray())
             Assert.Empty(Projects.Select("ProjectId = 102").Single().GetChildRows("Usuarios"))
             ' The detail under the projects shows the users of the focused project.
-            Dim ProjectsView As GridView = CType(Grid(View).MainView, GridView)
+            Dim ProjectsView As GridView = CType(Grid(Screen).MainView, GridView)
             ProjectsView.FocusedRowHandle = Enumerable.Range(0, ProjectsView.RowCount).Single(Function(h) CInt(ProjectsView.GetRowCellValue(h, "ProjectId")) = 101)
-            Dim Users As DataGridView = Grid(View).Controls.OfType(Of TabControl).Single().TabPages(0).Controls.OfType(Of DataGridView).Single()
+            Dim Users As DataGridView = Grid(Screen).Controls.OfType(Of TabControl).Single().TabPages(0).Controls.OfType(Of DataGridView).Single()
             Assert.Equal({"NORTE1"}, Users.Rows.Cast(Of DataGridViewRow).Select(Function(Row) CStr(Row.Cells(1).Value).Trim()).ToArray())
             Assert.Empty(Boxes.Texts)
         End Using
@@ -60,8 +60,8 @@ Public Class ProjectViewsTests
     <Fact>
     Public Sub J12_Products_ShowTheirProject_DemoForABlankLicence_AndTheStatusFromTheExpiry()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
-            Dim View As Form = OpenFromMenu(Main, "ProductosBarButtonItem")
-            Dim Products As DataTable = CType(Grid(View).DataSource, DataTable)
+            Dim Screen As Form = OpenFromMenu(Main, "ProductosBarButtonItem")
+            Dim Products As DataTable = CType(Grid(Screen).DataSource, DataTable)
             Dim Vigente As DataRow = Products.Select("PROGRAMCODE = 'NOMINA'").Single()
             Assert.Equal("101 - Obra Norte", Vigente("PROJECTFULLNAME"))
             Assert.Equal("LIC-NOMINA", Vigente("PRODUCTLICENSE"))
@@ -77,11 +77,11 @@ Public Class ProjectViewsTests
     <Fact>
     Public Sub J13_Licences_ColourExpiredRowsRed_AndRowsWithFifteenDaysOrLessYellow()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
-            Dim View As Form = OpenFromMenu(Main, "LicenciasBarButtonItem")
-            Assert.Equal(Color.FromArgb(255, 230, 230), RowColour(View, "COMPRAS"))
-            Assert.Equal(Color.FromArgb(255, 255, 230), RowColour(View, "ALMACEN"))
+            Dim Screen As Form = OpenFromMenu(Main, "LicenciasBarButtonItem")
+            Assert.Equal(Color.FromArgb(255, 230, 230), RowColour(Screen, "COMPRAS"))
+            Assert.Equal(Color.FromArgb(255, 255, 230), RowColour(Screen, "ALMACEN"))
             ' A licence with more days keeps the white row, here darkened in red and green as the selected row.
-            Assert.Equal(Color.FromArgb(240, 240, 255), RowColour(View, "NOMINA"))
+            Assert.Equal(Color.FromArgb(240, 240, 255), RowColour(Screen, "NOMINA"))
             Assert.Empty(Boxes.Texts)
         End Using
     End Sub
@@ -89,8 +89,8 @@ Public Class ProjectViewsTests
     <Fact>
     Public Sub J14_MigratedProjects_TellWhatIsInTheCentralDatabase_AndWhyAProjectCouldNotBeRead()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
-            Dim View As Form = OpenFromMenu(Main, "ProyectosMigradosBarButtonItem")
-            Dim Projects As DataTable = CType(Grid(View).DataSource, DataTable)
+            Dim Screen As Form = OpenFromMenu(Main, "ProyectosMigradosBarButtonItem")
+            Dim Projects As DataTable = CType(Grid(Screen).DataSource, DataTable)
             Dim North As DataRow = Projects.Select("ProjectId = 101").Single()
             For Each Column As String In {"MIGRADO", "UsuariosCompletos", "GruposCompletos", "PuestosCompletos", "ProductosCompletos", "MigracionCompleta"}
                 Assert.True(CBool(North(Column)), Column)
@@ -112,8 +112,8 @@ Public Class ProjectViewsTests
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Call New ProjectDatabases().SerializeProjects(New List(Of CLS_ProjectInfo) From {NewProject(104, "J11-ESTE", "Obra Este", $"127.0.0.1,{InstalledCopy.FreePort()}")})
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
-            Dim View As Form = OpenFromMenu(Main, "ProyectosMigradosBarButtonItem")
-            Dim Gone As DataRow = CType(Grid(View).DataSource, DataTable).Select("ProjectId = 104").Single()
+            Dim Screen As Form = OpenFromMenu(Main, "ProyectosMigradosBarButtonItem")
+            Dim Gone As DataRow = CType(Grid(Screen).DataSource, DataTable).Select("ProjectId = 104").Single()
             Assert.StartsWith("CheckDataBase:", CStr(Gone("Message")))
             Assert.False(CBool(Gone("MIGRADO")))
             Assert.Empty(Boxes.Texts)
@@ -199,31 +199,31 @@ Public Class ProjectViewsTests
         Main.Show()
         Application.DoEvents()
         CType(StartTests.Member(Main, ItemName), BarButtonItem).PerformClick()
-        Dim View As Form = Main.MdiChildren.Single()
-        Dim Callback As BackgroundTask.CLS_BackgroundCallBack = CallByName(View, "Callback", CallType.Get)
+        Dim Screen As Form = Main.MdiChildren.Single()
+        Dim Callback As BackgroundTask.CLS_BackgroundCallBack = CallByName(Screen, "Callback", CallType.Get)
         Dim Limit As Date = Now.AddSeconds(60)
         While Callback.ThreadToRun.IsAlive AndAlso Now < Limit
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
         Application.DoEvents()
-        Return View
+        Return Screen
     End Function
 
     ''' <summary>The background colour that the grid paints for the row of a product.</summary>
-    Private Shared Function RowColour(View As Form, ProgramCode As String) As Color
-        Dim Control As GridControl = Grid(View)
-        Dim Rows As DataGridView = Control.Controls.OfType(Of DataGridView).Single()
-        Dim Index As Integer = Enumerable.Range(0, Rows.Rows.Count).Single(Function(i) CStr(CType(Control.MainView, GridView).GetRowCellValue(i, "PROGRAMCODE")) = ProgramCode)
-        Rows.ClearSelection()
-        Dim Cell As Rectangle = Rows.GetCellDisplayRectangle(1, Index, False)
-        Using Picture As New Bitmap(Rows.Width, Rows.Height)
-            Rows.DrawToBitmap(Picture, New Rectangle(0, 0, Rows.Width, Rows.Height))
+    Private Shared Function RowColour(Screen As Form, ProgramCode As String) As Color
+        Dim Control As GridControl = Grid(Screen)
+        Dim Inner As DataGridView = Control.Controls.OfType(Of DataGridView).Single()
+        Dim Index As Integer = Enumerable.Range(0, Inner.Rows.Count).Single(Function(i) CStr(CType(Control.MainView, GridView).GetRowCellValue(i, "PROGRAMCODE")) = ProgramCode)
+        Inner.ClearSelection()
+        Dim Cell As Rectangle = Inner.GetCellDisplayRectangle(1, Index, False)
+        Using Picture As New Bitmap(Inner.Width, Inner.Height)
+            Inner.DrawToBitmap(Picture, New Rectangle(0, 0, Inner.Width, Inner.Height))
             Return Color.FromArgb(Picture.GetPixel(Cell.Right - 3, Cell.Top + 3).ToArgb())
         End Using
     End Function
 
-    Private Shared Function Grid(View As Form) As GridControl
-        Return CType(StartTests.Member(View, "DataGridControl"), GridControl)
+    Private Shared Function Grid(Screen As Form) As GridControl
+        Return CType(StartTests.Member(Screen, "DataGridControl"), GridControl)
     End Function
 End Class

@@ -43,12 +43,12 @@ Namespace DevExpress.XtraGrid
         ''' <summary>The child rows (DataRow) or items of a master row for one relation name.</summary>
         Private Function DetailRows(master As Object, relationName As String) As IList
             Dim result As New ArrayList
-            Dim view As DataRowView = TryCast(master, DataRowView)
-            If view IsNot Nothing Then
-                Dim relation As DataRelation = If(view.Row.Table.ChildRelations.Contains(relationName), view.Row.Table.ChildRelations(relationName), Nothing)
+            Dim masterRow As DataRowView = TryCast(master, DataRowView)
+            If masterRow IsNot Nothing Then
+                Dim relation As DataRelation = If(masterRow.Row.Table.ChildRelations.Contains(relationName), masterRow.Row.Table.ChildRelations(relationName), Nothing)
                 If relation Is Nothing Then Return result
                 WatchDetailTable(relation.ChildTable)
-                result.AddRange(view.Row.GetChildRows(relation))
+                result.AddRange(masterRow.Row.GetChildRows(relation))
             ElseIf master IsNot Nothing Then
                 Dim prop As PropertyDescriptor = TypeDescriptor.GetProperties(master).Find(relationName, True)
                 Dim items As IEnumerable = If(prop Is Nothing, Nothing, TryCast(prop.GetValue(master), IEnumerable))
@@ -61,9 +61,9 @@ Namespace DevExpress.XtraGrid
             Return result
         End Function
 
-        Private Shared Sub FillDetail(rows As DataGridView, template As GridView, items As IList)
-            rows.Rows.Clear()
-            rows.Columns.Clear()
+        Private Shared Sub FillDetail(detailGrid As DataGridView, template As GridView, items As IList)
+            detailGrid.Rows.Clear()
+            detailGrid.Columns.Clear()
             If template Is Nothing Then Return
             Dim shown As List(Of GridColumn) = template.Columns.Cast(Of GridColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList()
             For Each c As GridColumn In shown
@@ -71,20 +71,20 @@ Namespace DevExpress.XtraGrid
                 col.HeaderText = c.Caption
                 col.Width = Math.Max(c.Width, 20)
                 col.SortMode = DataGridViewColumnSortMode.NotSortable
-                rows.Columns.Add(col)
+                detailGrid.Columns.Add(col)
             Next
-            If rows.Columns.Count = 0 Then Return
+            If detailGrid.Columns.Count = 0 Then Return
             For Each item As Object In items
                 Dim values(shown.Count - 1) As Object
                 For i As Integer = 0 To shown.Count - 1
                     Dim value As Object = ItemValue(item, shown(i).FieldName)
-                    If TypeOf rows.Columns(i) Is DataGridViewCheckBoxColumn Then
+                    If TypeOf detailGrid.Columns(i) Is DataGridViewCheckBoxColumn Then
                         values(i) = value IsNot Nothing AndAlso Not IsDBNull(value) AndAlso Convert.ToBoolean(value)
                     Else
                         values(i) = shown(i).RealColumnEdit.GetDisplayText(value)
                     End If
                 Next
-                rows.Rows.Add(values)
+                detailGrid.Rows.Add(values)
             Next
         End Sub
 

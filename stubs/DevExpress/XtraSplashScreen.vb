@@ -59,8 +59,8 @@ Namespace DevExpress.XtraSplashScreen
                 Dim duenio As Form = If(_owner IsNot Nothing, _owner.FindForm(), Nothing)
                 If duenio IsNot Nothing AndAlso duenio.Visible Then
                     _form.StartPosition = FormStartPosition.Manual
-                    Dim centro As Rectangle = duenio.Bounds
-                    _form.Location = New Point(centro.Left + (centro.Width - _form.Width) \ 2, centro.Top + (centro.Height - _form.Height) \ 2)
+                    Dim limites As Rectangle = duenio.Bounds
+                    _form.Location = New Point(limites.Left + (limites.Width - _form.Width) \ 2, limites.Top + (limites.Height - _form.Height) \ 2)
                     _form.Show(duenio)
                 Else
                     _form.TopMost = True

@@ -163,7 +163,7 @@ Friend Class Traductor
     End Sub
 
     ''' <summary>Traduce un sub-fragmento; si empieza en el mismo token que el reemplazo actual, usa el nivel siguiente.</summary>
-    Private Function Sub_(frag As TSqlFragment, padre As TSqlFragment, nivel As Integer) As String
+    Private Function TranslateChild(frag As TSqlFragment, padre As TSqlFragment, nivel As Integer) As String
         Return TranslateRange(frag.FirstTokenIndex, frag.LastTokenIndex, If(frag.FirstTokenIndex = padre.FirstTokenIndex, nivel + 1, 0))
     End Function
 
@@ -179,16 +179,16 @@ Friend Class Traductor
 
     Public Overrides Sub Visit(node As BinaryExpression)
         If node.BinaryExpressionType = BinaryExpressionType.Add Then
-            Replace(node, Function(n) $"tsql_plus({Sub_(node.FirstExpression, node, n)}, {Sub_(node.SecondExpression, node, n)})")
+            Replace(node, Function(n) $"tsql_plus({TranslateChild(node.FirstExpression, node, n)}, {TranslateChild(node.SecondExpression, node, n)})")
         End If
     End Sub
 
     Public Overrides Sub Visit(node As ConvertCall)
-        Replace(node, Function(n) $"CAST({Sub_(node.Parameter, node, n)} AS {TipoDe(node.DataType).CastSqlite()})")
+        Replace(node, Function(n) $"CAST({TranslateChild(node.Parameter, node, n)} AS {TipoDe(node.DataType).CastSqlite()})")
     End Sub
 
     Public Overrides Sub Visit(node As CastCall)
-        Replace(node, Function(n) $"CAST({Sub_(node.Parameter, node, n)} AS {TipoDe(node.DataType).CastSqlite()})")
+        Replace(node, Function(n) $"CAST({TranslateChild(node.Parameter, node, n)} AS {TipoDe(node.DataType).CastSqlite()})")
     End Sub
 
     Public Overrides Sub Visit(node As FunctionCall)
@@ -246,10 +246,10 @@ Friend Class Traductor
     Public Shared Function TipoDe(dt As DataTypeReference) As TipoSql
         Dim nombre = dt.Name.BaseIdentifier.Value
         Dim p1 = -1, p2 = 0
-        Dim sdt = TryCast(dt, ParameterizedDataTypeReference)
-        If sdt IsNot Nothing AndAlso sdt.Parameters.Count > 0 Then
-            If TypeOf sdt.Parameters(0) Is MaxLiteral Then p1 = -1 Else p1 = CInt(sdt.Parameters(0).Value)
-            If sdt.Parameters.Count > 1 Then p2 = CInt(sdt.Parameters(1).Value)
+        Dim parametrizado = TryCast(dt, ParameterizedDataTypeReference)
+        If parametrizado IsNot Nothing AndAlso parametrizado.Parameters.Count > 0 Then
+            If TypeOf parametrizado.Parameters(0) Is MaxLiteral Then p1 = -1 Else p1 = CInt(parametrizado.Parameters(0).Value)
+            If parametrizado.Parameters.Count > 1 Then p2 = CInt(parametrizado.Parameters(1).Value)
         ElseIf nombre.Equals("char", StringComparison.OrdinalIgnoreCase) OrElse nombre.Equals("nchar", StringComparison.OrdinalIgnoreCase) OrElse
                nombre.Equals("varchar", StringComparison.OrdinalIgnoreCase) OrElse nombre.Equals("nvarchar", StringComparison.OrdinalIgnoreCase) Then
             p1 = 30

@@ -28,8 +28,7 @@ Public Class InstalledCopy
         Server = $"127.0.0.1,{Port}"
         SqlServerProcess = StartSqlServer(Port, Path.Combine(Folder, "sqlserver-data"))
         Environment.CurrentDirectory = Folder
-        Dim ProjectBal As New CLS_Proyecto_BAL
-        ProjectBal.CreateDbMinetraDatabase(Server, Database, Login, Password)
+        Call New CLS_Proyecto_BAL().CreateDbMinetraDatabase(Server, Database, Login, Password)
         WriteSettings(Server)
     End Sub
 

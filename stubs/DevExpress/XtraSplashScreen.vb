@@ -77,8 +77,7 @@ Namespace DevExpress.XtraSplashScreen
             If _waitFormType IsNot Nothing AndAlso GetType(Form).IsAssignableFrom(_waitFormType) Then
                 Return DirectCast(Activator.CreateInstance(_waitFormType), Form)
             End If
-            Dim generica As New DevExpress.XtraWaitForm.WaitForm With {.ClientSize = New Size(270, 66), .Text = "Espere un momento"}
-            Return generica
+            Return New DevExpress.XtraWaitForm.WaitForm With {.ClientSize = New Size(270, 66), .Text = "Espere un momento"}
         End Function
 
         Public Sub SetWaitFormCaption(ByVal caption As String)

@@ -116,8 +116,7 @@ Public Class CLS_ProductPackageSource
                 Throw New Exception($"El paquete de {ProductName} versión {Version} no ha sido descargado.")
             End If
 
-            Dim satelliteBAL As New CoreFoundation.CHK_NET.BusinessLayer.CLS_SatelliteBAL
-            satelliteBAL.RegisterSatellite(ProductName, Version)
+            Call New CoreFoundation.CHK_NET.BusinessLayer.CLS_SatelliteBAL().RegisterSatellite(ProductName, Version)
         Catch ex As Exception
             Throw New Exception($"ApplyPackage: {ex.Message}")
         End Try

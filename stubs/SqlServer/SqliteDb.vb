@@ -349,10 +349,10 @@ Friend Class SqliteDb
         Using origen As New SqliteDb(archivo)
             Dim principal = Encoding.ASCII.GetBytes("main" & ChrW(0))
             Dim respaldo = sqlite3_backup_init(_db, principal, origen._db, principal)
-            If respaldo = IntPtr.Zero Then Throw New SqliteException(Marshal.PtrToStringUni(sqlite3_errmsg16(_db)))
+            If respaldo = IntPtr.Zero Then Throw New SqliteException(LastError())
             sqlite3_backup_step(respaldo, -1)
             Dim rc = sqlite3_backup_finish(respaldo)
-            If rc <> SQLITE_OK Then Throw New SqliteException(Marshal.PtrToStringUni(sqlite3_errmsg16(_db)))
+            If rc <> SQLITE_OK Then Throw New SqliteException(LastError())
         End Using
     End Sub
 #End Region

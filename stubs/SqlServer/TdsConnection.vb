@@ -332,8 +332,7 @@ Friend Class TdsReader
                 For i = 0 To Math.Min(3, b.Length \ 4 - 1)
                     partes(i) = BitConverter.ToInt32(b, i * 4)
                 Next
-                Dim valor = New Decimal(partes(0), partes(1), partes(2), signo = 0, CByte(Math.Min(28, esc)))
-                Return valor
+                Return New Decimal(partes(0), partes(1), partes(2), signo = 0, CByte(Math.Min(28, esc)))
             Case &HE7, &HA7, &HEF, &HAF ' NVARCHAR, VARCHAR, NCHAR, CHAR
                 Dim maxLen = U16()
                 Bytes(5)

@@ -1,7 +1,7 @@
 Imports DevExpress.XtraBars
 
 ''' <summary>
-''' The legacy import's conflicts window (xCCP190010, J29): deleting a group or position that is also in the final
+''' The legacy import's conflicts window (xCCP190010): deleting a group or position that is also in the final
 ''' list drops it from there and keeps the other copy, as deleting a user does. The migration control hands the
 ''' window these tables; the test hands them the same way.
 ''' </summary>
@@ -9,7 +9,7 @@ Imports DevExpress.XtraBars
 Public Class ConflictTests
 
     <Fact>
-    Public Sub J29_DeletingAConflictingGroupOrPosition_KeepsTheOtherCopyInTheFinalList()
+    Public Sub DeletingAConflictingGroupOrPosition_KeepsTheOtherCopyInTheFinalList()
         Using Boxes As New MessageBoxes, Window As New Forms.xCCP190010 With {
                 .DtConflictosGrupos = Table("G1", "G2"), .DtGruposFinal = Table("G1"),
                 .DtConflictosPuestos = Table("P1", "P2"), .DtPuestosFinal = Table("P1")}

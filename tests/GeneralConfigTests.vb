@@ -5,7 +5,7 @@ Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.MINETRA.WinForms.Common.Controls
 
 ''' <summary>
-''' The general configuration (J27): the wizard xESC320010 opened from Configuración > Configuración General and F5
+''' The general configuration: the wizard xESC320010 opened from Configuración > Configuración General and F5
 ''' of the main window, the SMTP/proxy row of dbCONFIG99, and "Probar Correo" sending to a local SMTP server
 ''' (Debian's python3-aiosmtpd, a maildir handler on a free port of 127.0.0.1).
 ''' </summary>
@@ -21,7 +21,7 @@ Public Class GeneralConfigTests
     End Sub
 
     <Fact>
-    Public Sub J27_SettingsSavedThroughTheWizard_AreReadBackOnTheNextOpen()
+    Public Sub SettingsSavedThroughTheWizard_AreReadBackOnTheNextOpen()
         Dim Read As New Dictionary(Of String, Object)
         Using Boxes As New MessageBoxes, Main As New Forms.xCCM100010
             Main.Show()
@@ -64,7 +64,7 @@ Public Class GeneralConfigTests
     End Sub
 
     <Fact>
-    Public Sub J27_ProbarCorreo_SendsTheTestMailToTheConfiguredServer()
+    Public Sub ProbarCorreo_SendsTheTestMailToTheConfiguredServer()
         Dim MailPort As Integer = InstalledCopy.FreePort()
         Dim MailDir As String = Path.Combine(InstalledCopy.NewFolder(), "maildir")
         Dim Server As Process = Process.Start(New ProcessStartInfo("aiosmtpd", $"-n -l 127.0.0.1:{MailPort} -c aiosmtpd.handlers.Mailbox ""{MailDir}""") With {.UseShellExecute = False})
@@ -92,7 +92,7 @@ Public Class GeneralConfigTests
     End Sub
 
     <Fact>
-    Public Sub J27_Checks_EmptyServer_BadAdministratorAddress_BadTestRecipient()
+    Public Sub Checks_EmptyServer_BadAdministratorAddress_BadTestRecipient()
         Dim Before As String = ConfigRow()
         Using Boxes As New MessageBoxes
             Using Wizard As New Forms.xESC320010

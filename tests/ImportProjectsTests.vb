@@ -10,7 +10,7 @@ Imports LicenseInfo = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_
 Imports ProjectInfo = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_ProjectInfo
 
 ''' <summary>
-''' Proyectos > Migrar proyectos (J4), and its older twin xCCP180010 that nothing opens (J29): the import wizard page and
+''' Proyectos > Migrar proyectos, and its older twin xCCP180010 that nothing opens: the import wizard page and
 ''' its importer. The menu opens the wizard only when the
 ''' licence server validates the licence, and the server lists the licence's projects; its stand-in refuses both.
 ''' These tests begin behind that check: they open xCCP180011 as the menu does with a LicenseInfo object, and hand
@@ -33,7 +33,7 @@ Public Class ImportProjectsTests
     End Sub
 
     <Fact>
-    Public Sub J4_ImportOfTwoProjects_WithAUserConflictResolved_FillsTheCentralDatabase()
+    Public Sub ImportOfTwoProjects_WithAUserConflictResolved_FillsTheCentralDatabase()
         Dim ProjectA As ProjectInfo = NewProject(Copy, 401, "PA4", Serial)
         AddProjectData(ProjectA, "CONTABILIDAD", "CONT", "ANA:ana@empresa.mx", "LUIS:luis@empresa.mx")
         DataAccess.SqlHelper.ExecuteNonQuery("INSERT INTO DBSATELLITES (PROGRAMCODE, VERSION, EXPIRATIONDATE) VALUES ('NOMINA', '1.0', '12/31/2030')",
@@ -59,7 +59,7 @@ Public Class ImportProjectsTests
                 Control.PerformNextClick()
                 Assert.Same(Member(Wizard, "UpdateProductsWizardPage"), Control.SelectedPage)
                 WaitForWork(Member(Wizard, "UpdateProductsXtraUserControl1"), Boxes)
-                ' The licence server's refusal and the end of the import; the product update page (J15) then lists the imported product.
+                ' The licence server's refusal and the end of the import; the product update page then lists the imported product.
                 Assert.Equal({"La licnecia J4-SERIE no tiene proyectos.", "Importación finalizada."},
                              Boxes.Texts.Select(Function(Text) Text.Split(ControlChars.Lf)(0)).ToArray())
             End Using
@@ -76,7 +76,7 @@ Public Class ImportProjectsTests
     End Sub
 
     <Fact>
-    Public Sub J29_LegacyWizard_ARenamedConflictingUserIsImportedBesideTheFirst()
+    Public Sub LegacyWizard_ARenamedConflictingUserIsImportedBesideTheFirst()
         Dim ProjectA As ProjectInfo = NewProject(Copy, 291, "PA29", Serial)
         AddProjectData(ProjectA, "COMPRAS", "COMP", "RAUL:raul@empresa.mx", "MARA:mara@empresa.mx")
         Dim ProjectB As ProjectInfo = NewProject(Copy, 292, "PB29", Serial)
@@ -106,7 +106,7 @@ Public Class ImportProjectsTests
     End Sub
 
     <Fact>
-    Public Sub J4_MigrarProyectos_OpensNothingWhileTheLicenceServerRefuses()
+    Public Sub MigrarProyectos_OpensNothingWhileTheLicenceServerRefuses()
         Using Boxes As New MessageBoxes, Main As New Forms.xCCM100010
             Main.Show()
             CType(Member(Main, "ImportPorjectsBarButtonItem"), DevExpress.XtraBars.BarButtonItem).PerformClick()
@@ -117,7 +117,7 @@ Public Class ImportProjectsTests
     End Sub
 
     <Fact>
-    Public Sub J4_ImportPage_NeedsATickedProject_AndResolvedConflicts()
+    Public Sub ImportPage_NeedsATickedProject_AndResolvedConflicts()
         Dim ProjectC As ProjectInfo = NewProject(Copy, 403, "PC4", Serial)
         AddProjectData(ProjectC, "NOMINA", "NOMI", "JUAN:juan@empresa.mx")
         Dim ProjectD As ProjectInfo = NewProject(Copy, 404, "PD4", Serial)
@@ -150,7 +150,7 @@ Public Class ImportProjectsTests
     End Sub
 
     <Fact>
-    Public Sub J29_LegacyWizard_NeedsATickedProject_AndIgnoredConflictsLeaveTheSecondCopyOut()
+    Public Sub LegacyWizard_NeedsATickedProject_AndIgnoredConflictsLeaveTheSecondCopyOut()
         Dim ProjectA As ProjectInfo = NewProject(Copy, 293, "PC29", Serial)
         AddProjectData(ProjectA, "CALIDAD", "CALI", "TOMAS:tomas@empresa.mx")
         Dim ProjectB As ProjectInfo = NewProject(Copy, 294, "PD29", Serial)

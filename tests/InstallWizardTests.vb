@@ -6,7 +6,7 @@ Imports LORVAVEX.PROCNASA.Classes
 Imports LicenseInfo = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects.CLS_LicenseInfo
 
 ''' <summary>
-''' The installation wizard xCCP180011: first-run setup (J3). The licence activation and the licence check before the
+''' The installation wizard xCCP180011: first-run setup. The licence activation and the licence check before the
 ''' wizard are refused by the licence server's stand-in, so these tests begin behind them: they open the wizard as the
 ''' start does, with the LicenseInfo object a validated licence gives.
 ''' </summary>
@@ -23,7 +23,7 @@ Public Class InstallWizardTests
     End Sub
 
     <Fact>
-    Public Sub J3_FirstRun_CreatesTheCentralDatabaseAndSuperUser_GoesToTheEnd_ThenTheProgramStartsInstalled()
+    Public Sub FirstRun_CreatesTheCentralDatabaseAndSuperUser_GoesToTheEnd_ThenTheProgramStartsInstalled()
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Using Boxes As New MessageBoxes
             Using Wizard As Forms.xCCP180011 = OpenFirstRun(31)
@@ -80,7 +80,7 @@ Public Class InstallWizardTests
     End Sub
 
     <Fact>
-    Public Sub J3_DatabasePage_NamesEachEmptyField_AndStays()
+    Public Sub DatabasePage_NamesEachEmptyField_AndStays()
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Using Boxes As New MessageBoxes, Wizard As Forms.xCCP180011 = OpenFirstRun(32)
             Dim Control As WizardControl = Member(Wizard, "WizardControl")
@@ -103,7 +103,7 @@ Public Class InstallWizardTests
     End Sub
 
     <Fact>
-    Public Sub J3_SuperUserPage_ChecksTheFields_AndAnEarlyCloseAsksFirst()
+    Public Sub SuperUserPage_ChecksTheFields_AndAnEarlyCloseAsksFirst()
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Using Boxes As New MessageBoxes, Wizard As Forms.xCCP180011 = OpenFirstRun(33)
             Dim Control As WizardControl = Member(Wizard, "WizardControl")

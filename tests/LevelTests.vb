@@ -6,7 +6,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Imports LORVAVEX.PROCNASA
 
 ''' <summary>
-''' The project hierarchy (J16): Proyectos > Jerarquía de proyectos, the level list xCCP270010, the level window
+''' The project hierarchy: Proyectos > Jerarquía de proyectos, the level list xCCP270010, the level window
 ''' xCCP280010 and the project assignment xCCP290010. They run behind the licence check: the copy is installed
 ''' (InstalledCopy) with the serial an activated copy has in TorsaVex.sys, and its projects are saved with the
 ''' program's own CLS_Proyecto_BAL.Save.
@@ -23,7 +23,7 @@ Public Class LevelTests
     End Sub
 
     <Fact>
-    Public Sub J16_LevelTreeMadeFromTheMenu_IsEditedPrunedAndGetsAProject()
+    Public Sub LevelTreeMadeFromTheMenu_IsEditedPrunedAndGetsAProject()
         AddProject(7, "OBRA NORTE")
         AddProject(8, "OBRA SUR")
         Dim Entries As New Queue(Of String())
@@ -76,7 +76,7 @@ Public Class LevelTests
     End Sub
 
     <Fact>
-    Public Sub J16_LevelWindow_RefusesABlankAliasAndARepeatedAliasOrClave()
+    Public Sub LevelWindow_RefusesABlankAliasAndARepeatedAliasOrClave()
         AddLevel("RA", "REPETIDO A", "A")
         Dim Before As Integer = LevelRows().Count
         ' The new level's window: a blank alias, the top level's alias, the top level's clave; the edit window of
@@ -105,7 +105,7 @@ Public Class LevelTests
     End Sub
 
     <Fact>
-    Public Sub J16_LevelList_KeepsTheTopLevelAndALevelWithLevelsInside_AndWantsAProjectPicked()
+    Public Sub LevelList_KeepsTheTopLevelAndALevelWithLevelsInside_AndWantsAProjectPicked()
         AddLevel("RH", "REF HIJO", AddLevel("RP", "REF PADRE", "A"))
         AddProject(9, "OBRA ESTE")
         Dim Before As Integer = LevelRows().Count

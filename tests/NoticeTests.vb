@@ -5,7 +5,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.CHK_NET.EntityObjects
 Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.DataAccess
 
-''' <summary>Notices (J30) and the hidden Privilegios window (J28).</summary>
+''' <summary>Notices and the hidden Privilegios window.</summary>
 <Collection("Program")>
 Public Class NoticeTests
     Implements IClassFixture(Of InstalledCopy)
@@ -22,7 +22,7 @@ Public Class NoticeTests
     ''' notices): the test does that with a notice stored in a project's Passwords database made by CoreFoundation.
     ''' </summary>
     <Fact>
-    Public Sub J30_DarPorEnterado_MarksTheNoticeReadAndClosesAfterTheLast()
+    Public Sub DarPorEnterado_MarksTheNoticeReadAndClosesAfterTheLast()
         Dim Project As New CLS_ProjectInfo With {.PasswordServer = Copy.Server, .PasswordUser = InstalledCopy.Login,
                                                  .PasswordPassword = InstalledCopy.Password, .PasswordDatabase = "AVISOS_PASS"}
         Assert.True(New CLS_Project().CreatePassDatabase(Project))
@@ -48,7 +48,7 @@ Public Class NoticeTests
     End Sub
 
     <Fact>
-    Public Sub J28_Privilegios_OpensFromItsHandler()
+    Public Sub Privilegios_OpensFromItsHandler()
         Using Main As New Forms.xCCM100010
             Main.Show()
             Main.PrivilegiosBarButtonItem.PerformClick()

@@ -13,7 +13,7 @@ Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.BackgroundTask
 
 ''' <summary>
-''' Product update (J15): the status grid Productos > Actualización de productos (xCCP300010) and its update wizard
+''' Product update: the status grid Productos > Actualización de productos (xCCP300010) and its update wizard
 ''' (xCCP250010). The tests begin behind the licence check: they set the licence serial, save the projects with the
 ''' program's own CLS_Proyecto_BAL.Save, create their databases with CoreFoundation's create methods and register the
 ''' products with CLS_Producto_BAL.SaveByName, as a licensed, installed copy has them. Product packages come from the
@@ -43,7 +43,7 @@ Public Class ProductUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J15_Grid_ShowsEachProjectsDatabasesLicenceAndProductStatus()
+    Public Sub Grid_ShowsEachProjectsDatabasesLicenceAndProductStatus()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "J15-GRID"
         Dim Current As CLS_ProjectInfo = AddProject(1501, "Al dia")
         Dim Behind As CLS_ProjectInfo = AddProject(1502, "Atrasado")
@@ -74,7 +74,7 @@ Public Class ProductUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J15_Wizard_UpdatesTheProductBehind_InProductoSateliteTheEbookDatabaseAndTheLog()
+    Public Sub Wizard_UpdatesTheProductBehind_InProductoSateliteTheEbookDatabaseAndTheLog()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "J15-WIZARD"
         Dim Behind As CLS_ProjectInfo = AddProject(1511, "Por actualizar")
         AddProduct(Behind, "Nomina", "2.0", "1.0", Date.Today.AddDays(200))
@@ -120,7 +120,7 @@ Public Class ProductUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J15_Update_NeedsASelectedProject_WithAProductBehind()
+    Public Sub Update_NeedsASelectedProject_WithAProductBehind()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "J15-CHECKS"
         Dim Current As CLS_ProjectInfo = AddProject(1521, "Sin pendientes")
         AddProduct(Current, "Nomina", "2.0", "2.0", Date.Today.AddDays(200))
@@ -141,7 +141,7 @@ Public Class ProductUpdateTests
     End Sub
 
     <Fact>
-    Public Sub J15_Wizard_AFailedRequirementKeepsNextDisabled()
+    Public Sub Wizard_AFailedRequirementKeepsNextDisabled()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "J15-REQUIREMENT"
         Dim Behind As CLS_ProjectInfo = AddProject(1531, "Sin paquetes")
         AddProduct(Behind, "Nomina", "2.0", "1.0", Date.Today.AddDays(200))

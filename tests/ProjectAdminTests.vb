@@ -8,7 +8,7 @@ Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.Classes
 
 ''' <summary>
-''' Project administration (J17 to J25). The licence server's stand-in refuses every request (no licence, no project
+''' Project administration. The licence server's stand-in refuses every request (no licence, no project
 ''' list, no quota, no registration), so these tests begin BEHIND the licence check: they hand the screens the
 ''' CLS_LicenseInfo that a licensed copy gets from that server, and put in the screen's list a project as that server
 ''' lists it (made through the creation dialog, with the id the server gives, saved with CLS_Proyecto_BAL.Save).
@@ -29,7 +29,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J19_CreateProject_MakesTheThreeDatabases_UntilTheLicenceServerRefusesTheRegistration()
+    Public Sub CreateProject_MakesTheThreeDatabases_UntilTheLicenceServerRefusesTheRegistration()
         Dim Project As CLS_ProjectInfo = Nothing
         Using Boxes As New MessageBoxes
             Project = CreateProject("J19", "dbP19", "dbS19", "dbE19")
@@ -50,7 +50,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J23_CopyProject_CopiesTheThreeDatabases_UntilTheLicenceServerRefusesTheRegistration()
+    Public Sub CopyProject_CopiesTheThreeDatabases_UntilTheLicenceServerRefusesTheRegistration()
         Dim Source As CLS_ProjectInfo = MakeProject(231)
         Using Boxes As New MessageBoxes
             CreateProject("Copia 23", "dbP23c", "dbS23c", "dbE23c", Source)
@@ -64,7 +64,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J19_EmptyProjectName_IsRefusedBeforeAnyDatabaseIsMade()
+    Public Sub EmptyProjectName_IsRefusedBeforeAnyDatabaseIsMade()
         Using Boxes As New MessageBoxes
             CreateProject("", "dbP19b", "dbS19b", "dbE19b")
             Assert.True(Boxes.Shown("CreateProjectSimpleButton_Click: No especificó el nombre del proyecto."), String.Join("|", Boxes.Texts))
@@ -73,7 +73,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J17_OpensFromTheMenuAndFromTheCommandLine_AndWithoutALicenceSaysSo()
+    Public Sub OpensFromTheMenuAndFromTheCommandLine_AndWithoutALicenceSaysSo()
         Using Boxes As New MessageBoxes, Driver As New Dialogs
             Driver.OnOpen(Of Forms.xCNM100011)(Sub(Screen) Assert.True(Screen.Visible))
             Using Main As New Forms.xCCM100010
@@ -92,7 +92,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J18_SelectProject_VerifiesItsDatabases_CopiesTheLicence_AndWritesLorvavexSys()
+    Public Sub SelectProject_VerifiesItsDatabases_CopiesTheLicence_AndWritesLorvavexSys()
         Dim Project As CLS_ProjectInfo = MakeProject(18)
         File.Delete("LORVAVEX.sys")
         File.WriteAllText("usuario18.sys", "")
@@ -114,7 +114,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J20_ConsultProject_ValidatesTheConnectionsOfItsDatabases()
+    Public Sub ConsultProject_ValidatesTheConnectionsOfItsDatabases()
         Dim Project As CLS_ProjectInfo = MakeProject(20)
         Using Boxes As New MessageBoxes, Driver As New Dialogs, Screen As Forms.xCNC180010 = OpenScreen(Project)
             Driver.OnOpen(Of Forms.xCNC190010)(Sub(Dialog) CType(Member(Dialog, "ValidateSimpleButton"), SimpleButton).PerformClick())
@@ -129,7 +129,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J22_J24_BackupProject_ThenRestoreIt_BringsBackItsDatabases()
+    Public Sub BackupProject_ThenRestoreIt_BringsBackItsDatabases()
         Dim Project As CLS_ProjectInfo = MakeProject(22)
         Using Boxes As New MessageBoxes, Driver As New Dialogs, Screen As Forms.xCNC180010 = OpenScreen(Project)
             Click(Screen, "BackupProjectBarButtonItem")
@@ -158,7 +158,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J25_PrefabricatedPrograms_InstallOnTheProjectDatabases()
+    Public Sub PrefabricatedPrograms_InstallOnTheProjectDatabases()
         Dim Project As CLS_ProjectInfo = MakeProject(25)
         Using Boxes As New MessageBoxes, Driver As New Dialogs, Screen As Forms.xCNC180010 = OpenScreen(Project)
             Driver.OnOpen(Of Forms.xCNC100014)(Sub(Dialog) CType(Member(Dialog, "InstallSimpleButton"), SimpleButton).PerformClick())
@@ -169,7 +169,7 @@ Public Class ProjectAdminTests
     End Sub
 
     <Fact>
-    Public Sub J19_J21_J23_J25_TheLicenceServerRefusesCreateCopyAndDelete_AndAnOldProjectMustBeUpdatedFirst()
+    Public Sub TheLicenceServerRefusesCreateCopyAndDelete_AndAnOldProjectMustBeUpdatedFirst()
         Dim Project As CLS_ProjectInfo = MakeProject(23)
         Using Boxes As New MessageBoxes, Screen As Forms.xCNC180010 = OpenScreen(Project)
             Click(Screen, "CreateProjectBarButtonItem")

@@ -10,7 +10,7 @@ Imports LORVAVEX.PROCNASA.Classes
 Imports LORVAVEX.PROCNASA.DataAccess
 
 ''' <summary>
-''' Project permissions of a user (J7, Usuarios > "Permisos de Proyectos") and of a group (J9, Grupos > "Permisos
+''' Project permissions of a user (Usuarios > "Permisos de Proyectos") and of a group (Grupos > "Permisos
 ''' de proyectos"), replicated into the projects' Password databases.
 ''' The projects reach dbPROJECTS through the licence-gated import, which the licence stand-in refuses: the tests
 ''' begin behind it, with the licence serial an installed copy has and projects saved with the program's own
@@ -31,7 +31,7 @@ Public Class ProjectPermissionsTests
     End Sub
 
     <Fact>
-    Public Sub J7_Guardar_ReplicatesTheUserIntoTheGrantedProject_AndKeepsItWhereAPermitStillGrantsIt()
+    Public Sub Guardar_ReplicatesTheUserIntoTheGrantedProject_AndKeepsItWhereAPermitStillGrantsIt()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "SERIE-J7"
         Dim Granted As CLS_ProjectInfo = AddProject("J7A", 71)
         Dim Removed As CLS_ProjectInfo = AddProject("J7B", 72)
@@ -70,7 +70,7 @@ Public Class ProjectPermissionsTests
     End Sub
 
     <Fact>
-    Public Sub J7_ActualizarProyectos_TheLicenceServerRefuses_AndTheFormSaysSo()
+    Public Sub ActualizarProyectos_TheLicenceServerRefuses_AndTheFormSaysSo()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "SERIE-J7R"
         AddProject("J7R", 73)
         AddUser("J7R", "PUESTO7R", "GRUPO7R")
@@ -90,7 +90,7 @@ Public Class ProjectPermissionsTests
     End Sub
 
     <Fact>
-    Public Sub J7_SuperUser_HasEveryProjectMarked_AndGuardarWritesNothing()
+    Public Sub SuperUser_HasEveryProjectMarked_AndGuardarWritesNothing()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "SERIE-J7S"
         Dim Project As CLS_ProjectInfo = AddProject("J7S", 74)
         AddUser("J7S", "PUESTO7S", "GRUPO7S", True)
@@ -112,7 +112,7 @@ Public Class ProjectPermissionsTests
     End Sub
 
     <Fact>
-    Public Sub J9_Guardar_ReplicatesTheGroupsUsersIntoTheCheckedProject_AndRemovesThemFromTheOther()
+    Public Sub Guardar_ReplicatesTheGroupsUsersIntoTheCheckedProject_AndRemovesThemFromTheOther()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "SERIE-J9"
         Dim Granted As CLS_ProjectInfo = AddProject("J9A", 91)
         Dim Removed As CLS_ProjectInfo = AddProject("J9B", 92)
@@ -147,7 +147,7 @@ Public Class ProjectPermissionsTests
     End Sub
 
     <Fact>
-    Public Sub J9_Guardar_WithoutProjects_SaysThereAreNone()
+    Public Sub Guardar_WithoutProjects_SaysThereAreNone()
         [GLOBAL].CONFIG_CORP.LicenseSerial = "SERIE-J9-SIN-PROYECTOS"
         AddUser("J9N", "PUESTO9N", "GRUPO9N")
         Using Boxes As New MessageBoxes, Main As New Forms.xCCM100010

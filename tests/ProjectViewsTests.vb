@@ -9,9 +9,9 @@ Imports LORVAVEX.PROCNASA.Classes
 Imports ProjectDatabases = LORVAVEX.MINETRA.CoreFoundation.CHK_NET.BusinessLayer.CLS_Project
 
 ''' <summary>
-''' The read-only views of the main window: projects summary (J11), products (J12), licences (J13) and migrated
-''' projects (J14), each opened from its menu item as a user does.
-''' Projects reach dbPROJECTS through the licence-gated import (J4), whose licence server refuses everything here, so
+''' The read-only views of the main window: projects summary, products, licences and migrated
+''' projects, each opened from its menu item as a user does.
+''' Projects reach dbPROJECTS through the licence-gated import, whose licence server refuses everything here, so
 ''' these tests begin behind that check: they hold what a licensed, installed copy has (its licence serial in
 ''' TorsaVex.sys, projects saved with the program's own CLS_Proyecto_BAL.Save and their databases made by
 ''' CoreFoundation's create methods, the local project list the import writes, products saved with CLS_Producto_BAL).
@@ -37,7 +37,7 @@ Public Class ProjectViewsTests
     End Sub
 
     <Fact>
-    Public Sub J11_ProjectsSummary_ShowsTheProjectsDecrypted_AndTheUsersWithAPermit()
+    Public Sub ProjectsSummary_ShowsTheProjectsDecrypted_AndTheUsersWithAPermit()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Form = OpenFromMenu(Main, "ProyectosBarButtonItem")
             Dim Projects As DataTable = CType(Grid(Screen).DataSource, DataTable)
@@ -58,7 +58,7 @@ Public Class ProjectViewsTests
     End Sub
 
     <Fact>
-    Public Sub J12_Products_ShowTheirProject_DemoForABlankLicence_AndTheStatusFromTheExpiry()
+    Public Sub Products_ShowTheirProject_DemoForABlankLicence_AndTheStatusFromTheExpiry()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Form = OpenFromMenu(Main, "ProductosBarButtonItem")
             Dim Products As DataTable = CType(Grid(Screen).DataSource, DataTable)
@@ -75,7 +75,7 @@ Public Class ProjectViewsTests
     End Sub
 
     <Fact>
-    Public Sub J13_Licences_ColourExpiredRowsRed_AndRowsWithFifteenDaysOrLessYellow()
+    Public Sub Licences_ColourExpiredRowsRed_AndRowsWithFifteenDaysOrLessYellow()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Form = OpenFromMenu(Main, "LicenciasBarButtonItem")
             Assert.Equal(Color.FromArgb(255, 230, 230), RowColour(Screen, "COMPRAS"))
@@ -87,7 +87,7 @@ Public Class ProjectViewsTests
     End Sub
 
     <Fact>
-    Public Sub J14_MigratedProjects_TellWhatIsInTheCentralDatabase_AndWhyAProjectCouldNotBeRead()
+    Public Sub MigratedProjects_TellWhatIsInTheCentralDatabase_AndWhyAProjectCouldNotBeRead()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Form = OpenFromMenu(Main, "ProyectosMigradosBarButtonItem")
             Dim Projects As DataTable = CType(Grid(Screen).DataSource, DataTable)
@@ -107,7 +107,7 @@ Public Class ProjectViewsTests
     End Sub
 
     <Fact>
-    Public Sub J14_AProjectWhoseServerDoesNotAnswer_ShowsTheCheckError()
+    Public Sub AProjectWhoseServerDoesNotAnswer_ShowsTheCheckError()
         ' A copy whose local project list names one project, on a server that has gone.
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         Call New ProjectDatabases().SerializeProjects(New List(Of CLS_ProjectInfo) From {NewProject(104, "J11-ESTE", "Obra Este", $"127.0.0.1,{InstalledCopy.FreePort()}")})

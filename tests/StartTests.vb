@@ -5,7 +5,7 @@ Imports LORVAVEX.MINETRA.Corporate.BusinessLayer
 Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.Classes
 
-''' <summary>The program's start (J1), the command-line login (J2) and the table verification (J26).</summary>
+''' <summary>The program's start, the command-line login and the table verification.</summary>
 <Collection("Program")>
 Public Class StartTests
     Implements IClassFixture(Of InstalledCopy)
@@ -19,7 +19,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J1_WithoutReachableDatabase_TellsSoAndTheMainWindowOpensWithItsMenu()
+    Public Sub WithoutReachableDatabase_TellsSoAndTheMainWindowOpensWithItsMenu()
         Environment.CurrentDirectory = InstalledCopy.NewFolder()
         InstalledCopy.WriteSettings($"127.0.0.1,{InstalledCopy.FreePort()}")
         Using Boxes As New MessageBoxes
@@ -40,7 +40,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J1_WithoutTorsaVexSys_TheSerialIsRefusedAndTheStartEnds()
+    Public Sub WithoutTorsaVexSys_TheSerialIsRefusedAndTheStartEnds()
         Dim Folder As String = InstalledCopy.NewFolder()
         Dim Output As String = RunChild(Folder, "start")
         Assert.True(Output.Contains("MESSAGE: No fue posible comunicarse con el servidor de licenciamiento"), Output)
@@ -49,7 +49,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J1_InstalledCopy_ConnectsWithoutComplaint()
+    Public Sub InstalledCopy_ConnectsWithoutComplaint()
         Using Boxes As New MessageBoxes
             ProgramStart.RunStartup()
             Assert.Empty(Boxes.Texts)
@@ -57,7 +57,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J2_CommandLineLogin_SetsTheUser_AndAWrongPasswordIsRefused()
+    Public Sub CommandLineLogin_SetsTheUser_AndAWrongPasswordIsRefused()
         AddUser("J2A", "j2login", "Secreto1", False)
         Using Boxes As New MessageBoxes
             ProgramStart.RunStartup("j2login", "otra")
@@ -71,7 +71,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J26_TableVerification_RunsForASuperUserOnly()
+    Public Sub TableVerification_RunsForASuperUserOnly()
         AddUser("J26S", "j26super", "Clave26", True)
         AddUser("J26N", "j26normal", "Clave26", False)
         Using Boxes As New MessageBoxes
@@ -89,7 +89,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J2_UnknownOption_EndsTheStartWithItsMessage()
+    Public Sub UnknownOption_EndsTheStartWithItsMessage()
         AddUser("J2O", "j2option", "Clave2", True)
         Dim Output As String = RunChild(Copy.Folder, "start", "j2option", "Clave2", "XYZ")
         Assert.Contains("MESSAGE: No existe la opción ""XYZ"".", Output)
@@ -97,7 +97,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J2_ALoginWithoutItsPassword_StartsAsWithNoArguments()
+    Public Sub ALoginWithoutItsPassword_StartsAsWithNoArguments()
         Dim Output As String = RunChild(Copy.Folder, "start", "j2alone")
         Assert.DoesNotContain("MESSAGE:", Output)
         Assert.Contains("START ENDED", Output)

@@ -9,7 +9,7 @@ Imports LORVAVEX.PROCNASA.Classes
 Imports LORVAVEX.PROCNASA.DataAccess
 
 ''' <summary>
-''' Users (J5, J6), groups (J8) and positions (J10): each screen opened from the main window's menu, driven through
+''' Users, groups and positions: each screen opened from the main window's menu, driven through
 ''' its own ribbon items, editors and grid focus, and the central database read back.
 ''' Behind the licence check: the copy is installed (InstalledCopy) and its licence's user quota is in dbLICENSEINFO,
 ''' stored with CoreFoundation's CLS_LocalLicense as the activation of a licensed copy does; the group "Grupo Default"
@@ -38,9 +38,9 @@ Public Class UserGroupPositionTests
         Assert.Equal("ADM4", [GLOBAL].gUsuario.Iniciales)
     End Sub
 
-#Region "J5 Usuarios"
+#Region "Usuarios"
     <Fact>
-    Public Sub J5_UsersListShowsUsersWithGroups_AndDeleteRemovesTheUserHereAndInItsProjects()
+    Public Sub UsersListShowsUsersWithGroups_AndDeleteRemovesTheUserHereAndInItsProjects()
         AddGroup("J5 Ventas")
         AddUser("J5A", "j5a", "J5 Ventas", "SIST")
         AddUser("J5B", "j5b", "Grupo Default", "SIST")
@@ -67,7 +67,7 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J5_DeletingTheSystemUser_IsRefused()
+    Public Sub DeletingTheSystemUser_IsRefused()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Forms.xCCP110010 = OpenFromMenu(Of Forms.xCCP110010)(Main, "UsuariosBarButtonItem")
             FocusRow(Member(Screen, "DataGridView"), "INICPW", "LORVAVEX")
@@ -78,9 +78,9 @@ Public Class UserGroupPositionTests
     End Sub
 #End Region
 
-#Region "J6 Agregar / Editar usuario"
+#Region "Agregar / Editar usuario"
     <Fact>
-    Public Sub J6_AddAndEditAUser_FromTheUsersScreen()
+    Public Sub AddAndEditAUser_FromTheUsersScreen()
         AddUser("J6J", "j6jefe", "Grupo Default", "SIST")
         AddPuesto("J6P", "Contador")
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
@@ -128,7 +128,7 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J6_Save_RefusesBlankInitials_ItsOwnLeader_AndUsersBeyondTheLicence()
+    Public Sub Save_RefusesBlankInitials_ItsOwnLeader_AndUsersBeyondTheLicence()
         Using Boxes As New MessageBoxes, Form As New ABCP.Forms.UserConfigForm
             Form.Show()
             ClickItem(Form, "SaveBarButtonItem")
@@ -152,7 +152,7 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J6_AUserInSeveralGroups_GetsARelationForEachGroup_AndTheNextNewUserNeitherItsGroupsNorItsLeader()
+    Public Sub AUserInSeveralGroups_GetsARelationForEachGroup_AndTheNextNewUserNeitherItsGroupsNorItsLeader()
         AddGroup("J6 Compras")
         AddUser("J6L", "j6lider", "Grupo Default", "SIST")
         Using Boxes As New MessageBoxes, Form As New ABCP.Forms.UserConfigForm
@@ -177,7 +177,7 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J6_ClearingTheLeader_SavesTheUserWithoutOne()
+    Public Sub ClearingTheLeader_SavesTheUserWithoutOne()
         AddUser("J6K", "j6k", "Grupo Default", "SIST")
         Using Boxes As New MessageBoxes, Form As New ABCP.Forms.UserConfigForm
             Form.Show()
@@ -225,9 +225,9 @@ Public Class UserGroupPositionTests
     End Sub
 #End Region
 
-#Region "J8 Grupos"
+#Region "Grupos"
     <Fact>
-    Public Sub J5_J8_APositionKeyWithAnApostrophe_ListsItsUserAndTheGroups()
+    Public Sub APositionKeyWithAnApostrophe_ListsItsUserAndTheGroups()
         AddPuesto("J8'Q", "Comillas")
         AddUser("J8Q", "j8q", "Grupo Default", "J8'Q")
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
@@ -240,7 +240,7 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J8_Groups_AddEditAndDelete()
+    Public Sub Groups_AddEditAndDelete()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Forms.xCCP120010 = OpenFromMenu(Of Forms.xCCP120010)(Main, "GruposBarButtonItem")
             Dim View As GridView = Member(Screen, "DataGridView")
@@ -279,7 +279,7 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J8_Delete_IsRefusedForAGroupWithUsers_AndForGrupoDefault()
+    Public Sub Delete_IsRefusedForAGroupWithUsers_AndForGrupoDefault()
         AddGroup("J8 Con usuarios")
         AddUser("J8U", "j8u", "J8 Con usuarios", "SIST")
         ' "Grupo Default" is protected even once it has no users left.
@@ -299,9 +299,9 @@ Public Class UserGroupPositionTests
     End Sub
 #End Region
 
-#Region "J10 Puestos"
+#Region "Puestos"
     <Fact>
-    Public Sub J10_Positions_AddEditAndDelete()
+    Public Sub Positions_AddEditAndDelete()
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes
             Dim Screen As Forms.xCCP130010 = OpenFromMenu(Of Forms.xCCP130010)(Main, "PuestosBarButtonItem")
             Dim View As GridView = Member(Screen, "DataGridView")
@@ -341,7 +341,7 @@ Public Class UserGroupPositionTests
     End Sub
 
     <Fact>
-    Public Sub J10_Delete_IsRefusedWhileUsersHoldThePosition()
+    Public Sub Delete_IsRefusedWhileUsersHoldThePosition()
         AddPuesto("J10U", "Vendedor")
         AddUser("J10V", "j10v", "Grupo Default", "J10U")
         Using Main As New Forms.xCCM100010, Boxes As New MessageBoxes

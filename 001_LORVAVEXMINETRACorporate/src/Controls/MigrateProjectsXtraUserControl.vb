@@ -472,6 +472,7 @@ Public Class MigrateProjectsXtraUserControl
                                             Dim frm As New LORVAVEX.MINETRA.Corporate.Forms.xCCP190010 With {.IsFirstImport = IsFirstImport, .DtConflictosGrupos = dtConflictosGrupos, .DtConflictosPuestos = dtConflictosPuestos, .DtConflictosUsuarios = dtConflictosUsuarios, .DtGruposFinal = dtGruposToImport, .DtPuestosFinal = dtPuestosToImport,
                                                     .DtUsuariosFinal = dtUsuariosToImport}
                                             frm.ShowDialog()
+                                            frm.Dispose()
                                         End If
                                         dtProjectsToImport.ImportRow(dtAllProjects.Rows(index))
                                         Dim rowsP As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
@@ -1145,6 +1146,7 @@ Public Class MigrateProjectsXtraUserControl
                         Dim frm As New LORVAVEX.MINETRA.Corporate.Forms.xCCP240010 With {.DtGroups = dtGruposToImport, .DtProjects = dtProjectsToImport, .DtUsers = dtUsuariosToImport,
                                                                                   .DtPuestos = dtPuestosToImport, .DtProducts = dtProducts}
                         frm.ShowDialog()
+                        frm.Dispose()
                     End If
 
                     ' Set once an import run reaches FINISHED, whether or not the report is

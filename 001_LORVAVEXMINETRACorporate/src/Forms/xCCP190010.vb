@@ -252,6 +252,7 @@ Public Class xCCP190010
                     MessageBox.Show("No se han corregido los conflictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
+            UserConflictForm.Dispose()
 
         Catch ex As Exception
             MessageBox.Show($"EditUser: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -292,6 +293,7 @@ Public Class xCCP190010
                     MessageBox.Show("No se han corregido los complictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
+            GroupConflictForm.Dispose()
 
         Catch ex As Exception
             MessageBox.Show($"EditGroup: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -329,6 +331,7 @@ Public Class xCCP190010
                     MessageBox.Show("No se han corregido los complictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
+            PuestoConflictForm.Dispose()
 
         Catch ex As Exception
             MessageBox.Show($"EditPuesto: {ex.Message}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -308,6 +308,7 @@ Public Class xCNC180010
                 If Me.LicenseServiceProxy.CanCreateNewProject(Me.LicenseInfo.SerialKey) Then
                     Dim frm As xCNC230010 = New xCNC230010 With {.LicenseInfo = Me.LicenseInfo, .LicenseServiceProxy = Me.LicenseServiceProxy}
                     frm.ShowDialog(Me)
+                    frm.Dispose()
                     ' The list is reloaded and focus moves to the last row, whatever the dialog
                     ' result.
                     Me.LoadProjects()

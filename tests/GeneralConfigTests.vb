@@ -5,7 +5,7 @@ Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.MINETRA.WinForms.Common.Controls
 
 ''' <summary>
-''' The general configuration (J27): the wizard xESC320010 opened from Configuración > Configuración General and F5
+''' The general configuration: the wizard xESC320010 opened from Configuración > Configuración General and F5
 ''' of the main window, the SMTP/proxy row of dbCONFIG99, and "Probar Correo" sending to a local SMTP server
 ''' (Debian's python3-aiosmtpd, a maildir handler on a free port of 127.0.0.1).
 ''' </summary>
@@ -21,18 +21,18 @@ Public Class GeneralConfigTests
     End Sub
 
     <Fact>
-    Public Sub J27_SettingsSavedThroughTheWizard_AreReadBackOnTheNextOpen()
+    Public Sub SettingsSavedThroughTheWizard_AreReadBackOnTheNextOpen()
         Dim Read As New Dictionary(Of String, Object)
         Using Boxes As New MessageBoxes, Main As New Forms.xCCM100010
             Main.Show()
             WhenShown(Of Forms.xESC320010)(Sub(Wizard)
-                                               Pages(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
                                                FillSmtp(Wizard, "127.0.0.1", 2525, "avisos@minetra.local", "Clave.Smtp1", "admin@minetra.local")
-                                               Pages(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
                                                Dim Proxy As ProxyConfigurationXtraUserControl = Field(Wizard, "ProxyConfigurationXtraUserControl1")
                                                Proxy.ProxyServer = "proxy.minetra.local" : Proxy.ProxyPort = 8080 : Proxy.ProxyUserName = "proxyuser" : Proxy.ProxyPass = "Clave.Proxy1"
-                                               Pages(Wizard).PerformNextClick()
-                                               Pages(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
+                                               WizardOf(Wizard).PerformNextClick()
                                            End Sub)
             CType(Field(Main, "ConfigGeneralBarButtonItem"), BarItem).PerformClick()
             Assert.Empty(Boxes.Texts)
@@ -64,7 +64,7 @@ Public Class GeneralConfigTests
     End Sub
 
     <Fact>
-    Public Sub J27_ProbarCorreo_SendsTheTestMailToTheConfiguredServer()
+    Public Sub ProbarCorreo_SendsTheTestMailToTheConfiguredServer()
         Dim MailPort As Integer = InstalledCopy.FreePort()
         Dim MailDir As String = Path.Combine(InstalledCopy.NewFolder(), "maildir")
         Dim Server As Process = Process.Start(New ProcessStartInfo("aiosmtpd", $"-n -l 127.0.0.1:{MailPort} -c aiosmtpd.handlers.Mailbox ""{MailDir}""") With {.UseShellExecute = False})
@@ -73,7 +73,7 @@ Public Class GeneralConfigTests
             Using Boxes As New MessageBoxes
                 Using Wizard As New Forms.xESC320010
                     WhenShown(Of Forms.xESC320010)(Sub(Shown)
-                                                       Pages(Shown).PerformNextClick()
+                                                       WizardOf(Shown).PerformNextClick()
                                                        FillSmtp(Shown, "127.0.0.1", MailPort, "avisos@minetra.local", "", "")
                                                        AnswerInputBox("destino@minetra.local")
                                                        CType(Field(Shown, "TestMailSimpleButton"), SimpleButton).PerformClick()
@@ -92,13 +92,13 @@ Public Class GeneralConfigTests
     End Sub
 
     <Fact>
-    Public Sub J27_Checks_EmptyServer_BadAdministratorAddress_BadTestRecipient()
+    Public Sub Checks_EmptyServer_BadAdministratorAddress_BadTestRecipient()
         Dim Before As String = ConfigRow()
         Using Boxes As New MessageBoxes
             Using Wizard As New Forms.xESC320010
                 Dim OnPage As New List(Of String)
                 WhenShown(Of Forms.xESC320010)(Sub(Shown)
-                                                   Dim Control As WizardControl = Pages(Shown)
+                                                   Dim Control As WizardControl = WizardOf(Shown)
                                                    Control.PerformNextClick()
                                                    FillSmtp(Shown, "", 25, "avisos@minetra.local", "", "admin.minetra.local")
                                                    Control.PerformNextClick()
@@ -140,7 +140,7 @@ Public Class GeneralConfigTests
         CType(Field(Wizard, "EmailTextEdit"), TextEdit).Text = AdminEmail
     End Sub
 
-    Private Shared Function Pages(Wizard As Form) As WizardControl
+    Private Shared Function WizardOf(Wizard As Form) As WizardControl
         Return Field(Wizard, "WizardControl1")
     End Function
 

@@ -184,10 +184,10 @@ Public Class MigrateProjectsXtraUserControl
     End Sub
 
     Private Sub ProjectsGridView_ShownEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShownEditor
-        Dim radioGroupEdit As GridView = CType(sender, GridView)
+        Dim view As GridView = CType(sender, GridView)
         ' A DBNull Import makes the checkbox read-only. CheckProjects skips the same rows, so such
         ' projects can't be selected.
-        radioGroupEdit.ActiveEditor.Properties.ReadOnly = ProjectsGridView.GetRowCellValue(ProjectsGridView.FocusedRowHandle, "Import") Is DBNull.Value
+        view.ActiveEditor.Properties.ReadOnly = ProjectsGridView.GetRowCellValue(ProjectsGridView.FocusedRowHandle, "Import") Is DBNull.Value
     End Sub
 
     Private Sub SeleccionarTodosToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SeleccionarTodosToolStripMenuItem.Click
@@ -440,14 +440,13 @@ Public Class MigrateProjectsXtraUserControl
                                     Dim ProjectsPX As DataRow() = dtProjectsToImport.Select(FiltroP)
                                     Dim row As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
                                     If ProjectsPX IsNot Nothing AndAlso ProjectsPX.Length > 0 Then
-                                        Status.Progress += 0.8
+                                        Status.Progress += 0.6
                                         SetProgressStatusDownload(Status)
                                         dtProjectsToImport.ImportRow(dtAllProjects.Rows(index))
                                         Dim rows As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
                                         If rows.Length > 0 Then
                                             rows(0)("Compartido") = "SI"
                                         End If
-                                        total += 1
                                     Else
                                         ' Groups and relations are read before puestos and users.
                                         ' ObtenerUsuarios appends to dtRelationProjectsUsers,
@@ -473,6 +472,7 @@ Public Class MigrateProjectsXtraUserControl
                                             Dim frm As New LORVAVEX.MINETRA.Corporate.Forms.xCCP190010 With {.IsFirstImport = IsFirstImport, .DtConflictosGrupos = dtConflictosGrupos, .DtConflictosPuestos = dtConflictosPuestos, .DtConflictosUsuarios = dtConflictosUsuarios, .DtGruposFinal = dtGruposToImport, .DtPuestosFinal = dtPuestosToImport,
                                                     .DtUsuariosFinal = dtUsuariosToImport}
                                             frm.ShowDialog()
+                                            frm.Dispose()
                                         End If
                                         dtProjectsToImport.ImportRow(dtAllProjects.Rows(index))
                                         Dim rowsP As DataRow() = dtProjectsToImport.Select($"PROJECTID = '{dtAllProjects.Rows(index)("PROJECTID")}'")
@@ -533,8 +533,9 @@ Public Class MigrateProjectsXtraUserControl
                         End If
                     End If
                 Next
-                ' FINISHED is the only event that hides the download splash, starts the import and
-                ' re-enables the buttons. It is not fired when dtAllProjects is empty or when the
+                ' FINISHED hides the download splash, starts the import and re-enables the
+                ' buttons. ERROR from the outer catch only hides the splash and re-enables the
+                ' buttons. FINISHED is not fired when dtAllProjects is empty or when the
                 ' outer catch runs.
                 CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "FINISHED"})
             End If
@@ -547,6 +548,8 @@ Public Class MigrateProjectsXtraUserControl
                 Status.Progress = Math.Ceiling(Status.Progress)
                 Status.ProjectId = CInt(ProjectId)
                 Status.MessageError = $"GetDataProjects: {ex.Message}"
+                SetProgressStatusDownload(Status)
+                CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "ERROR", .StrValue = Status.MessageError})
             End If
         Finally
             CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "HIDELOADING"})
@@ -557,7 +560,9 @@ Public Class MigrateProjectsXtraUserControl
         Try
             Select Case e.Response.StepCustom
                 Case "ERROR"
+                    SplashDownload.Hide()
                     MessageBox.Show($"Error: {e.Response.StrValue}", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    EnableButtons(True)
                 Case "PROGRESS_DOWNLOAD"
                     Dim Response As ProcessStatus = TryCast(e.Response.Obj, ProcessStatus)
                     Dim Projects As DataRow() = dtAllProjects.Select($"PROJECTID = '{Response.ProjectId}'")
@@ -590,7 +595,7 @@ Public Class MigrateProjectsXtraUserControl
                     SplashDownload.SetDescription($"Descargando {e.Response.StrValue}: {e.Response.IntValue + 1}/{TotalProjects}")
                     SplashDownload.Show()
                 ' The download handler ignores HIDELOADING, and the splash closes on FINISHED
-                ' instead.
+                ' or ERROR instead.
                 Case "HIDELOADING"
                 Case "FINISHED"
                     SplashDownload.Hide()
@@ -635,7 +640,7 @@ Public Class MigrateProjectsXtraUserControl
                 row1("PROJECT_ID") = ProjectId
                 ' Groups count as duplicates when both name and description match. The check runs
                 ' first against the central data, then against groups already queued this run.
-                Dim Filter As String = $"GROUP_NAME = '{row1("GROUP_NAME")}' AND GROUP_DESCRIPTION = '{row1("GROUP_DESCRIPTION")}'"
+                Dim Filter As String = $"GROUP_NAME = '{row1("GROUP_NAME").ToString().Replace("'", "''")}' AND GROUP_DESCRIPTION = '{row1("GROUP_DESCRIPTION").ToString().Replace("'", "''")}'"
 
                 Dim RowsMinetra As DataRow() = dtGruposImported.Select(Filter)
                 If RowsMinetra.Length = 0 Then
@@ -678,7 +683,7 @@ Public Class MigrateProjectsXtraUserControl
     End Function
 
     Private Function ObtenerPuestos(ByVal ListPuestos As DataTable) As Boolean
-        Dim HayGrupoEnProyecto As Boolean
+        Dim HayPuestoEnProyecto As Boolean
         If ListPuestos IsNot Nothing AndAlso ListPuestos.Rows.Count > 0 Then
             AddControlColumns(ListPuestos)
             If ConfigPuesto Then
@@ -709,7 +714,7 @@ Public Class MigrateProjectsXtraUserControl
                                     rowC("PROJECT_NAME") = "DBMINETRA"
                                 End If
                                 dtConflictosPuestos.ImportRow(rowC)
-                                HayGrupoEnProyecto = True
+                                HayPuestoEnProyecto = True
                             End If
                         Next
                         dtConflictosPuestos.ImportRow(row1)
@@ -721,7 +726,7 @@ Public Class MigrateProjectsXtraUserControl
                 End If
             Next
         End If
-        Return HayGrupoEnProyecto
+        Return HayPuestoEnProyecto
     End Function
 
     Private Function ObtenerRelaciones(ByVal ListRelation As DataTable) As Boolean
@@ -785,7 +790,7 @@ Public Class MigrateProjectsXtraUserControl
                     End If
 
                     If RowsMinetra IsNot Nothing AndAlso RowsMinetra.Length > 0 Then '¿Ya existe
-                        Dim Email As String = RowsMinetra(0)("INICPW")
+                        Dim Initials As String = RowsMinetra(0)("INICPW")
                         ' A match with the same email is dropped, and the user is neither queued
                         ' nor marked as a conflict.
                         If RowsMinetra(0)("EMAIL") <> row1("EMAIL") Then
@@ -957,7 +962,7 @@ Public Class MigrateProjectsXtraUserControl
                                 Dim User As PROCNASA.Classes.CLS_USUARIO = PROCNASA.Classes.CLS_USUARIO.GetEntityObject(Row1)
                                 Dim FilterDbMinetra As String = $"USER_ID = '{Row1("ID")}' AND PROJECT_ID = '{Row1("PROJECT_ID")}'"
                                 Dim RowRUG As DataRow() = dtRelationGroupsUsers.Select(FilterDbMinetra)
-                                Dim FilterMinetra As String = $"GROUP_NAME = '{Row1("GROUP_NAME")}'"
+                                Dim FilterMinetra As String = $"GROUP_NAME = '{Row1("GROUP_NAME").ToString().Replace("'", "''")}'"
                                 Dim RowsMinetraGroups As DataRow() = dtGruposImported.Select(FilterMinetra)
                                 ' The group is resolved in this order. A central group with the
                                 ' same name comes first. Next comes a group queued this run whose
@@ -969,7 +974,7 @@ Public Class MigrateProjectsXtraUserControl
                                 Else
                                     Dim rowsNew As DataRow() = dtGruposToImport.Select(FilterMinetra)
                                     If rowsNew.Length > 0 Then
-                                        If rowsNew(0)("NewId") > 0 Then
+                                        If rowsNew(0)("NewId") IsNot DBNull.Value AndAlso rowsNew(0)("NewId") > 0 Then
                                             User.GroupId = rowsNew(0)("NewId")
                                         End If
                                     Else
@@ -987,7 +992,7 @@ Public Class MigrateProjectsXtraUserControl
                                 Else
                                     Dim rowsNewP As DataRow() = dtPuestosToImport.Select(FilterMinetraP)
                                     If rowsNewP.Length > 0 Then
-                                        If rowsNewP(0)("NewId") > 0 Then
+                                        If rowsNewP(0)("NewId") IsNot DBNull.Value AndAlso rowsNewP(0)("NewId") > 0 Then
                                             User.ClavePuesto = rowsNewP(0)("CVEPUESS").ToString
                                         End If
                                     Else
@@ -1003,15 +1008,15 @@ Public Class MigrateProjectsXtraUserControl
                                         ' A user whose initials already exist in the central
                                         ' database is not imported again. Its existing id is used,
                                         ' and project permissions are still written.
-                                        Dim CLS_USER As PROCNASA.Classes.CLS_USUARIO = CType(LORVAVEX.MINETRA.CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(User.Iniciales), PROCNASA.Classes.CLS_USUARIO)
-                                        If CLS_USER Is Nothing Then
+                                        Dim ExistingUser As PROCNASA.Classes.CLS_USUARIO = LORVAVEX.MINETRA.CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(User.Iniciales)
+                                        If ExistingUser Is Nothing Then
                                             ' RowRUG holds the user's group relation from the
                                             ' project. With no match, RowRUG(0) throws and the
                                             ' catch below records NewId = 0.
                                             IdUsuario = User.ImportToDbMinetra(RowRUG(0), License)
 
                                         Else
-                                            IdUsuario = CLS_USER.ID
+                                            IdUsuario = ExistingUser.ID
                                         End If
 
                                         If IdUsuario > 0 Then
@@ -1141,6 +1146,7 @@ Public Class MigrateProjectsXtraUserControl
                         Dim frm As New LORVAVEX.MINETRA.Corporate.Forms.xCCP240010 With {.DtGroups = dtGruposToImport, .DtProjects = dtProjectsToImport, .DtUsers = dtUsuariosToImport,
                                                                                   .DtPuestos = dtPuestosToImport, .DtProducts = dtProducts}
                         frm.ShowDialog()
+                        frm.Dispose()
                     End If
 
                     ' Set once an import run reaches FINISHED, whether or not the report is
@@ -1403,9 +1409,9 @@ Public Class MigrateProjectsXtraUserControl
     'Permitir visualizar los proyectos de las bades de datos exterior
     Public Sub SavePermisivoProyecto(ByVal User As PROCNASA.Classes.CLS_USUARIO)
         Try
-            Dim LicensePermisssonBal As New CLS_ProjectPermit_BAL
+            Dim ProjectPermitBal As New CLS_ProjectPermit_BAL
             If User IsNot Nothing Then
-                Dim ProjectPermissionsList As List(Of CLS_ProjectPermission_Info) = LicensePermisssonBal.GetProjectPermissions(User.Iniciales)
+                Dim ProjectPermissionsList As List(Of CLS_ProjectPermission_Info) = ProjectPermitBal.GetProjectPermissions(User.Iniciales)
                 Dim ActualUser As DataRow() = dtRelationProjectsUsers.Select($"INICPW = '{User.Iniciales}'")
 
                 If ActualUser IsNot Nothing AndAlso ActualUser.Length > 0 Then
@@ -1445,7 +1451,7 @@ Public Class MigrateProjectsXtraUserControl
                 End If
 
                 ' The whole list is saved once per user, even when nothing was added.
-                LicensePermisssonBal.SaveProjectPermissions(User.Iniciales, ProjectPermissionsList)
+                ProjectPermitBal.SaveProjectPermissions(User.Iniciales, ProjectPermissionsList)
             End If
 
         Catch ex As Exception

@@ -101,6 +101,7 @@ Public Class xCCP120010
 
     Private Sub AddBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles AddBarButtonItem.ItemClick
         Dim f As ABCP.Forms.xPWC170011
+        If Not bEnableEvents Then Exit Sub
         Try
             ' Guards against opening a second dialog while one is open or data is loading.
             If bEnableEvents Then
@@ -108,6 +109,7 @@ Public Class xCCP120010
 
                 f = New ABCP.Forms.xPWC170011
                 f.ShowDialog()
+                f.Dispose()
 
                 LoadGroups()
             End If
@@ -119,6 +121,7 @@ Public Class xCCP120010
     End Sub
 
     Private Sub EditBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles EditBarButtonItem.ItemClick
+        If Not bEnableEvents Then Exit Sub
         Try
             If bEnableEvents Then
                 bEnableEvents = False
@@ -153,6 +156,7 @@ Public Class xCCP120010
                     LoadGroups()
                 End If
 
+                f.Dispose()
                 f = Nothing
             End If
         Catch ex As Exception
@@ -191,15 +195,14 @@ Public Class xCCP120010
             End If
 
             If DataGridView.GetFocusedRow IsNot Nothing Then
-                Dim r = MessageBox.Show(String.Format("Confirma que desea eliminar el grupo {0}?", Group), "Eliminar grupo", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-                If r = DialogResult.Yes Then
+                If MessageBox.Show(String.Format("Confirma que desea eliminar el grupo {0}?", Group), "Eliminar grupo", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
                     ' The default group is recognised only by this exact name.
                     If Group <> "Grupo Default" Then
                         ' The group is fetched again by ID, and the grid reloads only if the
                         ' delete removed rows.
                         Dim confGroup = CLS_GROUP.GetGroupById_(CInt(DataGridView.GetFocusedRowCellValue(IDGridColumn)))
-                        If CType(confGroup, CLS_GROUP) IsNot Nothing Then
-                            Dim Deletedrows = BusinessLayer.CLS_Grupo_BAL.Delete(CType(confGroup, CLS_GROUP).ID)
+                        If confGroup IsNot Nothing Then
+                            Dim Deletedrows = BusinessLayer.CLS_Grupo_BAL.Delete(confGroup.ID)
                             If Deletedrows > 0 Then
                                 MessageBox.Show("Grupo eliminado correctamente.", "Informacion", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 LoadGroups()

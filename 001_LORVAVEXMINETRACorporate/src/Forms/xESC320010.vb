@@ -12,7 +12,7 @@ Public Class xESC320010
 
 #End Region
 
-    Private Sub ProxyWizardPage_PageCommit(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProxyWizardPage.PageValidating
+    Private Sub ProxyWizardPage_PageValidating(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProxyWizardPage.PageValidating
 
         ' The completion page cannot go back or forward until a save succeeds; only the successful
         ' path below re-enables Next.
@@ -140,9 +140,9 @@ Public Class xESC320010
             Dim sNewMailDestiny As String = InputBox("Correo destino", "Información")
             ' The recipient text is split on ";" into the list that is passed to the send call; a
             ' single address gives a one-item list.
-            Dim listMailDestiny As List(Of String) = sNewMailDestiny.Split(";"c).ToList()
+            Dim listMailDestiny As List(Of String) = sNewMailDestiny.Split(";"c).Select(Function(m) m.Trim()).ToList()
 
-            If CLS_Email.IsValidEmailAddress(sNewMailDestiny) Then
+            If listMailDestiny.TrueForAll(Function(m) CLS_Email.IsValidEmailAddress(m)) Then
                 Dim iRet As Integer
 
                 Dim strHostSender As String = ServerTextEdit.Text

@@ -117,7 +117,7 @@ Public Class CLS_Corporate_BAL
                             ' The Password* settings point at the database that holds users,
                             ' groups and puestos. The Ebook* settings point at the one that holds
                             ' the satellite products.
-                            Dim licenseConnectionString As String = SqlHelper.BuildSQLConnectionString(pInfo.PasswordServer, pInfo.PasswordUser, pInfo.PasswordPassword, pInfo.PasswordDatabase)
+                            Dim passwordConnectionString As String = SqlHelper.BuildSQLConnectionString(pInfo.PasswordServer, pInfo.PasswordUser, pInfo.PasswordPassword, pInfo.PasswordDatabase)
                             Dim bookConnectionString As String = SqlHelper.BuildSQLConnectionString(pInfo.EbookServer, pInfo.EbookUser, pInfo.EbookPassword, pInfo.EbookDatabase)
 
                             ' Both servers are checked before any read, so an unreachable host or
@@ -128,21 +128,21 @@ Public Class CLS_Corporate_BAL
 
                             PostProgress(msgPrc, "Cargando usuarios", valorProgreso)
                             'GET USUARIOS
-                            Dim dtUser As DataTable = CLS_USUARIO.GetAllUsuario_(licenseConnectionString)
+                            Dim dtUser As DataTable = CLS_USUARIO.GetAllUsuario_(passwordConnectionString)
 
                             'POST USUARIOS
                             Dim UsersMigrate As Boolean = PostData("Usuarios", ProjectInfo, dtUser, dtUsers, ProyectoMigrado)
 
                             PostProgress(msgPrc, "Cargando grupos", valorProgreso)
                             'GET GRUPOS
-                            Dim dtGroup As DataTable = CLS_GROUP.GetAllGroups(licenseConnectionString)
+                            Dim dtGroup As DataTable = CLS_GROUP.GetAllGroups(passwordConnectionString)
 
                             'POST GRUPOS
                             Dim GroupsMigrate As Boolean = PostData("Grupos", ProjectInfo, dtGroup, dtGroups, ProyectoMigrado)
 
                             PostProgress(msgPrc, "Cargando puestos", valorProgreso)
                             'GET PUESTOS
-                            Dim dtPuesto As DataTable = CLS_PUESTO.GetAllPuestos(licenseConnectionString)
+                            Dim dtPuesto As DataTable = CLS_PUESTO.GetAllPuestos(passwordConnectionString)
 
                             'POST PUESTOS
                             Dim PuestosMigrate As Boolean = PostData("Puestos", ProjectInfo, dtPuesto, dtPuestos, ProyectoMigrado)
@@ -237,7 +237,7 @@ Public Class CLS_Corporate_BAL
                     ' Users are joined to permissions by INICPW = INICIALES. A user with two
                     ' permission rows is imported twice, once per PROJECTKEY. ImportRow copies the
                     ' key value set just before it.
-                    Dim rowUsers() As DataRow = dtUsuarios.Select($"INICPW = '{row("INICIALES")}'")
+                    Dim rowUsers() As DataRow = dtUsuarios.Select($"INICPW = '{row("INICIALES").ToString().Replace("'", "''")}'")
 
                     If Not rowUsers Is Nothing AndAlso rowUsers.Length > 0 Then
                         For Each rowUser As DataRow In rowUsers
@@ -371,7 +371,7 @@ Public Class CLS_Corporate_BAL
                         ' Each user takes the description of the first puesto with the same
                         ' CVEPUESS. Users with no match keep a Null DESPUESS. An empty puestos
                         ' table skips the lookup entirely.
-                        Dim rowPuestos() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUsuario("CVEPUESS").ToString()}'")
+                        Dim rowPuestos() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUsuario("CVEPUESS").ToString().Replace("'", "''")}'")
 
                         If Not rowPuestos Is Nothing AndAlso rowPuestos.Length > 0 Then
                             rowUsuario("DESPUESS") = rowPuestos(0)("DESPUESS").ToString()
@@ -425,7 +425,7 @@ Public Class CLS_Corporate_BAL
                 If dtPuestos.Rows.Count > 0 Then
                     For Each rowUser As DataRow In dtUsers.Rows
                         ' Same lookup as in GetUsuarios, but written to PUESTO.
-                        Dim rowPuesto() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUser("CVEPUESS").ToString()}'")
+                        Dim rowPuesto() As DataRow = dtPuestos.Select($"CVEPUESS = '{rowUser("CVEPUESS").ToString().Replace("'", "''")}'")
 
                         If Not rowPuesto Is Nothing AndAlso rowPuesto.Length > 0 Then
                             rowUser("PUESTO") = rowPuesto(0)("DESPUESS").ToString()
@@ -491,12 +491,12 @@ Public Class CLS_Corporate_BAL
         ' Relations are added only after all five tables are in the DataSet. With constraints
         ' created by default, ProjectId must be unique in Proyectos, and every non-null child
         ' ProjectId must exist there.
-        Dim rel0 As DataColumn = dtProyectos.Columns("ProjectId")
+        Dim projectIdColumn As DataColumn = dtProyectos.Columns("ProjectId")
 
-        dsProjects.Relations.Add("Usuarios", rel0, dtUsuarios.Columns("ProjectId"))
-        dsProjects.Relations.Add("Grupos", rel0, dtGrupos.Columns("ProjectId"))
-        dsProjects.Relations.Add("Puestos", rel0, dtPuestos.Columns("ProjectId"))
-        dsProjects.Relations.Add("Productos", rel0, dtProductos.Columns("ProjectId"))
+        dsProjects.Relations.Add("Usuarios", projectIdColumn, dtUsuarios.Columns("ProjectId"))
+        dsProjects.Relations.Add("Grupos", projectIdColumn, dtGrupos.Columns("ProjectId"))
+        dsProjects.Relations.Add("Puestos", projectIdColumn, dtPuestos.Columns("ProjectId"))
+        dsProjects.Relations.Add("Productos", projectIdColumn, dtProductos.Columns("ProjectId"))
 
         ' The dbc tables come from fresh calls, so they are separate instances from the renamed
         ' copies above. They are added without relations.
@@ -707,13 +707,13 @@ Public Class CLS_Corporate_BAL
                     Select Case TableName
                         Case "Proyectos"
                         Case "Productos"
-                            filter = $"ProjectId = {row("ProjectId").ToString()} AND PROGRAMCODE = '{row("PROGRAMCODE").ToString()}'"
+                            filter = $"ProjectId = {row("ProjectId").ToString()} AND PROGRAMCODE = '{row("PROGRAMCODE").ToString().Replace("'", "''")}'"
                         Case "Usuarios"
-                            filter = $"LOGIN = '{row("LOGIN").ToString()}'"
+                            filter = $"LOGIN = '{row("LOGIN").ToString().Replace("'", "''")}'"
                         Case "Grupos"
-                            filter = $"GROUP_NAME = '{row("GROUP_NAME").ToString()}'"
+                            filter = $"GROUP_NAME = '{row("GROUP_NAME").ToString().Replace("'", "''")}'"
                         Case "Puestos"
-                            filter = $"CVEPUESS = '{row("CVEPUESS").ToString()}'"
+                            filter = $"CVEPUESS = '{row("CVEPUESS").ToString().Replace("'", "''")}'"
                     End Select
 
                     If Not filter Is Nothing Then
@@ -769,8 +769,7 @@ Public Class CLS_Corporate_BAL
     Private Function AddressIsValid(ByVal IpString As String) As Boolean
         Try
             Dim ip As Net.IPAddress = Nothing
-            Dim IsValid As Boolean = Net.IPAddress.TryParse(IpString, ip)
-            Return IsValid
+            Return Net.IPAddress.TryParse(IpString, ip)
         Catch ex As Exception
             Return False
         End Try
@@ -806,11 +805,11 @@ Public Class CLS_Corporate_BAL
                 sBuilder.AppendFormat(";Connection Timeout={0}", Timeout)
             End If
 
-            If String.IsNullOrWhiteSpace(sBuilder.ToString()) Then
+            If String.IsNullOrWhiteSpace(ConnectionString) Then
                 Throw New Exception("No se recibió la cadena conexión.")
             End If
 
-            Using Connection As New SqlConnection(ConnectionString)
+            Using Connection As New SqlConnection(sBuilder.ToString())
                 Connection.Open()
                 Connection.Close()
             End Using
@@ -836,7 +835,7 @@ Public Class CLS_Corporate_BAL
         Dim MasterConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, "master")
         CheckDataBase(MasterConnectionString, 10)
 
-        Dim licenseConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, DataBase)
+        Dim databaseConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, DataBase)
 
         Dim sqlExist As String = "select 1 as [Exists] from sys.databases where name = @name"
         Dim Exists As Object
@@ -858,7 +857,7 @@ Public Class CLS_Corporate_BAL
 
         ' This final open proves the user can actually reach the target database, not just the
         ' server.
-        CheckDataBase(licenseConnectionString, 10)
+        CheckDataBase(databaseConnectionString, 10)
     End Sub
 
 #End Region

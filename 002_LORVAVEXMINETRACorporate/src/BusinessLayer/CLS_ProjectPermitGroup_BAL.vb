@@ -35,6 +35,7 @@ Public Class CLS_ProjectPermitGroup_BAL
 
             Dim ProjectPermitBal As New CLS_ProjectPermit_BAL
             Dim GlobalsBal As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
+            Dim AllReplicated As Boolean = True
             ' [GLOBAL].CONFIG is shared state. It is set to this project once, before any user is
             ' copied, and keeps that value after return.
             [GLOBAL].CONFIG = GlobalsBal.GetConnectionStringsObject(Project)
@@ -46,22 +47,24 @@ Public Class CLS_ProjectPermitGroup_BAL
                         ' Level 99 is used when the user has no stored permissions, or none for
                         ' this project's key.
                         Dim Permission = ListPermissions.Find(Function(x) x.ProjectKey = Project.ProjectKey)
-                        CType(User, CLS_ELEMENTO).Nivel = If(Permission Is Nothing, 99, Permission.Nivel)
+                        User.Nivel = If(Permission Is Nothing, 99, Permission.Nivel)
                     Else
-                        CType(User, CLS_ELEMENTO).Nivel = 99
+                        User.Nivel = 99
                     End If
                     Dim PassConectionString = SqlHelper.BuildSQLConnectionString(Project.PasswordServer,
                                                                         Project.PasswordUser,
                                                                         Project.PasswordPassword,
                                                                         Project.PasswordDatabase)
                     ' Any exception is rethrown with the method name prefixed to its message.
-                    ' Otherwise the method returns True.
-                    CLS_ProjectPermit_BAL.ReplicateUser(User, PassConectionString)
+                    ' A user that ReplicateUser could not copy makes the method return False.
+                    If Not CLS_ProjectPermit_BAL.ReplicateUser(User, PassConectionString) Then
+                        AllReplicated = False
+                    End If
                 Next
             End If
 
 
-            Return True
+            Return AllReplicated
         Catch ex As Exception
             Throw New Exception($"ReplicateUsersByGroup: {ex.Message}")
         End Try

@@ -136,9 +136,7 @@ Public Class CLS_ProjectPermit_BAL
     End Function
 
     Public Shared Function DeletePermissions(Initials$) As Boolean
-        Dim Result As Boolean = False
-        Result = (CLS_ProjectPermit_DAL.DeletePermissions(Initials))
-        Return Result
+        Return (CLS_ProjectPermit_DAL.DeletePermissions(Initials))
     End Function
 
     ''' <summary>
@@ -172,7 +170,7 @@ Public Class CLS_ProjectPermit_BAL
                                                                            Project.PasswordPassword,
                                                                            Project.PasswordDatabase)
             ' False when no user with these initials is found.
-            Dim NewUser As CLS_USUARIO = CType(CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Initials), CLS_USUARIO)
+            Dim NewUser As CLS_USUARIO = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Initials)
             If Not NewUser Is Nothing Then
                 Return ReplicateUser(NewUser, PassConnectionString)
             End If
@@ -213,16 +211,17 @@ Public Class CLS_ProjectPermit_BAL
                 For Each Permit In ProjectsDestination
 
                     ' Each project has its own Try, so one failure does not stop the rest.
-                    ' Replicated is True whenever the branch finishes without throwing.
+                    ' Replicated is True only when the branch finishes and its step reports success.
                     Try
+                        Dim StepOk As Boolean = True
                         If Permit.Permit Then
-                            ReplicateUser(User.Iniciales, Permit.ProjectKey)
+                            StepOk = ReplicateUser(User.Iniciales, Permit.ProjectKey)
                         Else
                             If Not UserHasPermition(User.Iniciales, Permit.ProjectKey) Then
-                                DeleteUserInProject(User.Iniciales, Permit.ProjectKey)
+                                StepOk = (DeleteUserInProject(User.Iniciales, Permit.ProjectKey) <> 0)
                             End If
                         End If
-                        Permit.Replicated = True
+                        Permit.Replicated = StepOk
                     Catch ex As Exception
                         Permit.Replicated = False
                     Finally

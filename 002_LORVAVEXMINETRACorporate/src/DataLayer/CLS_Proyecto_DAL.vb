@@ -4,6 +4,7 @@ Imports System
 Imports System.Collections.Generic
 Imports System.Data
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports System.Text
 Imports System.Windows.Forms
 
@@ -63,10 +64,11 @@ Namespace DataLayer
             ' In VB a Nothing string compares equal to "", so both empty and Nothing user names
             ' select integrated Windows security.
             If Not UserName = "" Then
-                SQLCnMaster.ConnectionString = String.Format("server={0};uid={1};pwd={2};database=master",
-                                                             Server, UserName, Password)
-                SQLCnDatabase.ConnectionString = String.Format("server={0};uid={1};pwd={2};database={3}",
-                                                               Server, UserName, Password, Database)
+                Dim Builder As New SqlConnectionStringBuilder With {.DataSource = If(Server, ""), .UserID = UserName,
+                                                                    .Password = If(Password, ""), .InitialCatalog = "master"}
+                SQLCnMaster.ConnectionString = Builder.ConnectionString
+                Builder.InitialCatalog = If(Database, "")
+                SQLCnDatabase.ConnectionString = Builder.ConnectionString
             Else
                 SQLCnMaster.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog=master; Server={0}", Server)
                 SQLCnDatabase.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog={0}; Server={1}",
@@ -92,8 +94,7 @@ Namespace DataLayer
 
                 'Set test database
                 If Not UserName = "" Then
-                    SqlCnDatabaseTest.ConnectionString = String.Format("server={0};uid={1};pwd={2};database={3}",
-                                                                       Server, UserName, Password, Database)
+                    SqlCnDatabaseTest.ConnectionString = SQLCnDatabase.ConnectionString
                 Else
                     SqlCnDatabaseTest.ConnectionString =
                         String.Format(
@@ -265,7 +266,7 @@ Namespace DataLayer
 
                 Sql.Append("UPDATE dbPROJECTS SET ")
                 Sql.AppendFormat("EXE_VERSION = '{0}' ", SqlValue(Version))
-                Sql.AppendFormat("WHERE PROJECTID = {0}", ProjectId)
+                Sql.AppendFormat("WHERE PROJECTID = {0}; SELECT @@ROWCOUNT;", ProjectId)
 
                 Return CInt(SqlHelper.ExecuteScalar(Sql.ToString, CONFIG_CORP.DbMinetraConnectionString))
             Catch ex As Exception
@@ -293,24 +294,24 @@ Namespace DataLayer
             Try
                 Dim Result As New List(Of CLS_ProjectInfo)
                 Dim Sql As New StringBuilder
-                Dim DatatProjects As DataTable
+                Dim dtProjects As DataTable
 
                 ' The column name is a fixed literal; only the serial key is user data, and it is
                 ' escaped.
                 Sql.AppendFormat("SELECT * FROM dbPROJECTS WHERE {0} = '{1}'",
                                  "LICENSESERIAL", SqlValue(SerialKey))
 
-                DatatProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                dtProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
 
-                If DatatProjects IsNot Nothing AndAlso DatatProjects.Rows.Count > 0 Then
-                    For Each Row As DataRow In DatatProjects.Rows
+                If dtProjects IsNot Nothing AndAlso dtProjects.Rows.Count > 0 Then
+                    For Each Row As DataRow In dtProjects.Rows
                         Result.Add(GetEntityObjectDecrypt(Row))
                     Next
                 End If
 
                 Return Result
             Catch ex As Exception
-                Throw New Exception(Format("GetProjects: {0}", ex.Message))
+                Throw New Exception(String.Format("GetProjects: {0}", ex.Message))
             End Try
         End Function
 
@@ -322,18 +323,18 @@ Namespace DataLayer
         Public Function GetProjectsTable(ByVal SerialKey As String) As DataTable
             Try
                 Dim Sql As New StringBuilder
-                Dim DatatProjects As DataTable
+                Dim dtProjects As DataTable
 
                 Sql.AppendFormat("SELECT * FROM dbPROJECTS WHERE {0} = '{1}'",
                                  "LICENSESERIAL", SqlValue(SerialKey))
 
-                DatatProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                dtProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
 
-                If DatatProjects IsNot Nothing Then
-                    If DatatProjects.Columns.Contains("CVE_ENC") Then
-                        DatatProjects.PrimaryKey = {DatatProjects.Columns("CVE_ENC")}
+                If dtProjects IsNot Nothing Then
+                    If dtProjects.Columns.Contains("CVE_ENC") Then
+                        dtProjects.PrimaryKey = {dtProjects.Columns("CVE_ENC")}
                     End If
-                    Return DatatProjects
+                    Return dtProjects
                 End If
 
                 Return Nothing
@@ -352,14 +353,14 @@ Namespace DataLayer
             Try
                 Dim Result As New List(Of CLS_ProjectInfo)
                 Dim Sql As New StringBuilder
-                Dim DatatProjects As DataTable
+                Dim dtProjects As DataTable
 
                 Sql.AppendFormat("SELECT * FROM dbPROJECTS")
 
-                DatatProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                dtProjects = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
 
-                If DatatProjects IsNot Nothing AndAlso DatatProjects.Rows.Count > 0 Then
-                    For Each Row As DataRow In DatatProjects.Rows
+                If dtProjects IsNot Nothing AndAlso dtProjects.Rows.Count > 0 Then
+                    For Each Row As DataRow In dtProjects.Rows
                         Result.Add(GetEntityObjectDecrypt(Row))
                     Next
                 End If
@@ -491,7 +492,7 @@ Namespace DataLayer
                 ' CONSECUTIVO here is one more than the highest CVE_ENC in the whole table, across
                 ' all licences. A highest key of 41 gives 42. An empty table gives NULL, so the
                 ' value becomes 1.
-                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + CInt(1)
+                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + 1
 
                 Sql.Clear()
 
@@ -509,9 +510,9 @@ Namespace DataLayer
 
                 With ProjectInfo
                     Sql.Append("(")
-                    ' This is a month-first text literal; the server reads it under the session's
-                    ' date format setting.
-                    Sql.AppendFormat("'{0}',", Format(.CreationDate, "MM/dd/yyyy HH:mm:ss"))
+                    ' This is an ISO 8601 text literal; the server reads it the same way under any
+                    ' session date format setting.
+                    Sql.AppendFormat("'{0}',", .CreationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture))
 
                     Sql.AppendFormat("{0},", .Id.ToString)
                     Sql.AppendFormat("'{0}',", SqlValue(.ProjectKey))
@@ -575,7 +576,7 @@ Namespace DataLayer
                 ' CONSECUTIVO is counted per licence: one more than the highest CVE_ENC among rows
                 ' with this serial. If that highest key is 57, the new row gets 58. The first
                 ' project of a licence gets 1, because MAX over no rows is NULL.
-                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + CInt(1)
+                Dim Consecutive = CInt(If(IsDBNull(res), 0, res)) + 1
 
                 Sql.Clear()
 
@@ -599,7 +600,7 @@ Namespace DataLayer
                     ' DateTime.MinValue (year 1) would fail. Any date before 1900-01-01 is
                     ' replaced by the server clock through GETDATE().
                     If .CreationDate >= DateNull Then
-                        Sql.AppendFormat("'{0}',", Format(.CreationDate, "MM/dd/yyyy HH:mm:ss"))
+                        Sql.AppendFormat("'{0}',", .CreationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture))
                     Else
                         Sql.Append("GETDATE(),")
                     End If
@@ -644,9 +645,7 @@ Namespace DataLayer
 
                 End With
 
-                Dim _Return As Integer
-                _Return = CInt(SqlHelper.ExecuteScalar(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString))
-                Return _Return
+                Return CInt(SqlHelper.ExecuteScalar(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString))
             Catch ex As Exception
                 Throw New Exception(String.Format("Insert: {0}", ex.Message))
             End Try
@@ -716,9 +715,9 @@ Namespace DataLayer
         ''' </summary>
         Public Shared Function VerifyConnection(ByVal Servidor As String, ByVal Usuario As String, ByVal Password As String, ByVal Database As String) As Boolean
             Try
-                Dim C1 As String = SqlHelper.BuildSQLConnectionString(Servidor, Usuario, Password, "master")
-                If SqlHelper.VerifyDatabaseConnection(C1) Then
-                    If ExistDatabase(Database, C1) Then
+                Dim masterConnectionString As String = SqlHelper.BuildSQLConnectionString(Servidor, Usuario, Password, "master")
+                If SqlHelper.VerifyDatabaseConnection(masterConnectionString) Then
+                    If ExistDatabase(Database, masterConnectionString) Then
                         Return SqlHelper.VerifyDatabaseConnection(Servidor, Usuario, Password, Database)
                     Else
                         Return False
@@ -756,7 +755,7 @@ Namespace DataLayer
             Try
 
                 Dim Sql As String = String.Format("SELECT TOP 1 * FROM dbPROJECTS WHERE PROJECTKEY = '{0}'", SqlValue(Clave))
-                Dim Datatable As DataTable = SqlHelper.ExecuteDatatable(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString)
+                Dim Datatable As DataTable = SqlHelper.ExecuteDatatable(Sql, CONFIG_CORP.DbMinetraConnectionString)
 
                 If Datatable IsNot Nothing AndAlso Datatable.Rows.Count > 0 Then
                     Return GetEntityObjectDecrypt(Datatable.Rows(0))
@@ -776,12 +775,12 @@ Namespace DataLayer
         ''' </summary>
         Public Shared Sub CheckDataBase(IsNew As Boolean, Server As String, User As String, Password As String, DataBase As String)
 
-            Dim CS As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, "master")
-            If SqlHelper.VerifyDatabaseConnection(CS) Then
+            Dim masterConnectionString As String = SqlHelper.BuildSQLConnectionString(Server, User, Password, "master")
+            If SqlHelper.VerifyDatabaseConnection(masterConnectionString) Then
                 Dim IsExistDatabase As Boolean = False
                 If IsNew Then
                     Try
-                        IsExistDatabase = CLS_Proyecto_DAL.ExistDatabase(DataBase, CS)
+                        IsExistDatabase = CLS_Proyecto_DAL.ExistDatabase(DataBase, masterConnectionString)
                     Catch
                         IsExistDatabase = False
                     End Try
@@ -790,7 +789,7 @@ Namespace DataLayer
                     End If
                 Else
                     Try
-                        If CLS_Proyecto_DAL.ExistDatabase(DataBase, CS) Then
+                        If CLS_Proyecto_DAL.ExistDatabase(DataBase, masterConnectionString) Then
                             If Not SqlHelper.VerifyDatabaseConnection(Server, User, Password, DataBase) Then
                                 ' The empty message only jumps to the Catch below, which replaces
                                 ' it with the user-facing text.

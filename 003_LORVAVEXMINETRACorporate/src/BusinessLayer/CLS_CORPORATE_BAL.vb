@@ -195,7 +195,7 @@ Public Class CLS_Corporate_BAL
             If Not IsNothing(PermisosPorProyectos) AndAlso Not IsNothing(dbcUsuarios) Then
                 For Each drPermiso As DataRow In PermisosPorProyectos.Rows
                     ' Users are matched by initials, INICPW against INICIALES.
-                    Dim drUsuarios = dbcUsuarios.Select($"INICPW = '{drPermiso("INICIALES")}'")
+                    Dim drUsuarios = dbcUsuarios.Select($"INICPW = '{Replace(drPermiso("INICIALES").ToString(), "'", "''")}'")
                     If Not IsNothing(drUsuarios) AndAlso drUsuarios.Length > 0 Then
                         For Each drUSuario As DataRow In drUsuarios
                             ' The key is written on the shared source row just before ImportRow
@@ -300,7 +300,7 @@ Public Class CLS_Corporate_BAL
             ' matching position supplies the description.
             If dbcPuestos IsNot Nothing AndAlso dbcPuestos.Rows.Count > 0 Then
                 For Each Renglon As DataRow In dbcUsuarios.Rows
-                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Renglon("CVEPUESS").ToString()}'")
+                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Replace(Renglon("CVEPUESS").ToString(), "'", "''")}'")
                     If drPuestos IsNot Nothing AndAlso drPuestos.Length > 0 Then Renglon("DESPUESS") = drPuestos(0)("DESPUESS").ToString()
                 Next
             End If
@@ -341,7 +341,7 @@ Public Class CLS_Corporate_BAL
             Dim dbcPuestos = CLS_PUESTO.GetAllPuestos([GLOBAL].CONFIG_CORP.DbMinetraConnectionString)
             If dbcPuestos IsNot Nothing AndAlso dbcPuestos.Rows.Count > 0 Then
                 For Each Renglon As DataRow In dbcUsuarios.Rows
-                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Renglon("CVEPUESS").ToString()}'")
+                    Dim drPuestos = dbcPuestos.Select($"CVEPUESS = '{Replace(Renglon("CVEPUESS").ToString(), "'", "''")}'")
                     If drPuestos IsNot Nothing AndAlso drPuestos.Length > 0 Then Renglon("PUESTO") = drPuestos(0)("DESPUESS").ToString()
                 Next
             End If
@@ -590,13 +590,13 @@ Public Class CLS_Corporate_BAL
                         ' Products must match on both project and program code. Users, groups and
                         ' positions match on one key across the whole central table, whatever
                         ' project the central row belongs to.
-                        whereDB = $"ProjectId = {dr("ProjectId").ToString()} AND PROGRAMCODE = '{dr("PROGRAMCODE").ToString()}'"
+                        whereDB = $"ProjectId = {dr("ProjectId").ToString()} AND PROGRAMCODE = '{Replace(dr("PROGRAMCODE").ToString(), "'", "''")}'"
                     Case "Usuarios"
-                        whereDB = $"LOGIN = '{dr("LOGIN").ToString()}'"
+                        whereDB = $"LOGIN = '{Replace(dr("LOGIN").ToString(), "'", "''")}'"
                     Case "Grupos"
-                        whereDB = $"GROUP_NAME = '{dr("GROUP_NAME").ToString()}'"
+                        whereDB = $"GROUP_NAME = '{Replace(dr("GROUP_NAME").ToString(), "'", "''")}'"
                     Case "Puestos"
-                        whereDB = $"CVEPUESS = '{dr("CVEPUESS").ToString()}'"
+                        whereDB = $"CVEPUESS = '{Replace(dr("CVEPUESS").ToString(), "'", "''")}'"
                 End Select
                 If whereDB IsNot Nothing Then
                     Dim drsDB = dbcDataSource.Select(whereDB)
@@ -682,10 +682,10 @@ Public Class CLS_Corporate_BAL
             Dim strCn As New StringBuilder
             strCn.Append(ConnectionString)
             If Timeout > 0 Then strCn.AppendFormat(";Connection Timeout={0}", Timeout)
-            If String.IsNullOrWhiteSpace(strCn.ToString()) Then Throw New Exception("No se recibió la cadena conexión.")
+            If String.IsNullOrWhiteSpace(ConnectionString) Then Throw New Exception("No se recibió la cadena conexión.")
             ' Opening and closing only proves the connection works. Any failure is rethrown with
             ' the "CheckDataBase:" prefix.
-            Using cn As New SqlClient.SqlConnection(ConnectionString)
+            Using cn As New SqlClient.SqlConnection(strCn.ToString())
                 cn.Open()
                 cn.Close()
             End Using

@@ -82,7 +82,7 @@ Public Class xPWC300010
                     If Not String.IsNullOrWhiteSpace(Iniciales) Then
                         InicialesButtonEdit.Text = Iniciales
 
-                        UserSelected = CType(CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Iniciales), PROCNASA.Classes.CLS_USUARIO)
+                        UserSelected = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Iniciales)
                         If UserSelected IsNot Nothing Then
                             ' A super user has every project marked. Any other user gets the marks
                             ' stored for their initials.
@@ -132,9 +132,9 @@ Public Class xPWC300010
                 ' SincronizeAndCreateProjectFile returns True or throws. After it the grid holds
                 ' fresh rows, so the marks are loaded again.
                 If SincronizeAndCreateProjectFile() Then
-                    If UserSelected.IsSuperUser Then
+                    If UserSelected IsNot Nothing AndAlso UserSelected.IsSuperUser Then
                         MarkAllProjects()
-                    Else
+                    ElseIf UserSelected IsNot Nothing Then
                         LoadPermissions(Iniciales)
                     End If
                     MessageBox.Show("Sincronización realizada correctamente.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -173,6 +173,11 @@ Public Class xPWC300010
                 ProjectsGridView.ApplyFindFilter("")
                 ProjectsGridView.ClearColumnsFilter()
                 ProjectsGridControl.Focus()
+
+                If UserSelected Is Nothing Then
+                    MessageBox.Show("No se encontró un usuario para las iniciales.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
 
                 Dim UserPuesto As PROCNASA.Classes.CLS_PUESTO = PROCNASA.Classes.CLS_PUESTO.GetPuestoByClave_(UserSelected.ClavePuesto)
                 Dim UserGroup As PROCNASA.Classes.CLS_GROUP = PROCNASA.Classes.CLS_GROUP.GetGroupByCode_(UserSelected.GroupCode)
@@ -307,10 +312,9 @@ Public Class xPWC300010
             Dim SelectedRowHandles As Integer() = ProjectsGridView.GetSelectedRows()
 
             If SelectedRowHandles.Length > 0 Then
-                ' The loop index is used both as the DataTable row and as the grid row handle.
-                ' These line up only while no filter, sort or grouping reorders the view.
+                ' Each table row's own Select value is read, so a find filter doesn't matter.
                 For i As Integer = 0 To ListProjects.Rows.Count - 1
-                    Dim isMarked As Boolean = CheckMarkSelection.IsRowSelected(i)
+                    Dim isMarked As Boolean = CBool(ListProjects.Rows(i)("Select"))
                     If Not isMarked Then
                         ListProjects.Rows(i)(NivelGridColumn.FieldName) = False
                     End If
@@ -331,7 +335,7 @@ Public Class xPWC300010
     ''' Dispara el evento que bloquea o desboqueas las celdas en el grid de acuerdo al valor del
     ''' grid
     ''' </summary>
-    Private Sub ProjectsGridView_ShownEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShownEditor
+    Private Sub ProjectsGridView_ShowingEditor(sender As Object, e As EventArgs) Handles ProjectsGridView.ShowingEditor
 
         Try
 
@@ -343,7 +347,7 @@ Public Class xPWC300010
             End If
 
         Catch ex As Exception
-            MessageBox.Show(String.Format("ProjectsGridView_ShownEditor: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(String.Format("ProjectsGridView_ShowingEditor: {0}", ex.Message), "Información", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
     End Sub
@@ -362,7 +366,7 @@ Public Class xPWC300010
                     For i As Integer = 0 To ListProjects.Rows.Count - 1
                         ' Selected rows become administrators, and the admin mark on every
                         ' unselected row is cleared.
-                        ListProjects.Rows(i)(NivelGridColumn.FieldName) = CheckMarkSelection.IsRowSelected(i)
+                        ListProjects.Rows(i)(NivelGridColumn.FieldName) = CBool(ListProjects.Rows(i)("Select"))
                     Next
 
                 End If
@@ -423,7 +427,7 @@ Public Class xPWC300010
                     For Each RowIndex As Integer In iSelectedRows
                         ' Every handle here is selected, so Not IsRowSelected yields False and the
                         ' admin mark is cleared on the selected rows.
-                        ListProjects.Rows(RowIndex)(NivelGridColumn.FieldName) = Not CheckMarkSelection.IsRowSelected(RowIndex)
+                        ListProjects.Rows(ProjectsGridView.GetDataSourceRowIndex(RowIndex))(NivelGridColumn.FieldName) = Not CheckMarkSelection.IsRowSelected(RowIndex)
                     Next
 
                 End If
@@ -492,16 +496,16 @@ Public Class xPWC300010
 
         If ListProjects IsNot Nothing AndAlso ListProjects.Rows.Count > 0 AndAlso PermissionCollection IsNot Nothing AndAlso PermissionCollection.Count > 0 Then
 
-            For Each row As CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info In PermissionCollection
+            For Each permission As CoreFoundation.CORP.EntityObjects.CLS_ProjectPermission_Info In PermissionCollection
                 ' Only the first row with a matching ProjectKey is updated. Stored permissions for
                 ' keys missing from the current list are ignored.
-                Dim dt() As DataRow = ListProjects.Select(String.Format("ProjectKey = '{0}'", row.ProjectKey))
-                If dt IsNot Nothing AndAlso dt.Length > 0 Then
+                Dim matches() As DataRow = ListProjects.Select(String.Format("ProjectKey = '{0}'", permission.ProjectKey))
+                If matches IsNot Nothing AndAlso matches.Length > 0 Then
                     ' Select is the view's CheckBoxSelectorField, so writing it checks the row in
                     ' the grid.
-                    dt(0)("Select") = CBool(row.Permit)
-                    dt(0)("Nivel") = CBool(row.Nivel = 1)
-                    dt(0)("Replicated") = CBool(row.Replicated)
+                    matches(0)("Select") = permission.Permit
+                    matches(0)("Nivel") = (permission.Nivel = 1)
+                    matches(0)("Replicated") = permission.Replicated
                 End If
             Next
         End If
@@ -546,7 +550,7 @@ Public Class xPWC300010
             tbl.Columns.Add("Replicated", GetType(Boolean))
 
 
-            If Projects Is Nothing AndAlso Projects.Count <= 0 Then
+            If Projects Is Nothing Then
                 Throw New Exception("No hay proyectos para cargar")
             End If
 

@@ -19,7 +19,7 @@ Namespace ABCP.Forms
         Dim dtAllGroups As DataTable = CLS_GROUP.GetAllGroups_()
         Dim EstuderGeneralConfig As CoreFoundation.Estuder.EntityObjects.CLS_EstuderConfigurationInfo
 
-        Private Sub xPWC100011_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Private Sub UserConfigForm_Load(sender As Object, e As EventArgs) Handles Me.Load
             If bStart Then
                 bStart = False
                 If bEnableEvents Then
@@ -54,7 +54,7 @@ Namespace ABCP.Forms
 
                         dtGroups.Merge(dtAllGroups.Copy())
 
-                        If dtPuestos IsNot Nothing Then
+                        If dtGroups IsNot Nothing Then
                             dtGroups.DefaultView.Sort = "GROUP_DESCRIPTION"
                             cmbGroup.DataSource = dtGroups
                             cmbGroup.DisplayMember = "GROUP_DESCRIPTION"
@@ -89,7 +89,7 @@ Namespace ABCP.Forms
             End If
         End Sub
 
-        Private Sub xPWC100011_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        Private Sub UserConfigForm_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
             If e.KeyCode = Keys.Enter Then
                 Me.ProcessTabKey(True)
             End If
@@ -165,9 +165,11 @@ Namespace ABCP.Forms
                                 Else
                                     mUSUARIO.InicialesJefe = userLeader.Iniciales
                                 End If
+                            Else
+                                mUSUARIO.InicialesJefe = String.Empty
                             End If
                             r = BusinessLayer.CLS_Usuario_BAL.Update(mUSUARIO)
-                            mUSER.ID = mUSUARIO.ID
+                            If r > 0 Then mUSER.ID = mUSUARIO.ID Else mUSER.ID = 0
                         Else
                             'SE VALIDA SI NO EXCEDE LAS LICENCIAS
                             If Not canCreateUser(nMaxUsers) Then
@@ -398,6 +400,7 @@ Namespace ABCP.Forms
                                 Dim form As New xESC120011
                                 form.suggestedUser = InicialesTextEdit.Text.Trim
                                 form.ShowDialog()
+                                form.Dispose()
                             Else
                                 Throw New Exception(String.Format("Antes de continuar debe guardar la configuración del usuario."))
                             End If
@@ -443,7 +446,7 @@ Namespace ABCP.Forms
             form.Dispose()
         End Sub
 
-        Private Sub btnShowPerm_Click(sender As Object, e As EventArgs) Handles PermitionResumeBarButtonItem.ItemClick
+        Private Sub PermitionResumeBarButtonItem_ItemClick(sender As Object, e As EventArgs) Handles PermitionResumeBarButtonItem.ItemClick
             If bEnableEvents Then
                 bEnableEvents = False
                 Cursor = Cursors.WaitCursor
@@ -547,6 +550,7 @@ Namespace ABCP.Forms
 
                         End If
                     End If
+                    formGroupsMultiplesOption.Dispose()
                 End If
 
             Catch ex As Exception
@@ -775,9 +779,8 @@ Namespace ABCP.Forms
         End Function
 
         Private Sub VerifyChanges()
-            Dim Ini As String = InicialesTextEdit.Text
             aPERMISOS.Clear()
-            mUSUARIO = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(Ini)
+            mUSUARIO = CoreFoundation.Corp.BusinessLayer.CLS_User_BAL.GetUserByInitials(InicialesTextEdit.Text)
             If mUSUARIO IsNot Nothing Then
                 InicialesTextEdit.Text = mUSUARIO.Iniciales
                 txtNombre.Text = mUSUARIO.Nombre

@@ -34,6 +34,13 @@ Public Class CLS_Producto_DAL
     End Function
 
     ''' <summary>
+    ''' Writes a date as ISO 8601 text, which the server reads the same way whatever its language.
+    ''' </summary>
+    Private Shared Function SqlDate(Value As Date) As String
+        Return Value.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
     ''' Inserts one product and returns its new NUM_DOC, taken from the identity column CVE_ENC.
     ''' </summary>
     Public Function InsertInDbMinetra(SateliteInfo As eBook.EntityObjects.InternalBooks.CLS_ProductoSatelliteInfo, ProjectId As Integer, ProjectKey As String, License As String) As Integer
@@ -69,10 +76,10 @@ Public Class CLS_Producto_DAL
             Sentencia.AppendFormat("'{0}',", SqlText(SateliteInfo.ExeFile))
             Sentencia.AppendFormat("'{0}',", SqlText(SateliteInfo.Icon))
             If SateliteInfo.ExpirationDate <> Nothing Then
-                Sentencia.AppendFormat("'{0}',", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                Sentencia.AppendFormat("'{0}',", SqlDate(SateliteInfo.ExpirationDate))
             End If
             If SateliteInfo.InstallationDate <> Nothing Then
-                Sentencia.AppendFormat("'{0}',", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                Sentencia.AppendFormat("'{0}',", SqlDate(SateliteInfo.InstallationDate))
             End If
             Sentencia.AppendFormat(" {0} ,", ProjectId)
             Sentencia.AppendFormat(" '{0}' ,", SqlText(ProjectKey))
@@ -107,10 +114,10 @@ Public Class CLS_Producto_DAL
             Sentencia.AppendFormat("{0} = '{1}',", "Icon", SqlText(SateliteInfo.Icon))
             ' A date that is not set leaves the stored date unchanged rather than clearing it.
             If SateliteInfo.ExpirationDate <> Nothing Then
-                Sentencia.AppendFormat("{0} = '{1}',", "ExpirationDate", SateliteInfo.ExpirationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                Sentencia.AppendFormat("{0} = '{1}',", "ExpirationDate", SqlDate(SateliteInfo.ExpirationDate))
             End If
             If SateliteInfo.InstallationDate <> Nothing Then
-                Sentencia.AppendFormat("{0} = '{1}',", "InstallationDate", SateliteInfo.InstallationDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+                Sentencia.AppendFormat("{0} = '{1}',", "InstallationDate", SqlDate(SateliteInfo.InstallationDate))
             End If
             Sentencia.AppendFormat("PROJECT_ID = {0},", CInt(ProjectId))
             Sentencia.AppendFormat("LICENSE = '{0}',", SqlText(License))
@@ -167,8 +174,8 @@ Public Class CLS_Producto_DAL
             Sentencia.Append("(FECHA, FECHA_UPDATE, USUARIO,PROJECT, PRODUCT, STATUS, STEP, MESSAGE, PROJECT_ID")
             Sentencia.Append(") VALUES (")
             ' Both timestamps take the local client clock, written as ISO 8601.
-            Sentencia.AppendFormat("'{0}',", Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
-            Sentencia.AppendFormat("'{0}',", Now.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
+            Sentencia.AppendFormat("'{0}',", SqlDate(Now))
+            Sentencia.AppendFormat("'{0}',", SqlDate(Now))
             ' The user is stored as an empty string when nobody is logged in.
             Sentencia.AppendFormat("'{0}',", SqlText(If([GLOBAL].gUsuario IsNot Nothing, [GLOBAL].gUsuario.Iniciales, "")))
             Sentencia.AppendFormat("'{0}',", SqlText(ProjectKey))

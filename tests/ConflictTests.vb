@@ -1,33 +1,43 @@
 Imports DevExpress.XtraBars
+Imports DevExpress.XtraGrid.Views.Grid
 
 ''' <summary>
-''' The legacy import's conflicts window (xCCP190010): deleting a group or position that is also in the final
-''' list drops it from there and keeps the other copy, as deleting a user does. The migration control hands the
-''' window these tables; the test hands them the same way.
+''' The legacy import's conflicts window (xCCP190010): deleting a user, group or position that is also in the final
+''' list drops it from there and puts the other copy of the same record in its place, not another record's. The
+''' migration control hands the window these tables (the queued copy with its IdInterno, the other project's copy
+''' without one); the test hands them the same way.
 ''' </summary>
 <Collection("Program")>
 Public Class ConflictTests
 
     <Fact>
-    Public Sub DeletingAConflictingGroupOrPosition_KeepsTheOtherCopyInTheFinalList()
+    Public Sub DeletingAConflictingRecord_PutsItsOtherCopyInTheFinalList()
         Using Boxes As New MessageBoxes, Window As New Forms.xCCP190010 With {
-                .DtConflictosGrupos = Table("G1", "G2"), .DtGruposFinal = Table("G1"),
-                .DtConflictosPuestos = Table("P1", "P2"), .DtPuestosFinal = Table("P1")}
+                .DtConflictosUsuarios = Table("A:1", "A", "B:2", "B"), .DtUsuariosFinal = Table("A:1", "B:2"),
+                .DtConflictosGrupos = Table("A:1", "A", "B:2", "B"), .DtGruposFinal = Table("A:1", "B:2"),
+                .DtConflictosPuestos = Table("A:1", "A", "B:2", "B"), .DtPuestosFinal = Table("A:1", "B:2")}
             Window.Show()
-            For Each Page As Integer In {1, 2}
+            Dim Views As GridView() = {Window.UsuariosGridView, Window.GruposGridView, Window.PuestosGridView}
+            For Page As Integer = 0 To 2
                 Window.TabPane1.SelectedPageIndex = Page
+                Views(Page).FocusedRowHandle = 2
                 Window.DeleteBarButtonItem.PerformClick()
             Next
-            Assert.Equal({"G2"}, Window.DtGruposFinal.AsEnumerable().Select(Function(Row) Row("IdInterno").ToString()).ToArray())
-            Assert.Equal({"P2"}, Window.DtPuestosFinal.AsEnumerable().Select(Function(Row) Row("IdInterno").ToString()).ToArray())
+            For Each Final As DataTable In {Window.DtUsuariosFinal, Window.DtGruposFinal, Window.DtPuestosFinal}
+                Assert.Equal({"A:1", "B:"}, Final.AsEnumerable().Select(Function(Row) $"{Row("CVEPUESS")}:{Row("IdInterno")}").ToArray())
+            Next
         End Using
     End Sub
 
-    Private Shared Function Table(ParamArray Ids As String()) As DataTable
+    ''' <summary>Rows given as "key:IdInterno" or "key"; the key fills each tab's key columns.</summary>
+    Private Shared Function Table(ParamArray Rows As String()) As DataTable
         Dim Result As New DataTable
-        Result.Columns.Add("IdInterno", GetType(String))
-        For Each Id As String In Ids
-            Result.Rows.Add(Id)
+        For Each Column As String In {"INICPW", "GROUP_NAME", "GROUP_DESCRIPTION", "CVEPUESS", "IdInterno"}
+            Result.Columns.Add(Column, GetType(String))
+        Next
+        For Each Row As String In Rows
+            Dim Parts As String() = Row.Split(":"c)
+            Result.Rows.Add(Parts(0), Parts(0), Parts(0), Parts(0), If(Parts.Length > 1, Parts(1), Nothing))
         Next
         Return Result
     End Function

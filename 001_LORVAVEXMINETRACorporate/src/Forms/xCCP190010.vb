@@ -342,17 +342,19 @@ Public Class xCCP190010
         Try
             ' A record with IdInterno can have a counterpart in the final table. Both rows are
             ' looked up by that key, and the conflict row is removed only when a final row was
-            ' found.
+            ' found. The first other copy of the same user (same INICPW) then goes into the final
+            ' table in its place.
             If DtConflictosUsuarios.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosUsuarios.Rows(RowIndex)("IdInterno")) Then
                 Dim DeleteRowFinal() As DataRow = DtUsuariosFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosUsuarios.Rows(RowIndex)("IdInterno")))
                 Dim DeleteRow() As DataRow = DtConflictosUsuarios.Select(String.Format("IdInterno = '{0}'", DtConflictosUsuarios.Rows(RowIndex)("IdInterno")))
+                Dim OtherCopies() As DataRow = DtConflictosUsuarios.Select(String.Format("INICPW = '{0}' AND ISNULL(IdInterno, '') <> '{1}'", DtConflictosUsuarios.Rows(RowIndex)("INICPW").ToString().Replace("'", "''"), DtConflictosUsuarios.Rows(RowIndex)("IdInterno")))
 
                 If DeleteRowFinal.Length > 0 Then
                     DtUsuariosFinal.Rows.Remove(DeleteRowFinal(0))
                     DtConflictosUsuarios.Rows.Remove(DeleteRow(0))
                 End If
 
-                DtUsuariosFinal.ImportRow(DtConflictosUsuarios.Rows(0))
+                If OtherCopies.Length > 0 Then DtUsuariosFinal.ImportRow(OtherCopies(0))
                 UserResolved = True
 
                 UsuariosGridView.RefreshData()
@@ -372,13 +374,14 @@ Public Class xCCP190010
             If DtConflictosGrupos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosGrupos.Rows(RowIndex)("IdInterno")) Then
                 Dim DeleteRowFinal() As DataRow = DtGruposFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
                 Dim DeleteRow() As DataRow = DtConflictosGrupos.Select(String.Format("IdInterno = '{0}'", DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
+                Dim OtherCopies() As DataRow = DtConflictosGrupos.Select(String.Format("GROUP_NAME = '{0}' AND GROUP_DESCRIPTION = '{1}' AND ISNULL(IdInterno, '') <> '{2}'", DtConflictosGrupos.Rows(RowIndex)("GROUP_NAME").ToString().Replace("'", "''"), DtConflictosGrupos.Rows(RowIndex)("GROUP_DESCRIPTION").ToString().Replace("'", "''"), DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
 
                 If DeleteRowFinal.Length > 0 Then
                     DtGruposFinal.Rows.Remove(DeleteRowFinal(0))
                     DtConflictosGrupos.Rows.Remove(DeleteRow(0))
                 End If
 
-                DtGruposFinal.ImportRow(DtConflictosGrupos.Rows(0))
+                If OtherCopies.Length > 0 Then DtGruposFinal.ImportRow(OtherCopies(0))
                 GroupResolved = True
 
                 GruposGridView.RefreshData()
@@ -396,13 +399,14 @@ Public Class xCCP190010
             If DtConflictosPuestos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosPuestos.Rows(RowIndex)("IdInterno")) Then
                 Dim DeleteRowFinal() As DataRow = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
                 Dim DeleteRow() As DataRow = DtConflictosPuestos.Select(String.Format("IdInterno = '{0}'", DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
+                Dim OtherCopies() As DataRow = DtConflictosPuestos.Select(String.Format("CVEPUESS = '{0}' AND ISNULL(IdInterno, '') <> '{1}'", DtConflictosPuestos.Rows(RowIndex)("CVEPUESS").ToString().Replace("'", "''"), DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
 
                 If DeleteRowFinal.Length > 0 Then
                     DtPuestosFinal.Rows.Remove(DeleteRowFinal(0))
                     DtConflictosPuestos.Rows.Remove(DeleteRow(0))
                 End If
 
-                DtPuestosFinal.ImportRow(DtConflictosPuestos.Rows(0))
+                If OtherCopies.Length > 0 Then DtPuestosFinal.ImportRow(OtherCopies(0))
                 PuestoResolved = True
 
                 PuestosGridView.RefreshData()

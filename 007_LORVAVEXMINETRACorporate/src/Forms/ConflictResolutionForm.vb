@@ -340,23 +340,24 @@ Public Class ConflictResolutionForm
 #Region "Borrar"
 
     ''' <summary>
-    ''' A row with an IdInterno removes its matches from both tables, and then the first remaining
-    ''' conflict row is copied into the final table. If no conflict rows remain, Rows(0) throws and
-    ''' the message box reports it. A row without an IdInterno only leaves the conflict table, and
-    ''' the flag is not touched here.
+    ''' A row with an IdInterno removes its matches from both tables, and then the first other copy
+    ''' of the same record (same key, another IdInterno) is copied into the final table in its
+    ''' place. A row without an IdInterno only leaves the conflict table, and the flag is not
+    ''' touched here.
     ''' </summary>
     Private Sub DeleteUser(RowIndex As Integer)
         Try
             If DtConflictosUsuarios.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosUsuarios.Rows(RowIndex)("IdInterno")) Then
                 Dim UserRow() As DataRow = DtUsuariosFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosUsuarios.Rows(RowIndex)("IdInterno")))
                 Dim UserrowConflicto() As DataRow = DtConflictosUsuarios.Select(String.Format("IdInterno = '{0}'", DtConflictosUsuarios.Rows(RowIndex)("IdInterno")))
+                Dim OtherCopies() As DataRow = DtConflictosUsuarios.Select(String.Format("INICPW = '{0}' AND ISNULL(IdInterno, '') <> '{1}'", DtConflictosUsuarios.Rows(RowIndex)("INICPW").ToString().Replace("'", "''"), DtConflictosUsuarios.Rows(RowIndex)("IdInterno")))
                 ' The conflict row is removed only when a final row matched. UserrowConflicto is
                 ' never empty, because the filter value comes from the row at RowIndex.
                 If UserRow.Length > 0 Then
                     DtUsuariosFinal.Rows.Remove(UserRow(0))
                     DtConflictosUsuarios.Rows.Remove(UserrowConflicto(0))
                 End If
-                DtUsuariosFinal.ImportRow(DtConflictosUsuarios.Rows(0))
+                If OtherCopies.Length > 0 Then DtUsuariosFinal.ImportRow(OtherCopies(0))
                 UserResolved = True
                 ' Redraws the grid after rows were removed from its bound table.
                 UsuariosGridView.RefreshData()
@@ -373,11 +374,12 @@ Public Class ConflictResolutionForm
             If DtConflictosGrupos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosGrupos.Rows(RowIndex)("IdInterno")) Then
                 Dim GrupoRow() As DataRow = DtGruposFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
                 Dim GrupoRowConflicto() As DataRow = DtConflictosGrupos.Select(String.Format("IdInterno = '{0}'", DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
+                Dim OtherCopies() As DataRow = DtConflictosGrupos.Select(String.Format("GROUP_NAME = '{0}' AND GROUP_DESCRIPTION = '{1}' AND ISNULL(IdInterno, '') <> '{2}'", DtConflictosGrupos.Rows(RowIndex)("GROUP_NAME").ToString().Replace("'", "''"), DtConflictosGrupos.Rows(RowIndex)("GROUP_DESCRIPTION").ToString().Replace("'", "''"), DtConflictosGrupos.Rows(RowIndex)("IdInterno")))
                 If GrupoRow.Length > 0 Then
                     DtGruposFinal.Rows.Remove(GrupoRow(0))
                     DtConflictosGrupos.Rows.Remove(GrupoRowConflicto(0))
                 End If
-                DtGruposFinal.ImportRow(DtConflictosGrupos.Rows(0))
+                If OtherCopies.Length > 0 Then DtGruposFinal.ImportRow(OtherCopies(0))
                 GroupResolved = True
                 GruposGridView.RefreshData()
             Else
@@ -393,11 +395,12 @@ Public Class ConflictResolutionForm
             If DtConflictosPuestos.Rows(RowIndex)("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(DtConflictosPuestos.Rows(RowIndex)("IdInterno")) Then
                 Dim PuestoRow() As DataRow = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
                 Dim PuestoRowConflicto() As DataRow = DtConflictosPuestos.Select(String.Format("IdInterno = '{0}'", DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
+                Dim OtherCopies() As DataRow = DtConflictosPuestos.Select(String.Format("CVEPUESS = '{0}' AND ISNULL(IdInterno, '') <> '{1}'", DtConflictosPuestos.Rows(RowIndex)("CVEPUESS").ToString().Replace("'", "''"), DtConflictosPuestos.Rows(RowIndex)("IdInterno")))
                 If PuestoRow.Length > 0 Then
                     DtPuestosFinal.Rows.Remove(PuestoRow(0))
                     DtConflictosPuestos.Rows.Remove(PuestoRowConflicto(0))
                 End If
-                DtPuestosFinal.ImportRow(DtConflictosPuestos.Rows(0))
+                If OtherCopies.Length > 0 Then DtPuestosFinal.ImportRow(OtherCopies(0))
                 PuestoResolved = True
                 PuestosGridView.RefreshData()
             Else

@@ -103,17 +103,21 @@ Namespace DataLayer
                 End If
 
                 'Wait for database connection is avalible
+                Dim Attempts As Integer = 0
                 Do
                     ' Each pass opens and at once closes a connection to the new database. Exit Do
                     ' is reached only after Open succeeds, so the method does not continue until
-                    ' the database accepts logins. Failed opens are swallowed and retried straight
-                    ' away.
+                    ' the database accepts logins. A failed open is retried a second later, ten
+                    ' times in all; the last failure is thrown.
                     Try
                         SqlCnDatabaseTest.Open()
                         SqlCnDatabaseTest.Close()
                         Exit Do
                     Catch ex As Exception
                         SqlCnDatabaseTest.Close()
+                        Attempts += 1
+                        If Attempts = 10 Then Throw
+                        Threading.Thread.Sleep(1000)
                     Finally
                         If SqlCnDatabaseTest.State = ConnectionState.Open Then SqlCnDatabaseTest.Close()
                     End Try
@@ -185,6 +189,7 @@ Namespace DataLayer
                                   Database, Server)
 
                 'Wait for database connection is avalible
+                Dim Attempts As Integer = 0
                 Do
                     Try
                         SqlCnDatabaseTest.Open()
@@ -192,6 +197,9 @@ Namespace DataLayer
                         Exit Do
                     Catch ex As Exception
                         SqlCnDatabaseTest.Close()
+                        Attempts += 1
+                        If Attempts = 10 Then Throw
+                        Threading.Thread.Sleep(1000)
                     Finally
                         If SqlCnDatabaseTest.State = ConnectionState.Open Then SqlCnDatabaseTest.Close()
                     End Try
@@ -552,9 +560,8 @@ Namespace DataLayer
                 End With
                 Result = CInt(SqlHelper.ExecuteScalar(Sql.ToString(), CONFIG_CORP.DbMinetraConnectionString))
             Catch ex As Exception
-                ' On error a message is shown and Result stays 0, so 0 tells the caller the insert
-                ' failed.
-                System.Windows.Forms.MessageBox.Show(String.Format("InsertProject: {0}", ex.Message))
+                ' On error the caller gets the exception, as from Insert, and no id.
+                Throw New Exception(String.Format("InsertProject: {0}", ex.Message))
             End Try
 
             Return Result

@@ -41,8 +41,9 @@ Public Class CLS_Proyecto_DAL
             End If
             ' Keeps trying to open a connection to the new database and leaves the loop only after
             ' an open succeeds, so the initial script below never runs before the database accepts
-            ' connections. Failed opens are swallowed and retried at once; this method does not
-            ' return while the database stays unreachable.
+            ' connections. A failed open is retried a second later, ten times in all; the last
+            ' failure is thrown.
+            Dim Attempts As Integer = 0
             While True
                 Try
                     cn_createCheck.Open()
@@ -50,6 +51,9 @@ Public Class CLS_Proyecto_DAL
                     Exit While
                 Catch ex As Exception
                     cn_createCheck.Close()
+                    Attempts += 1
+                    If Attempts = 10 Then Throw
+                    Threading.Thread.Sleep(1000)
                 Finally
                     If cn_createCheck.State = ConnectionState.Open Then
                         cn_createCheck.Close()
@@ -104,8 +108,10 @@ Public Class CLS_Proyecto_DAL
             cmd_check.Connection.Close()
 
             ' Windows authentication only. The check connection targets the new database, so the
-            ' loop below retries until that database accepts the current Windows identity.
+            ' loop below retries, up to ten times, until that database accepts the current Windows
+            ' identity.
             cn_createCheck.ConnectionString = String.Format("Persist Security Info=False; Integrated Security=True; Initial Catalog={0}; Server={1}", Database, Server)
+            Dim Attempts As Integer = 0
             While True
                 Try
                     cn_createCheck.Open()
@@ -113,6 +119,9 @@ Public Class CLS_Proyecto_DAL
                     Exit While
                 Catch ex As Exception
                     cn_createCheck.Close()
+                    Attempts += 1
+                    If Attempts = 10 Then Throw
+                    Threading.Thread.Sleep(1000)
                 Finally
                     If cn_createCheck.State = ConnectionState.Open Then
                         cn_createCheck.Close()
@@ -427,9 +436,8 @@ Public Class CLS_Proyecto_DAL
             Dim id As Integer = SQLHelper.ExecuteScalar(sql.ToString(), EVRERA.GLOBAL.CONFIG_CORP.DbMinetraConnectionString)
             Return id
         Catch ex As Exception
-            ' Errors are shown to the user and not rethrown. The function then ends without a
-            ' Return, so the caller receives 0 rather than an exception.
-            MessageBox.Show(String.Format("InsertProject: {0}", ex.Message))
+            ' On error the caller gets the exception, as from Insert, and no id.
+            Throw New Exception(String.Format("InsertProject: {0}", ex.Message))
         End Try
     End Function
 

@@ -16,7 +16,7 @@ Public Class CLS_ProjectPermitGroup_BAL
         Return Dal.SavePermissions(GroupCode, Permisivos)
     End Function
     Public Function GetPermission(GroupCode As String, ByVal Permisivos As Hashtable) As Boolean
-        Return Dal.SavePermissions(GroupCode, Permisivos)
+        Return Dal.GetPermission(GroupCode, Permisivos)
     End Function
     ''' <summary>
     ''' Replica la lista de usuarios por proyecto y los niveles de permisos.

@@ -66,6 +66,22 @@ Public Class CLS_ProjectPermitGroup_DAL
     End Function
 
     ''' <summary>
+    ''' Reads the group's permissions into Permisivos, in the form SavePermissions takes: one key per
+    ''' project code, True where PERMIT = 1.
+    ''' </summary>
+    Public Function GetPermission(GroupCode As String, Permisivos As Hashtable) As Boolean
+        Try
+            Dim dtPermisos As DataTable = ProcLORVAVEX.DataAccess.SqlHelper.ExecuteDatatable("SELECT PROJECT_CODE, PERMIT FROM dbPROJECT_PERMIT_GROUPS WHERE GROUP_CODE = @GroupCode", Me.ConnectionString, New SqlClient.SqlParameter("@GroupCode", GroupCode))
+            For Each Row As DataRow In dtPermisos.Rows
+                Permisivos(Row("PROJECT_CODE").ToString()) = CBool(Row("PERMIT"))
+            Next
+            Return True
+        Catch ex As Exception
+            Throw New Exception(String.Format("GetPermission: {0}", ex.Message))
+        End Try
+    End Function
+
+    ''' <summary>
     ''' True if a group of the user, other than Group, grants PERMIT = 1 on the project, or if the
     ''' user has a direct PERMIT = 1 row. For example, 0 group rows plus 1 user row gives a count of
     ''' 1, which returns True.

@@ -3,9 +3,10 @@ Imports DevExpress.XtraGrid.Views.Grid
 
 ''' <summary>
 ''' The legacy import's conflicts window (xCCP190010): deleting a user, group or position that is also in the final
-''' list drops it from there and puts the other copy of the same record in its place, not another record's. The
-''' migration control hands the window these tables (the queued copy with its IdInterno, the other project's copy
-''' without one); the test hands them the same way.
+''' list drops it from there and puts the other copy of the same record in its place, not another record's, and
+''' leaves the tab unresolved while another record is still in conflict. The migration control hands the window
+''' these tables (the queued copy with its IdInterno, the other project's copy without one); the test hands them
+''' the same way.
 ''' </summary>
 <Collection("Program")>
 Public Class ConflictTests
@@ -26,6 +27,9 @@ Public Class ConflictTests
             For Each Final As DataTable In {Window.DtUsuariosFinal, Window.DtGruposFinal, Window.DtPuestosFinal}
                 Assert.Equal({"A:1", "B:"}, Final.AsEnumerable().Select(Function(Row) $"{Row("CVEPUESS")}:{Row("IdInterno")}").ToArray())
             Next
+            ' A's two copies are still in conflict, so Guardar keeps the window and says so.
+            Window.SaveBarButtonItem.PerformClick()
+            Assert.True(Boxes.Shown("Quedan conflictos por resolver") AndAlso Window.Visible)
         End Using
     End Sub
 

@@ -183,19 +183,19 @@ Public Class xCCP190010
                         ' one row. An empty tab does nothing.
                         If UsuariosGridView.RowCount > 0 AndAlso MessageBox.Show("¿Seguro que desea eliminar el Usuario?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                             DeleteUser(UsuariosGridView.GetDataSourceRowIndex(UsuariosGridView.FocusedRowHandle))
-                            UserResolved = True
+                            UserResolved = DtConflictosUsuarios.DefaultView.ToTable(True, "INICPW").Rows.Count = DtConflictosUsuarios.Rows.Count
                         End If
 
                     Case 1
                         If GruposGridView.RowCount > 0 AndAlso MessageBox.Show("¿Seguro que desea eliminar el Grupo?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                             DeleteGrupo(GruposGridView.GetDataSourceRowIndex(GruposGridView.FocusedRowHandle))
-                            GroupResolved = True
+                            GroupResolved = DtConflictosGrupos.DefaultView.ToTable(True, "GROUP_NAME", "GROUP_DESCRIPTION").Rows.Count = DtConflictosGrupos.Rows.Count
                         End If
 
                     Case 2
                         If PuestosGridView.RowCount > 0 AndAlso MessageBox.Show("¿Seguro que desea eliminar el Puesto?", "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                             DeletePuesto(PuestosGridView.GetDataSourceRowIndex(PuestosGridView.FocusedRowHandle))
-                            PuestoResolved = True
+                            PuestoResolved = DtConflictosPuestos.DefaultView.ToTable(True, "CVEPUESS").Rows.Count = DtConflictosPuestos.Rows.Count
                         End If
                 End Select
             End If

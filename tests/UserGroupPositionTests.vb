@@ -164,16 +164,20 @@ Public Class UserGroupPositionTests
             ClickItem(Form, "SaveBarButtonItem")
             Assert.True(Boxes.Shown("La información ha sido actualizada."), String.Join("|", Boxes.Texts))
 
-            ' The next new user in the same editor: one group chosen, no leader.
+            ' The next new user in the same editor, with no group chosen, goes to Grupo Default.
+            TypeNewUser(Form, "J6I", "Usuario Sin Grupo", "singrupo@empresa.com")
+            ClickItem(Form, "SaveBarButtonItem")
+            ' The next one: one group chosen, no leader.
             TypeNewUser(Form, "J6H", "Usuario Siguiente", "siguiente@empresa.com")
-            ChooseGroups(Form, "Grupo Default")
+            ChooseGroups(Form, "J6 Compras")
             ClickItem(Form, "SaveBarButtonItem")
         End Using
         Dim Relations As DataTable = Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6G' ORDER BY GROUP_NAME")
         Assert.Equal({"Grupo Default", "J6 Compras"}, Relations.Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
         Assert.Equal("J6L", Query("SELECT INICPW_JEFE FROM dbTABPASS WHERE INICPW = 'J6G'").Rows(0)(0))
         Assert.Equal("", Convert.ToString(Query("SELECT INICPW_JEFE FROM dbTABPASS WHERE INICPW = 'J6H'").Rows(0)(0)).Trim())
-        Assert.Equal({"Grupo Default"}, Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6H'").Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
+        Assert.Equal({"J6 Compras"}, Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6H'").Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
+        Assert.Equal({"Grupo Default"}, Query("SELECT GROUP_NAME FROM dbREL_GROUP_USER WHERE INICPW = 'J6I'").Rows.Cast(Of DataRow).Select(Function(Row) CStr(Row(0))).ToArray())
     End Sub
 
     <Fact>

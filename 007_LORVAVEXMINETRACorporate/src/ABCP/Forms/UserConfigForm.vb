@@ -546,7 +546,7 @@ Namespace ABCP.Forms
                             dtGroups.Merge(dtAllGroups)
                             cmbGroup.DataSource = dtGroups
 
-                            cmbGroup.SelectedValue = "Grupo Default"
+                            cmbGroup.SelectedValue = If(mUSER.GroupsNames.FirstOrDefault(), "Grupo Default")
 
                         End If
                     End If
@@ -833,6 +833,11 @@ Namespace ABCP.Forms
                 txtLogin.Text = ""
                 txtPassword.Text = ""
                 cmbPuesto.SelectedValue = "SIST"
+                ' After a user in several groups the list holds only "<Más de un Grupo>", so it is
+                ' filled again before Grupo Default is chosen.
+                dtGroups = dtGroupsDefault.Copy()
+                dtGroups.Merge(dtAllGroups)
+                cmbGroup.DataSource = dtGroups
                 cmbGroup.SelectedValue = "Grupo Default"
                 txtCodigo.Text = ""
                 txtIniJefe.Text = ""

@@ -126,7 +126,7 @@ Public Module WizardDriving
             For Each User As String In Users
                 Dim Parts As String() = User.Split(":"c)
                 Dim NewUser As New CLS_USUARIO With {.Iniciales = Parts(0), .Nombre = $"Usuario {Parts(0)} de {Project.ProjectKey}", .Login = Parts(0).ToLower(),
-                                                     .Password = "Clave1", .Correo = Parts(1), .Puesto = PuestoId, .Dias = "1111100"}
+                                                     .Password = "Clave1", .Correo = Parts(1), .Puesto = PuestoId, .Dias = "1111100", .Telefono = "55-" & Parts(0)}
                 NewUser.GroupsNames.Add(Group)
                 NewUser.InsertUser()
             Next

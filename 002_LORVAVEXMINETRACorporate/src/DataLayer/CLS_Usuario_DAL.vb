@@ -246,6 +246,9 @@ Public Class CLS_Usuario_DAL
 
                     .Dias = CStr(row("DIAS"))
                     .UseEmail = CInt(If(row("USAR_EMAIL").ToString.Trim.Length = 0, CObj(0), row("USAR_EMAIL").ToString.Trim))
+                    .Telefono = row("TELEFONO").ToString.Trim
+                    .InicialesJefe = row("INICPW_JEFE").ToString.Trim
+                    .IsSuperUser = Not IsDBNull(row("IS_SUPER_USER")) AndAlso CBool(row("IS_SUPER_USER"))
 
                 End With
             End If

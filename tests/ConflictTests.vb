@@ -33,15 +33,29 @@ Public Class ConflictTests
         End Using
     End Sub
 
-    ''' <summary>Rows given as "key:IdInterno" or "key"; the key fills each tab's key columns.</summary>
+    <Fact>
+    Public Sub EditarThenEliminarOnAPosition_DeletesItWithoutAnError()
+        Using Boxes As New MessageBoxes, Window As New Forms.xCCP190010 With {
+                .DtConflictosPuestos = Table("A:1", "A"), .DtPuestosFinal = Table("A:1")},
+              Editor As New WhenShown(Of Forms.xCCP230010)(Sub(Dialog) Dialog.BeginInvoke(Sub() Dialog.DeleteBarButtonItem.PerformClick()))
+            Window.Show()
+            Window.TabPane1.SelectedPageIndex = 2
+            Window.EditBarButtonItem.PerformClick()
+            Assert.Equal(1, Editor.Count)
+            Assert.False(Boxes.Shown("EditPuesto"), String.Join("|", Boxes.Texts))
+            Assert.Equal(0, Window.DtPuestosFinal.Rows.Count)
+        End Using
+    End Sub
+
+    ''' <summary>Rows of project P given as "key:IdInterno" or "key"; the key fills each tab's key and description columns and the ID.</summary>
     Private Shared Function Table(ParamArray Rows As String()) As DataTable
         Dim Result As New DataTable
-        For Each Column As String In {"INICPW", "GROUP_NAME", "GROUP_DESCRIPTION", "CVEPUESS", "IdInterno"}
+        For Each Column As String In {"INICPW", "GROUP_NAME", "GROUP_DESCRIPTION", "CVEPUESS", "DESPUESS", "ID", "PROJECT_NAME", "IdInterno"}
             Result.Columns.Add(Column, GetType(String))
         Next
         For Each Row As String In Rows
             Dim Parts As String() = Row.Split(":"c)
-            Result.Rows.Add(Parts(0), Parts(0), Parts(0), Parts(0), If(Parts.Length > 1, Parts(1), Nothing))
+            Result.Rows.Add(Parts(0), Parts(0), Parts(0), Parts(0), Parts(0), Parts(0), "P", If(Parts.Length > 1, Parts(1), Nothing))
         Next
         Return Result
     End Function

@@ -316,16 +316,18 @@ Public Class xCCP190010
                 PuestoResolved = PuestoConflictForm.ConflictResolved
 
                 If PuestoResolved Then
-                    If PuestoConflictForm.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(PuestoConflictForm.Registro("IdInterno")) Then
-                        Dim EditRow As DataRow() = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", PuestoConflictForm.Registro("IdInterno")))
-                        If EditRow.Length > 0 Then
-                            ' Only key and description are copied. Every other column of the final
-                            ' position row keeps its value.
-                            EditRow(0).Item("CVEPUESS") = PuestoConflictForm.Registro("CVEPUESS")
-                            EditRow(0).Item("DESPUESS") = PuestoConflictForm.Registro("DESPUESS")
+                    If Not PuestoConflictForm.Delete Then
+                        If PuestoConflictForm.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(PuestoConflictForm.Registro("IdInterno")) Then
+                            Dim EditRow As DataRow() = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", PuestoConflictForm.Registro("IdInterno")))
+                            If EditRow.Length > 0 Then
+                                ' Only key and description are copied. Every other column of the final
+                                ' position row keeps its value.
+                                EditRow(0).Item("CVEPUESS") = PuestoConflictForm.Registro("CVEPUESS")
+                                EditRow(0).Item("DESPUESS") = PuestoConflictForm.Registro("DESPUESS")
+                            End If
+                        Else
+                            DtPuestosFinal.ImportRow(PuestoConflictForm.Registro)
                         End If
-                    Else
-                        DtPuestosFinal.ImportRow(PuestoConflictForm.Registro)
                     End If
                 Else
                     MessageBox.Show("No se han corregido los complictos.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -313,16 +313,18 @@ Public Class ConflictResolutionForm
                 PuestoResolved = editForm.ConflictResolved
 
                 If PuestoResolved Then
-                    If editForm.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(editForm.Registro("IdInterno")) Then
-                        Dim PuestoRow() As DataRow = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", editForm.Registro("IdInterno")))
-                        If PuestoRow.Length > 0 Then
-                            ' Only the key and the description are copied to the existing final
-                            ' row.
-                            PuestoRow(0)("CVEPUESS") = editForm.Registro("CVEPUESS")
-                            PuestoRow(0)("DESPUESS") = editForm.Registro("DESPUESS")
+                    If Not editForm.Delete Then
+                        If editForm.Registro("IdInterno") IsNot DBNull.Value AndAlso Not String.IsNullOrEmpty(editForm.Registro("IdInterno")) Then
+                            Dim PuestoRow() As DataRow = DtPuestosFinal.Select(String.Format("IdInterno = '{0}'", editForm.Registro("IdInterno")))
+                            If PuestoRow.Length > 0 Then
+                                ' Only the key and the description are copied to the existing final
+                                ' row.
+                                PuestoRow(0)("CVEPUESS") = editForm.Registro("CVEPUESS")
+                                PuestoRow(0)("DESPUESS") = editForm.Registro("DESPUESS")
+                            End If
+                        Else
+                            DtPuestosFinal.ImportRow(editForm.Registro)
                         End If
-                    Else
-                        DtPuestosFinal.ImportRow(editForm.Registro)
                     End If
 
                 Else
